@@ -1,0 +1,50 @@
+Partial Class MainForm
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents ToolStripMain As System.Windows.Forms.ToolStrip
+    Friend WithEvents MenuStripMain As System.Windows.Forms.MenuStrip
+    Friend WithEvents mnuFile As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuFileSeparator4 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuExit As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuTools As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuView As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuToolsSeparator1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuGeneralSetting As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuHelp As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuSiteTranslatorHelp As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuHelpSeparator1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuPurchaseSiteTranslator As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuEnterSerialNumber As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuHelpSeparator2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuOnlineResources As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuSupportForums As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuTalnevelNewsLetter As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuCheckUpgrade As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuHelpSeparator3 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuAboutSiteTranslator As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tbarTranslationMemory As System.Windows.Forms.ToolStripButton
+    Friend WithEvents separator4 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents tbarLblTranslateFrom As System.Windows.Forms.ToolStripLabel
+    Friend WithEvents cbxFromLanguage As System.Windows.Forms.ToolStripComboBox
+    Friend WithEvents tbarTranslate As System.Windows.Forms.ToolStripButton
+    Friend WithEvents separator3 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents tbarHelp As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tbarSettings As System.Windows.Forms.ToolStripButton
+    Friend WithEvents StatusStripForShowingStatus As System.Windows.Forms.StatusStrip
+    Friend WithEvents lblStatus As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents FolderBrowserDialog As System.Windows.Forms.FolderBrowserDialog
+    Friend WithEvents siteTranslatorErrors As System.Windows.Forms.ErrorProvider
+    Friend WithEvents separator1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents tbctrlSiteTranslator As System.Windows.Forms.TabControl
+    Friend WithEvents tbpageSite As System.Windows.Forms.TabPage
+    Friend WithEvents tbpageUrl As System.Windows.Forms.TabPage
+    Friend WithEvents pnlUrlToolbar As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents btnback As System.Windows.Forms.Button
+    Friend WithEvents btnRefresh As System.Windows.Forms.Button
+    Friend WithEvents btnUrlTranslate As System.Windows.Forms.Button
+    Friend WithEvents btnGo As System.Windows.Forms.Button
+    Friend WithEvents btnforward As System.Windows.Forms.Button
+    Friend WithEvents btnHistory As System.Windows.Forms.Button
+    Friend WithEvents pnlWebBrowser As System.Windows.Forms.Panel
+    Friend WithEvents separator2 As System.Windows.Forms.ToolStripSeparator
+End Class
