@@ -3,6 +3,7 @@
 set -e
 cd "$(dirname "$0")"
 export MONO_IOMAP=all
+bash .ci/firebird.sh
 for project in 002_DSProxySetting/example/Example.vbproj 003_Connections/example/Example.vbproj tests/Tests.vbproj; do
     dotnet build "$project" -nologo -v q
 done

@@ -17,13 +17,15 @@ if [ ! -x /usr/sbin/fbguard ] || ! command -v fbsvcmgr >/dev/null; then
 fi
 
 if ! answers; then
-    if ! pgrep -x firebird >/dev/null; then
-        # No server holds the security database yet, so the embedded engine sets the password.
-        printf "ALTER USER %s PASSWORD '%s';\nCOMMIT;\n" "$FB_USER" "$FB_PASSWORD" | isql-fb -q -user "$FB_USER" "$FB_SECURITY_DB"
-        mkdir -p /run/firebird3.0
-        # Started as the calling user, so that it can create the client database in that user's data store.
-        /usr/sbin/fbguard -daemon -forever
-    fi
+    # A server started by the package answers to another password: stop it, so that the
+    # embedded engine can set the password in the security database.
+    pkill -x fbguard || true
+    pkill -x firebird || true
+    while pgrep -x firebird >/dev/null; do sleep 1; done
+    printf "ALTER USER %s PASSWORD '%s';\nCOMMIT;\n" "$FB_USER" "$FB_PASSWORD" | isql-fb -q -user "$FB_USER" "$FB_SECURITY_DB"
+    mkdir -p /run/firebird3.0
+    # Started as the calling user, so that it can create the client database in that user's data store.
+    /usr/sbin/fbguard -daemon -forever
     for i in $(seq 1 30); do
         answers && break
         sleep 1

@@ -1,5 +1,8 @@
 Imports Connections
 
+' Tests share the program's Globals, so they run one at a time.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 ''' <summary>
 ''' The two small libraries: 003's factory and connections, 002's promise about its default.
 ''' </summary>

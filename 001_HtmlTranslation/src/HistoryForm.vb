@@ -33,6 +33,12 @@ Public Class HistoryForm
         End With
     End Sub
 
+    Private Sub lblSizingGrip_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+        ' Keeps the distance from the cursor to the form's bottom-right corner, which MouseMove
+        ' adds back, so the corner follows the cursor without a jump.
+        ptLastMousePosition = New Point(Me.Width - (Cursor.Position.X - Me.Location.X), Me.Height - (Cursor.Position.Y - Me.Location.Y))
+    End Sub
+
     Private Sub lblSizingGrip_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles lblSizingGrip.MouseMove
         ''//Handles the resizing of the form.
         If e.Button = Windows.Forms.MouseButtons.Left Then

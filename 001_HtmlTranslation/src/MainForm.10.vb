@@ -194,7 +194,7 @@ Partial Public Class MainForm
             ' DS does not allow us to switch to this culture
             System.Threading.Thread.CurrentThread.CurrentUICulture = oldCultureInfo
             System.Threading.Thread.CurrentThread.CurrentCulture = oldCultureInfo
-            ShowMessageBox(Strings2.Message189(), Strings2.Language, MessageBoxButtons.OK, MessageBoxIcon.Warning _
+            DisplayMessage(Strings2.Message189(), Strings2.Language, MessageBoxButtons.OK, MessageBoxIcon.Warning _
                                             , MessageBoxDefaultButton.Button1)
 
 
@@ -248,10 +248,10 @@ Partial Public Class MainForm
 
         ' The separator is taken out and reinserted at Exit's current index, which places it
         ' directly above Exit after the quick launch item is replaced.
-        If Not Me.mnuMainQuickLaunchSeparator() Is Nothing AndAlso Not Me.mnuMainExit() Is Nothing Then
-            Me.mnuFile.DropDownItems.Remove(Me.mnuMainQuickLaunchSeparator)
-            Me.SetmnuMainQuickLaunch(Globals.HelpMenu.GetLaunchToolStripMenuItem())
-            Me.mnuFile.DropDownItems.Insert(Me.mnuFile.DropDownItems.IndexOf(Me.mnuMainExit()), Me.mnuMainQuickLaunchSeparator)
+        If Not Me._launchMenuSeparator Is Nothing AndAlso Not Me.mnuExit Is Nothing Then
+            Me.mnuFile.DropDownItems.Remove(Me._launchMenuSeparator)
+            Me.SetLaunchMenuItem(Globals.HelpMenu.GetLaunchToolStripMenuItem())
+            Me.mnuFile.DropDownItems.Insert(Me.mnuFile.DropDownItems.IndexOf(Me.mnuExit), Me._launchMenuSeparator)
         End If
         ' so we can show update available menu item when needed
         Me.tbarUpdateAvailable.Visible = _updateAvailable

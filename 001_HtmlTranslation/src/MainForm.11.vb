@@ -234,7 +234,7 @@ Partial Public Class MainForm
                 GetFilesToTranslate(activeProfile.SourcePath, sourceLanguageCode, objTranslationQueue)
                 Dim tempProfile As FileSettings = activeProfile.ProfileFileSettings
                 If tempProfile.CopyFiles = True Then
-                    CopyNonTranslatableFiles(activeProfile.SourcePath, sourceLanguageCode, activeProfile.ProfileFileSettings.CopyFiles, sourceLanguageCode)
+                    CopyNonTranslatableFiles(activeProfile.SourcePath, sourceLanguageCode, activeProfile.ProfileFileSettings.CopyFiles, Nothing, sourceLanguageCode)
                 End If
             Else
 

@@ -222,8 +222,8 @@ Partial Public Class MainForm
         Dim dbSourceFilePath As String = String.Empty
         ' When no client database exists in the data store, this is a first run. The Languages
         ' folder is created and the database is seeded from the working database shipped beside
-        ' the executable, with False as the last argument. Otherwise the shipped client database
-        ' updates the existing one, with True as the last argument.
+        ' the executable, with False as the last argument. Otherwise the shipped working database
+        ' script brings the existing one up to date, with True as the last argument.
         If Not File.Exists(strDefaultClientDatabase) Then
             If Not Directory.Exists(Path.Combine(strBackupDBPath, "Languages")) Then
                 Directory.CreateDirectory(Path.Combine(strBackupDBPath, "Languages"))
@@ -233,7 +233,7 @@ Partial Public Class MainForm
             UpdateClientDB(strDefaultClientDatabase, dbSourceFilePath, False)
         Else
             'Code for new versions
-            dbSourceFilePath = Path.Combine(Application.StartupPath, STR_CLIENTDB_NAME)
+            dbSourceFilePath = Path.Combine(Application.StartupPath, STR_WORKINGDB_NAME)
             UpdateClientDB(strDefaultClientDatabase, dbSourceFilePath, True)
         End If
     End Sub
@@ -241,7 +241,7 @@ Partial Public Class MainForm
     ''' <summary>
     ''' Refreshes the controls and the selected languages.
     ''' </summary>
-    Private Sub RefreshLanguageLists(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub RefreshLanguageLists(ByVal sender As Object, ByVal e As EventArgs) Handles objSettingsForm.FormClosed
         ' Controls are enabled or disabled before the languages are selected again.
         EnableDisableControls()
         ReSelectLanguages()
@@ -256,7 +256,7 @@ Partial Public Class MainForm
     ''' </summary>
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
-    Private Sub ConfirmClosing(ByVal sender As Object, ByVal e As CancelEventArgs)
+    Private Sub ConfirmClosing(ByVal sender As Object, ByVal e As CancelEventArgs) Handles MyBase.FormClosing
 
         ' _forceClose skips every check. While _isClosing is set, each further close request is
         ' cancelled without prompting. Otherwise the form closes only if ConfirmExit returns True.
@@ -276,7 +276,7 @@ Partial Public Class MainForm
     ''' </summary>
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
-    Private Sub InitializeMainForm(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub InitializeMainForm(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
         ' Ratio of the screen's horizontal DPI to the 96 DPI baseline. For example, 120 DPI gives
         ' 1.25 and 144 DPI gives 1.5.
         _dpiScale = Me.CreateGraphics.DpiX / 96
@@ -324,7 +324,7 @@ Partial Public Class MainForm
     ''' </summary>
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
-    Private Sub HandleFormShown(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub HandleFormShown(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Shown
         ' Paints the form before the synchronous language loading that follows.
         Me.Refresh()
         'Add Languages in Language ComboBox, We will add languages to comboBox here only to avoid timing issue(error copying resource when commanline profile run).
@@ -353,7 +353,7 @@ Partial Public Class MainForm
             'Check the registration and show the reminder.
             CheckRegistrationAndReminder()
             If objGeneralSettings.ShowQuickStartOnStartUp = True Then
-                ShowUserGuide()
+                ShowHelpTopics()
             End If
         End If
         'Temp var to get index of the new item insertion point.
@@ -384,7 +384,7 @@ Partial Public Class MainForm
     ''' </summary>
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
-    Private Sub RefreshUnlessCommandLine(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub RefreshUnlessCommandLine(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Activated
         'Refresh when activated only if profile passed via commandline was not translated
         If Not commandLineTranslation Then
             ' Skipped after a command-line profile translation, so activation does not repaint the
@@ -398,7 +398,7 @@ Partial Public Class MainForm
     ''' </summary>
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
-    Private Sub HandleHelpKeyDown(ByVal sender As Object, ByVal e As KeyEventArgs)
+    Private Sub HandleHelpKeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles MyBase.KeyDown
         If e.KeyCode = Keys.F1 Then
             ShowHelpTopics()
         End If
@@ -423,7 +423,7 @@ Partial Public Class MainForm
         If _currentOperation = TranslationOperation.Translate Then
             ' The message appears on every attempt during a translation. The tab change is allowed
             ' only once a cancel has been requested.
-            SetStatusMessage(String.Format(Strings2.Message238(), STR_EMPTY))
+            SetStatusText(String.Format(Strings2.Message238(), STR_EMPTY))
             'Cancel the tab change
             If _cancelRequested = False Then
                 e.Cancel = True
@@ -593,7 +593,7 @@ Partial Public Class MainForm
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
     Private Sub HandleProfileClick(ByVal sender As Object, ByVal e As EventArgs) Handles mnuOpenProfile.Click
-        OpenProfile()
+        BrowseAndOpenProfile()
     End Sub
 
     ''' <summary>
@@ -647,7 +647,7 @@ Partial Public Class MainForm
     ''' </summary>
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
-    Private Sub HandleCopyClick(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub HandleCopyClick(ByVal sender As Object, ByVal e As EventArgs) Handles mnuSaveSummary.Click
         BuildSummaryReport()
     End Sub
 
@@ -789,7 +789,7 @@ Partial Public Class MainForm
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
     Private Sub HandleHelpClick(ByVal sender As Object, ByVal e As EventArgs) Handles mnuGeneralSetting.Click
-        ShowGeneralSettings()
+        DisplaySettingsForm()
     End Sub
 
     ''' <summary>
@@ -808,8 +808,8 @@ Partial Public Class MainForm
     ''' </summary>
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
-    Private Sub HandleQuickStartClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        ShowUserGuide()
+    Private Sub HandleQuickStartClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuQuickStart.Click
+        ShowHelpTopics()
     End Sub
 
     ''' <summary>
@@ -818,7 +818,7 @@ Partial Public Class MainForm
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
     Private Sub HandleLanguageSupportClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        ShowLanguageSupport()
+        ShowHelpTopics()
     End Sub
 
     ''' <summary>
@@ -829,7 +829,7 @@ Partial Public Class MainForm
     ''' <remarks></remarks>
     Private Sub HandleAboutClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles _
     mnuPurchaseSiteTranslator.Click
-        ShowPurchaseForm()
+        CheckRegistrationAndReminder()
     End Sub
 
     ''' <summary>
@@ -843,7 +843,7 @@ Partial Public Class MainForm
         ' requested. The status message is shown either way.
         If _currentOperation = TranslationOperation.Translate Then
             'Set Message showing that translation is taking place
-            SetStatusMessage(String.Format(Strings2.Message241(), STR_EMPTY))
+            SetStatusText(String.Format(Strings2.Message241(), STR_EMPTY))
             'Do not open the serial number dialog while translating.
 
             If _cancelRequested = False Then
@@ -914,7 +914,7 @@ Partial Public Class MainForm
     ''' </summary>
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
-    Private Sub HandleExitClick(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub HandleExitClick(ByVal sender As Object, ByVal e As EventArgs) Handles mnuDeactivateST.Click
         DeactivateLicenseAndExit()
     End Sub
 

@@ -19,11 +19,6 @@ Partial Public Class MainForm
     Private _currentTranslationItem As Integer
 
     Friend WithEvents HistoryMenu As HistoryForm
-
-    ''' <summary>
-    ''' Win32 list view message LVM_FIRST (0x1000) + 26, used to set a header's sort icon.
-    ''' </summary>
-    Public Const LVM_SETCOLUMN As Int32 = 4122
 #End Region
 
 
@@ -432,7 +427,7 @@ Partial Public Class MainForm
     ''' <remarks></remarks>
     Private Sub OnPauseClicked(ByVal e As System.Object, ByVal o As System.EventArgs) Handles tbarHelp.Click
 
-        DisplayHelpFile()
+        ShowHelpTopics()
 
     End Sub
 
@@ -444,7 +439,7 @@ Partial Public Class MainForm
     ''' <remarks></remarks>
     Private Sub OnHelpClicked(ByVal e As System.Object, ByVal o As System.EventArgs) Handles tbarBuyNow.Click
 
-        DisplayBuyForm()
+        CheckRegistrationAndReminder()
 
     End Sub
 
@@ -460,7 +455,7 @@ Partial Public Class MainForm
 
     End Sub
 
-    Private Sub OnTranslateButtonClicked(ByVal e As System.Object, ByVal o As System.EventArgs)
+    Private Sub OnTranslateButtonClicked(ByVal e As System.Object, ByVal o As System.EventArgs) Handles tbarActivate.Click
 
         ' While a translation is running, the user is asked to stop it first. The code continues
         ' only if _cancelRequested is set after the prompt.
@@ -497,7 +492,7 @@ Partial Public Class MainForm
 
     End Sub
 
-    Private Sub OnRetryClicked(ByVal e As System.Object, ByVal o As System.EventArgs)
+    Private Sub OnRetryClicked(ByVal e As System.Object, ByVal o As System.EventArgs) Handles btnClearList.Click
 
         ClearAllItems()
 
@@ -802,7 +797,7 @@ Partial Public Class MainForm
             Return
         End If
 
-        DisplayFileTranslationStatistics()
+        UpdateSelectedFilesCount()
 
         If (lvwConversion.SelectedItems.Count > 0) Then
 
@@ -943,12 +938,12 @@ Partial Public Class MainForm
 
     End Sub
 
-    Private Sub webBrowser_CanGoBackChanged(ByVal e As System.Object, ByVal o As System.EventArgs)
+    Private Sub webBrowser_CanGoBackChanged(ByVal e As System.Object, ByVal o As System.EventArgs) Handles webBrowser.CanGoBackChanged
         ' Keeps the back button enabled only while the browser has history to go back to.
         btnback.Enabled = webBrowser.CanGoBack()
     End Sub
 
-    Private Sub UpdateForwardButtonState(ByVal e As System.Object, ByVal o As System.EventArgs)
+    Private Sub UpdateForwardButtonState(ByVal e As System.Object, ByVal o As System.EventArgs) Handles webBrowser.CanGoForwardChanged
         ' Keeps the forward button enabled only while the browser can go forward.
         btnforward.Enabled = webBrowser.CanGoForward()
     End Sub

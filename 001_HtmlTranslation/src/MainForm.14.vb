@@ -14,7 +14,7 @@ Partial Public Class MainForm
 
     Private _currentItemIndex As Integer
 
-    Private Sub OnBrowserStatusChanged(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub OnBrowserStatusChanged(ByVal sender As Object, ByVal e As EventArgs) Handles webBrowser.StatusTextChanged
         If _currentOperation <> TranslationOperation.Translate Then
             Dim urlInStatusText = webBrowser.StatusText
             Dim startIndex As Integer = urlInStatusText.IndexOf(StringLookup.GetString(10790))
@@ -36,7 +36,7 @@ Partial Public Class MainForm
         End If
     End Sub
 
-    Private Sub OnBrowserProgressChanged(ByVal sender As Object, ByVal e As WebBrowserProgressChangedEventArgs)
+    Private Sub OnBrowserProgressChanged(ByVal sender As Object, ByVal e As WebBrowserProgressChangedEventArgs) Handles webBrowser.ProgressChanged
         ' Make sure that the value does not stray outside the valid range. 
         If e.MaximumProgress > 0 Then
             ' Progress is scaled to a percentage, e.g. 50 of 200 becomes 25. A value above the
@@ -53,13 +53,13 @@ Partial Public Class MainForm
         End If
     End Sub
 
-    Private Sub OnBrowserNavigated(ByVal sender As Object, ByVal e As WebBrowserNavigatedEventArgs)
+    Private Sub OnBrowserNavigated(ByVal sender As Object, ByVal e As WebBrowserNavigatedEventArgs) Handles webBrowser.Navigated
         If pbarFileProgress.Maximum = pbarFileProgress.Value Then
             pbarFileProgress.Value = 0
         End If
     End Sub
 
-    Private Sub OnDocumentCompleted(ByVal sender As Object, ByVal e As WebBrowserDocumentCompletedEventArgs)
+    Private Sub OnDocumentCompleted(ByVal sender As Object, ByVal e As WebBrowserDocumentCompletedEventArgs) Handles webBrowser.DocumentCompleted
         ' Without a document, only the address bar and last known URL are updated, since
         ' everything below needs the document.
         If webBrowser.Document Is Nothing Then
@@ -199,10 +199,10 @@ Partial Public Class MainForm
         End If
     End Sub
 
-    Private Sub OnCancelRequested(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs)
+    Private Sub OnCancelRequested(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles webBrowser.NewWindow
     End Sub
 
-    Private Sub OnNewWindow2(sender As Object, e As ExtendedWebBrowser.NewWindow2EventArgs)
+    Private Sub OnNewWindow2(sender As Object, e As ExtendedWebBrowser.NewWindow2EventArgs) Handles webBrowser.NewWindow2
         ' Only the pricing link may open a new window. Every other popup request is cancelled.
         If (String.Compare(webBrowser.StatusText, HelpMenu.GetPricingPageLink()) = 0) Then
             Return
@@ -210,7 +210,7 @@ Partial Public Class MainForm
         e.Cancel = True
     End Sub
 
-    Private Sub OnNewWindow3(ByVal sender As Object, ByVal e As ExtendedWebBrowser.NewWindow3EventArgs)
+    Private Sub OnNewWindow3(ByVal sender As Object, ByVal e As ExtendedWebBrowser.NewWindow3EventArgs) Handles webBrowser.NewWindow3
         If (String.Compare(webBrowser.StatusText, HelpMenu.GetPricingPageLink()) = 0) Then
             Return
         End If
@@ -223,7 +223,7 @@ Partial Public Class MainForm
         End If
     End Sub
 
-    Private Sub OnHtmlElementClicked(ByVal sender As Object, e As HtmlElementEventArgs)
+    Private Sub OnHtmlElementClicked(ByVal sender As Object, e As HtmlElementEventArgs) Handles doc.Click
         ' Page clicks are suppressed during a translation. Otherwise they mark the next navigation
         ' for translation.
         If _currentOperation = TranslationOperation.Translate Then
@@ -233,31 +233,31 @@ Partial Public Class MainForm
         End If
     End Sub
 
-    Private Sub CheckLanguagePair(ByVal fromLanguage As Languages.LanguageInfo, ByVal toLanguage As Languages.LanguageInfo, ByVal text As String, ByRef isValid As Boolean)
+    Private Sub CheckLanguagePair(ByVal fromLanguage As Languages.LanguageInfo, ByVal toLanguage As Languages.LanguageInfo, ByVal text As String, ByRef isValid As Boolean) Handles DocumentTranslator.TranslationCompleted
         isValid = ValidateLanguagePair(fromLanguage, toLanguage, text)
     End Sub
 
-    Private Sub LoadUrl(ByVal languageName As String)
+    Private Sub LoadUrl(ByVal languageName As String) Handles DocumentTranslator.FileSaved
         SelectLanguageByName(languageName)
     End Sub
 
-    Private Sub ResolveTranslation(ByVal filePath As String, ByRef action As TranslationModels.ExistingFileAction, ByVal kind As TranslationType)
+    Private Sub ResolveTranslation(ByVal filePath As String, ByRef action As TranslationModels.ExistingFileAction, ByVal kind As TranslationType) Handles DocumentTranslator.StatusChanged
         action = ShowFileTranslationDialog(filePath, kind)
     End Sub
 
-    Private Sub ShowMarqueeProgress(ByVal stage As Progress.ProgressStage)
+    Private Sub ShowMarqueeProgress(ByVal stage As Progress.ProgressStage) Handles DocumentTranslator.ErrorRaised
         SetProgressVisibility(stage, ProgressBarStyle.Marquee, True)
     End Sub
 
-    Private Sub UpdateProgressIndex(ByRef value As Integer, ByVal stage As Progress.ProgressStage)
+    Private Sub UpdateProgressIndex(ByRef value As Integer, ByVal stage As Progress.ProgressStage) Handles DocumentTranslator.WordsCounted
         GetProgressMaximum(value, stage)
     End Sub
 
-    Private Sub SelectListItem(ByVal index As Integer)
-        SelectListItemByIndex(index)
+    Private Sub SelectListItem(ByVal index As Integer) Handles DocumentTranslator.FileTranslated
+        SelectItem(index)
     End Sub
 
-    Private Sub AddUrlEntry(ByVal fileName As String, ByVal url As String, ByVal sourceLanguageId As Integer, ByVal targetLanguageId As Integer)
+    Private Sub AddUrlEntry(ByVal fileName As String, ByVal url As String, ByVal sourceLanguageId As Integer, ByVal targetLanguageId As Integer) Handles DocumentTranslator.MappingSaved
         Dim entry As New FileUrlMapping
         entry.SetFileName(fileName)
         entry.URL = url
@@ -269,11 +269,11 @@ Partial Public Class MainForm
         End If
     End Sub
 
-    Private Sub UpdateItemStatus(ByVal index As Integer, ByVal status As TranslationStatus, ByVal fileStatus As Globals.Status)
+    Private Sub UpdateItemStatus(ByVal index As Integer, ByVal status As TranslationStatus, ByVal fileStatus As Globals.Status) Handles DocumentTranslator.FileStarted
         UpdateItemStatus2(index, status, fileStatus)
     End Sub
 
-    Private Sub SetLanguageItemName(ByVal languageName As String)
+    Private Sub SetLanguageItemName(ByVal languageName As String) Handles DocumentTranslator.WorkCancelled
         ' Called from worker threads. Invoke runs this on the UI thread synchronously, and the
         ' worker call then returns.
         If Me.InvokeRequired Then
@@ -301,7 +301,7 @@ Partial Public Class MainForm
     ''' The language boxes and address bar are set to match, so the form shows what is being
     ''' translated.
     ''' </summary>
-    Private Sub StartUrlTranslation(ByVal fromLanguageId As Integer, ByVal toLanguageId As Integer, ByVal url As String)
+    Private Sub StartUrlTranslation(ByVal fromLanguageId As Integer, ByVal toLanguageId As Integer, ByVal url As String) Handles HistoryMenu.TranslateUrl
         Dim urlInput As New Globals.TranslationInputForUrl
         urlInput.SourceLanguageInfo = FindLanguageById(fromLanguageId)
         urlInput.TargetLanguageInfo = FindLanguageById(toLanguageId)
@@ -312,7 +312,7 @@ Partial Public Class MainForm
         TranslateUrlButtonClick(urlInput)
     End Sub
 
-    Private Sub OnPrepareFilesDoWork(ByVal sender As Object, ByVal e As DoWorkEventArgs)
+    Private Sub OnPrepareFilesDoWork(ByVal sender As Object, ByVal e As DoWorkEventArgs) Handles AddFilesToKnowledgebaseBackgroundWorker.DoWork, RefreshProfileBackGroundWorker.DoWork
         ' The worker thread gets the application's UI culture so that resource strings read there
         ' are localized.
         Thread.CurrentThread.CurrentUICulture = _currentCultureInfo
@@ -357,14 +357,14 @@ Partial Public Class MainForm
         End Try
     End Sub
 
-    Private Sub OnPrepareFilesCompleted(ByVal sender As Object, ByVal e As RunWorkerCompletedEventArgs)
+    Private Sub OnPrepareFilesCompleted(ByVal sender As Object, ByVal e As RunWorkerCompletedEventArgs) Handles AddFilesToKnowledgebaseBackgroundWorker.RunWorkerCompleted
         If e.Error IsNot Nothing Then
             Return
         End If
         ' Translation starts only if the status still shows the preparing message set in DoWork. A
         ' status change in between, e.g. from the browser, stops the start.
         If String.Compare(lblStatus.Text, Strings2.Message11(), True) = 0 Then
-            StartFileTranslation()
+            HandleTranslateClick(True)
         End If
     End Sub
 

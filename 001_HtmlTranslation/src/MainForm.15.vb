@@ -202,7 +202,7 @@ Partial Public Class MainForm
     ''' for translate </param>
     ''' <remarks></remarks>
     Private Sub OnTranslationDoWork(ByVal sender As Object, _
-                                    ByVal e As DoWorkEventArgs)
+                                    ByVal e As DoWorkEventArgs) Handles TranslationBgWorker.DoWork
 
         ' This runs on a worker thread, so it gets the chosen UI culture here; resource strings
         ' read on this thread then come out in the same language as the form.
@@ -449,7 +449,7 @@ Partial Public Class MainForm
 
                 End If
 
-                currentFile = GetNextFileToTranslate(index, copyFiles, worker)
+                currentFile = PickNewFileToTranslate(index, copyFiles, worker)
                 index = currentFile.index
 
                 'Loops untill the file to be translated is nothing that 
@@ -538,7 +538,7 @@ Partial Public Class MainForm
                     If (Not _blnIsCodeChecking) Then
 
                         'Gets a new file to translate 
-                        currentFile = GetNextFileToTranslate(index, copyFiles, worker)
+                        currentFile = PickNewFileToTranslate(index, copyFiles, worker)
 
                         index = currentFile.index
 
@@ -677,7 +677,7 @@ Partial Public Class MainForm
     ''' percentage to be  used for displaying status</param>
     ''' <remarks></remarks>
     Private Sub OnTranslationProgressChanged(ByVal sender As Object, _
-                                             ByVal e As ProgressChangedEventArgs)
+                                             ByVal e As ProgressChangedEventArgs) Handles TranslationBgWorker.ProgressChanged
 
         If (_translationType = TranslationType.FilesAndFolder) Then
 
@@ -710,7 +710,7 @@ Partial Public Class MainForm
     ''' <param name="e">Runworker completed event argument </param>
     ''' <remarks></remarks>
     Private Sub OnTranslationCompleted(ByVal sender As Object, _
-                                       ByVal e As RunWorkerCompletedEventArgs)
+                                       ByVal e As RunWorkerCompletedEventArgs) Handles TranslationBgWorker.RunWorkerCompleted
 
 
         Dim worker As BackgroundWorker = DirectCast(sender, BackgroundWorker)
@@ -838,6 +838,7 @@ Partial Public Class MainForm
 
         If (Not (_abortForm Is Nothing)) Then
             _abortForm.Close()
+            _abortForm = Nothing
         End If
 
         If (Not (_waitForm2 Is Nothing)) Then
@@ -860,7 +861,7 @@ Partial Public Class MainForm
 #End Region
 
     Private Sub OnSourceLanguageDetectDoWork(ByVal sender As Object,
-                                             ByVal e As DoWorkEventArgs)
+                                             ByVal e As DoWorkEventArgs) Handles workerDetectLanguageWhileNavigating.DoWork
 
         System.Threading.Thread.CurrentThread.CurrentUICulture = Globals._currentCultureInfo
 

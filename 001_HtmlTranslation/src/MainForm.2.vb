@@ -18,7 +18,7 @@ Partial Public Class MainForm
     Friend WithEvents NavigationToolTip As New ToolTip()
     Friend WithEvents ProgressToolTip As New ToolTip()
     Friend WithEvents _bgChecker As BackgroundWorker
-    Friend WithEvents CtoSwBwork As BackgroundWorker
+    Friend WithEvents TranslationBgWorker As BackgroundWorker
     Dim previousFromLanguageSelectionIndex As Integer = -1
 
     Public Sub New()
@@ -153,11 +153,11 @@ Partial Public Class MainForm
         ' resets it to False.
         _isClosing = True
         If _currentOperation = TranslationOperation.Translate Then
-            Dim result = MessageBoxDisplayEx(AppResources.Strings2.Message242(), AppResources.Strings2.Message247(), MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2)
+            Dim result = DisplayMessage(AppResources.Strings2.Message242(), AppResources.Strings2.Message247(), MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2)
             If result = DialogResult.Yes Then
                 ' CancelAsync only requests a stop. The process still ends at Environment.Exit
                 ' below without waiting for the worker.
-                CtoSwBwork.CancelAsync()
+                TranslationBgWorker.CancelAsync()
             Else
                 _isClosing = False
                 Return False
@@ -167,7 +167,7 @@ Partial Public Class MainForm
         'MessageBox asking you save profile before closing.
         If Not Globals.activeProfile Is Nothing AndAlso Not String.IsNullOrEmpty(Globals.activeProfile.Name) AndAlso mnuSaveProfile.Enabled Then
             Dim Yesnocancle As DialogResult = _
-            MessageBoxDisplayEx(String.Format(AppResources.Strings2.Message199(), StringResources.StringLookup.GetString(2244)), AppResources.Strings2.Message201(), MessageBoxButtons.YesNoCancel, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
+            DisplayMessage(String.Format(AppResources.Strings2.Message199(), StringResources.StringLookup.GetString(2244)), AppResources.Strings2.Message201(), MessageBoxButtons.YesNoCancel, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
 
             Select Case Yesnocancle
                 Case DialogResult.Yes
@@ -176,7 +176,7 @@ Partial Public Class MainForm
                     Catch ex As Exception
                         ' The profile could not be saved, so the user decides whether to close
                         ' anyway. Answering No keeps the app open.
-                        Dim result As DialogResult = MessageBoxDisplayEx(String.Format(AppResources.Strings2.Message299(), StringResources.StringLookup.GetString(2244)), AppResources.Strings2.Message201(), MessageBoxButtons.YesNo, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button2)
+                        Dim result As DialogResult = DisplayMessage(String.Format(AppResources.Strings2.Message299(), StringResources.StringLookup.GetString(2244)), AppResources.Strings2.Message201(), MessageBoxButtons.YesNo, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button2)
                         If result = DialogResult.No Then
                             _isClosing = False
                             Return False
@@ -257,7 +257,7 @@ Partial Public Class MainForm
         End If
     End Sub
 
-    Private Sub CheckForUpdate(ByVal sender As System.Object, ByVal e As System.ComponentModel.DoWorkEventArgs)
+    Private Sub CheckForUpdate(ByVal sender As System.Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles _bgChecker.DoWork
         ' The worker thread does not take the form's UI culture, so it is set here and any text
         ' built during the check uses the chosen language.
         System.Threading.Thread.CurrentThread.CurrentUICulture = Globals._currentCultureInfo
@@ -277,7 +277,7 @@ Partial Public Class MainForm
 
     End Sub
 
-    Private Sub OnUpdateCheckCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs)
+    Private Sub OnUpdateCheckCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles _bgChecker.RunWorkerCompleted
         ' A failed update check is ignored, and nothing is shown to the user.
         If Not e.Error Is Nothing Then
             Return
@@ -327,9 +327,9 @@ Partial Public Class MainForm
         End If
         If openErrorAlert = True Then
             If TypeOf e Is FileFormatNotSupported Then
-                MessageBoxDisplayEx(e.Message, AppResources.Strings2.Message76(), MessageBoxButtons.OK, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1)
+                DisplayMessage(e.Message, AppResources.Strings2.Message76(), MessageBoxButtons.OK, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1)
             ElseIf TypeOf e Is NoFilesToTranslate Then
-                MessageBoxDisplayEx(e.Message, AppResources.Strings2.Message62(), MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
+                DisplayMessage(e.Message, AppResources.Strings2.Message62(), MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
             ElseIf TypeOf e Is WebException Then
                 Dim webError As WebException = CType(e, WebException)
                 Dim httpResponse As System.Net.HttpWebResponse = CType(webError.Response, System.Net.HttpWebResponse)
@@ -360,7 +360,7 @@ Partial Public Class MainForm
                 If (_translationType = TranslationType.Url) Then
                     ShowUrlError(errorType)
                 Else
-                    MessageBoxDisplayEx(message, AppResources.Strings2.Message34(), MessageBoxButtons.OK, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1)
+                    DisplayMessage(message, AppResources.Strings2.Message34(), MessageBoxButtons.OK, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1)
                 End If
 
             ElseIf TypeOf e Is SoapException Then
@@ -368,7 +368,7 @@ Partial Public Class MainForm
                 If _translationType = TranslationType.Url Then
                     ShowUrlError(MainForm.UrlTranslationErrors.TranslationServerBusy)
                 Else
-                    MessageBoxDisplayEx(AppResources.Strings2.Message70(), AppResources.Strings2.Message292(), MessageBoxButtons.OK, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1)
+                    DisplayMessage(AppResources.Strings2.Message70(), AppResources.Strings2.Message292(), MessageBoxButtons.OK, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1)
                 End If
 
             ElseIf TypeOf e Is LanguageNotSupported Then
@@ -377,7 +377,7 @@ Partial Public Class MainForm
                     ShowUrlError(UrlTranslationErrors.TranslationAbortedLanguageNotSupported)
                 Else
                     If Globals.commandLineTranslation = False Then
-                        MessageBoxDisplayEx(AppResources.Strings2.Message96(), AppResources.Strings2.Message265(), MessageBoxButtons.OK, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1)
+                        DisplayMessage(AppResources.Strings2.Message96(), AppResources.Strings2.Message265(), MessageBoxButtons.OK, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1)
                     End If
                 End If
             ElseIf TypeOf e Is LanguageUnkown Then
@@ -385,21 +385,21 @@ Partial Public Class MainForm
                 If _translationType = TranslationType.Url Then
                     ShowUrlError(UrlTranslationErrors.TranslationAbortedLanguageNotIdentified)
                 Else
-                    MessageBoxDisplayEx(AppResources.Strings2.Message122(), AppResources.Strings2.Message125(), MessageBoxButtons.OK, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1)
+                    DisplayMessage(AppResources.Strings2.Message122(), AppResources.Strings2.Message125(), MessageBoxButtons.OK, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1)
                 End If
             ElseIf TypeOf e Is InvalidOperationException AndAlso e.Message.Contains(StringResources.StringLookup.GetString(7674)) Then
 
                 If _translationType = TranslationType.Url Then
                     ShowUrlError(UrlTranslationErrors.FileNotReadable)
                 Else
-                    MessageBoxDisplayEx(AppResources.Strings2.Message75(), AppResources.Strings2.Message265(), MessageBoxButtons.OK, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1)
+                    DisplayMessage(AppResources.Strings2.Message75(), AppResources.Strings2.Message265(), MessageBoxButtons.OK, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1)
                 End If
             ElseIf TypeOf e Is ArgumentException AndAlso e.Message.Contains(StringResources.StringLookup.GetString(7742)) Then
 
                 If _translationType = TranslationType.Url Then
                     ShowUrlError(UrlTranslationErrors.UnSupportedEncoding)
                 Else
-                    MessageBoxDisplayEx(AppResources.Strings2.Message305(), AppResources.Strings2.Message265(), MessageBoxButtons.OK, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1)
+                    DisplayMessage(AppResources.Strings2.Message305(), AppResources.Strings2.Message265(), MessageBoxButtons.OK, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1)
                 End If
             Else
                 ' A failure to report the error to the service is only logged. The error report
@@ -427,8 +427,8 @@ Partial Public Class MainForm
 
     Private Sub CancelTranslation()
         ' The worker can be Nothing when no translation has started. The flag is set either way.
-        If Not IsNothing(CtoSwBwork) Then
-            CtoSwBwork.CancelAsync()
+        If Not IsNothing(TranslationBgWorker) Then
+            TranslationBgWorker.CancelAsync()
         End If
         _cancelRequested = True
     End Sub
@@ -513,6 +513,35 @@ Partial Public Class MainForm
         End If
 
         cbxToLanguage.EndUpdate()
+
+    End Sub
+
+    Private Sub SelectToLanguageById(ByVal LanguageID As Integer)
+
+        Dim ToLanguageInfo As Languages.LanguageInfo
+
+        Dim i As Integer
+
+        For i = 0 To cbxToLanguage.Items.Count - 1 Step 1
+
+            ToLanguageInfo = CType(cbxToLanguage.Items(i), Languages.LanguageInfo)
+
+            If ToLanguageInfo.Id = LanguageID Then
+
+                cbxToLanguage.SelectedIndex = i
+
+                Exit For
+
+            End If
+
+        Next
+
+        ' As for the source language, an Id not in the list selects the first entry.
+        If i = cbxToLanguage.Items.Count AndAlso i <> 0 Then
+
+            cbxToLanguage.SelectedIndex = 0
+
+        End If
 
     End Sub
 

@@ -293,7 +293,7 @@ Partial Public Class MainForm
                     DisplayMessage(Strings2.Message268(), Strings2.ErrorCaption(), MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
                 End Try
             End If
-            SaveStatusSettings()
+            RefreshFileList(False)
             SetSaveProfileEnabled(False)
         End Try
     End Sub

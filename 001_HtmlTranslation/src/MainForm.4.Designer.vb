@@ -49,5 +49,6 @@ Partial Class MainForm
     Friend WithEvents statusStripLblSourceFileName As System.Windows.Forms.ToolStripStatusLabel
     Friend WithEvents lblSupportedFilesInfo As System.Windows.Forms.Label
     Friend WithEvents separator6 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents NotifyIcon As System.Windows.Forms.NotifyIcon
 
 End Class

@@ -16,7 +16,7 @@ Partial Public Class MainForm
         ' Both languages must be chosen before a source can be picked; otherwise the user is
         ' warned and the profile is left unchanged.
         If IsNothing(cbxFromLanguage.SelectedItem) OrElse IsNothing(cbxToLanguage.SelectedItem) Then
-            ShowMessage(AppResources.Strings2.Message216(), AppResources.Strings2.Language, MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1)
+            DisplayMessage(AppResources.Strings2.Message216(), AppResources.Strings2.Language, MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1)
             Return
         End If
 
@@ -220,7 +220,7 @@ Partial Public Class MainForm
             If Not IsNothing(fle) Then
                 'If we have corrupted shortcut the stream doesn't have an extention
                 If (fle.Attributes And FileAttributes.Directory) <> FileAttributes.Directory Then
-                    If Not (IsFileSupported(fle.Extension, TranslationType.FilesAndFolder, activeProfile)) Then
+                    If Not (Globals.IsFileSupportedAndCanFilter(fle.Extension, TranslationType.FilesAndFolder, activeProfile)) Then
                         UpdateItemStatus2(itemIndex, TranslationStatus.Failed, GetStatusByName(AppResources.Strings2.Message76()))
                         MessageString = GetStatusMessage(GetStatusByName(AppResources.Strings2.Message76()))
                         Return False

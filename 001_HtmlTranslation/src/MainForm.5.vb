@@ -397,6 +397,13 @@ Partial Public Class MainForm
         Me.tbarFileToTranslate.Enabled = enable
         Me.tbarFolderToTranslate.Enabled = enable
 
+        ' browser navigation
+        Me.btnback.Enabled = enable
+        Me.btnforward.Enabled = enable
+        Me.btnHistory.Enabled = enable
+        Me.cbxUrl.Enabled = enable
+        Me.btnGo.Enabled = enable
+
         If enable = True Then
             If Me.lvwConversion.Items.Count > 0 Then
                 ' Me only enable me.btnClearList when there are items in lvw 
@@ -506,7 +513,7 @@ Partial Public Class MainForm
 
 #Region "Events"
 
-    Private Sub OnLoadLanguagesDoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs)
+    Private Sub OnLoadLanguagesDoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles _backgroundWorker.DoWork
 
         Threading.Thread.CurrentThread.CurrentUICulture = Globals._currentCultureInfo
 
@@ -613,7 +620,7 @@ Partial Public Class MainForm
         Me.UpdateLanguagePairs()
 
     End Sub
-    Private Sub OnLoadLanguagesCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs)
+    Private Sub OnLoadLanguagesCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles _backgroundWorker.RunWorkerCompleted
         If e.Error IsNot Nothing Then
             If Not IsNothing(Me._waitForm) Then
                 Me._waitForm.DialogResult = System.Windows.Forms.DialogResult.Abort

@@ -88,7 +88,7 @@ Partial Public Class MainForm
 
         If Not Directory.Exists(strPath) Then
 
-            ShowMessageBox(String.Format(Strings2.Message48(), strPath), Strings2.Message163(), MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1)
+            DisplayMessage(String.Format(Strings2.Message48(), strPath), Strings2.Message163(), MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1)
 
         Else
 
@@ -131,7 +131,7 @@ Partial Public Class MainForm
 
         If Not File.Exists(strFilePath) Then
 
-            ShowMessageBox(String.Format(Strings2.Message73(), strFilePath), Strings2.Message162(), MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1)
+            DisplayMessage(String.Format(Strings2.Message73(), strFilePath), Strings2.Message162(), MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1)
 
         Else
 
@@ -582,7 +582,7 @@ Partial Public Class MainForm
 
             ' Details are reloaded before EndUpdate, so the panel reflects the Pending state in
             ' the same repaint.
-            LoadSelectedInfoInUI()
+            UpdateStatusStripSelectedWebsite()
 
             lvwConversion.EndUpdate()
 
@@ -669,14 +669,14 @@ Partial Public Class MainForm
         End If
 
         If IsNothing(cbxFromLanguage.SelectedItem) OrElse IsNothing(cbxToLanguage.SelectedItem) Then
-            ShowMessageBox(Strings2.Message216(), Strings2.Language, MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1)
+            DisplayMessage(Strings2.Message216(), Strings2.Language, MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1)
             Return False
         End If
 
         ' The language ids are read from _translationInput, not from the combo boxes checked just
         ' above.
         If Not IsPositiveIndex(_translationInput.FromLanguageInfo.Id) Then
-            ShowMessageBox(Strings2.Message216(), Strings2.Language, MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1)
+            DisplayMessage(Strings2.Message216(), Strings2.Language, MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1)
             Return False
         End If
 
@@ -710,7 +710,7 @@ Partial Public Class MainForm
         ' This reads _translationInput after the To language may have been replaced above, so the
         ' replacement target is the one validated.
         If Not IsPositiveNumber(_translationInput.ToLanguageInfo.Id) Then
-            ShowMessageBox(Strings2.Message216(), Strings2.Language, MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1)
+            DisplayMessage(Strings2.Message216(), Strings2.Language, MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1)
             Return False
         End If
 
@@ -764,7 +764,7 @@ Partial Public Class MainForm
                 Exit Function
             End If
 
-            If ShowMessageBox(strMessage, Strings2.Message205(), MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1) = DialogResult.Yes Then
+            If DisplayMessage(strMessage, Strings2.Message205(), MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1) = DialogResult.Yes Then
                 SetAllChecked(True)
                 ' Answering Yes reports the full item count. Answering No falls through and
                 ' returns 0.

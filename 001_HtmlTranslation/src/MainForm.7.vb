@@ -49,11 +49,11 @@ Partial Public Class MainForm
 
             ' The GUI is locked before setup is checked. The Else branch must restore it and reset
             ' the operation, or the form stays disabled.
-            SwitchGUIAccess(False)
+            SetControlsEnabled(False)
 
             If ConfirmTranslationSetup() Then
 
-                SetStatus()
+                StartTranslationGUI()
 
                 ' A BackgroundWorker cannot be started again while busy, and the old one may still
                 ' be finishing after CancelAsync, so a fresh worker is created for each run.
@@ -69,7 +69,7 @@ Partial Public Class MainForm
                 Me._currentOperation = TranslationOperation.None
 
                 'Enable the GUI.
-                SwitchGUIAccess(True)
+                SetControlsEnabled(True)
 
             End If
 
@@ -82,7 +82,7 @@ Partial Public Class MainForm
                 'User clicks cancel, then first ask him if he really want to stop
                 If Me._currentOperation = TranslationOperation.Translate Then
                     'Display warning message to end user.
-                    DisplayMessage(String.Format(Strings2.Message238(), String.Empty))
+                    ConfirmStopTranslation(String.Format(Strings2.Message238(), String.Empty))
                     If Not _cancelRequested Then
                         Exit Sub
                     End If
@@ -120,7 +120,7 @@ Partial Public Class MainForm
 
         Me._currentOperation = TranslationOperation.Translate
 
-        SwitchGUIAccess(False)
+        SetControlsEnabled(False)
 
         If ConfirmTranslationSetup() Then
 
@@ -144,7 +144,7 @@ Partial Public Class MainForm
 
             Me._currentOperation = TranslationOperation.None
 
-            SwitchGUIAccess(True)
+            SetControlsEnabled(True)
 
         End If
 
@@ -578,7 +578,7 @@ Partial Public Class MainForm
 
             Call Globals.InitializeDSAppReg()
 
-            Call CheckLCID()
+            Call ApplyLocalization()
 
 
         End If
@@ -713,7 +713,7 @@ Partial Public Class MainForm
                 If Not String.IsNullOrEmpty(Globals.activeProfile.Name) Then
                     SetSaveProfileEnabled(True)
                 End If
-                statusStripLblTotalNoOfFiles.Text = String.Format("No. of Files: {0}", _
+                statusStripLblTotalNoOfFiles.Text = String.Format(MessageDialogText.NoOfFilesLoadedTextFormat, _
                                                                   Strings2.Message283(), _
                                                                   (Me.lvwConversion.Items.Count))
                 UpdateSelectedFilesCount()

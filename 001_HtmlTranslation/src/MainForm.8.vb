@@ -67,7 +67,7 @@ Partial Public Class MainForm
 
         Catch et As UnauthorizedAccessException
 
-            ShowMessageBox(Strings2.Message2(), Strings2.Message163(), MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1)
+            DisplayMessage(Strings2.Message2(), Strings2.Message163(), MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1)
 
         End Try
     End Sub
@@ -83,11 +83,11 @@ Partial Public Class MainForm
                     Dim targetPath As String = System.IO.Path.Combine(GetFolderBrowserDialog().SelectedPath, obj.Name)
                     If Not System.IO.File.Exists(targetPath) Then
                         obj.CopyTo(System.IO.Path.Combine(GetFolderBrowserDialog().SelectedPath, obj.Name))
-                    ElseIf ShowMessageBox(Strings2.FileExistsPrompt(), Strings2.Message192(), MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2) = Windows.Forms.DialogResult.Yes Then
+                    ElseIf DisplayMessage(Strings2.FileExistsPrompt(), Strings2.Message192(), MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2) = Windows.Forms.DialogResult.Yes Then
                         obj.CopyTo(targetPath, True)
                     End If
                 Else
-                    ShowMessageBox(String.Format(Strings2.Message72(), obj.FullName), Strings2.Message39(), MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1)
+                    DisplayMessage(String.Format(Strings2.Message72(), obj.FullName), Strings2.Message39(), MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1)
                     Exit Sub
                 End If
             End If
@@ -122,7 +122,7 @@ Partial Public Class MainForm
         Dim tFile As FileToTranslate
         Dim listTFile As List(Of FileToTranslate)
         For Each file In FileList
-            If IsFileSupported(Path.GetExtension(file), TranslationType.FilesAndFolder, activeProfile) Then
+            If Globals.IsFileSupportedAndCanFilter(Path.GetExtension(file), TranslationType.FilesAndFolder, activeProfile) Then
 
 
                 ' AddFilesToList reads activeProfile.SourcePath, so it is set to this file before

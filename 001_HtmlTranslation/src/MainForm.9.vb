@@ -204,10 +204,24 @@ Partial Public Class MainForm
             Return CBool(Invoke(New BoolQuery(AddressOf ConfirmStopTranslation)))
         End If
         ' No is the default button, so pressing Enter does not stop the translation.
-        If ShowMessageBox(String.Format(Strings2.Message37(), SR.GetString("Strings_Initial_SiteTranslator")), Strings2.Message38(), MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2) = DialogResult.No Then
+        If DisplayMessage(String.Format(Strings2.Message37(), SR.GetString("Strings_Initial_SiteTranslator")), Strings2.Message38(), MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2) = DialogResult.No Then
             Return False
         End If
         Return True
+    End Function
+
+    'asks with the given text in the abort form; Yes stops the running translation
+    Private Function ConfirmStopTranslation(ByVal message As String) As Boolean
+        _abortForm = New AbortTranslationForm()
+        _abortForm.DisplayProperty = message
+        If _abortForm.ShowDialog(Me) = DialogResult.Yes Then
+            ' The form stays set until the run ends, so the overwrite prompt knows the run is
+            ' being cancelled.
+            CancelTranslation()
+            Return True
+        End If
+        _abortForm = Nothing
+        Return False
     End Function
 
 
@@ -377,7 +391,7 @@ Partial Public Class MainForm
             ' True if it was set while the message was shown. Otherwise a busy translation is left
             ' running.
             If Not IsNothing(GetUrlTranslationWorker()) AndAlso GetUrlTranslationWorker().IsBusy AndAlso _currentOperation = TranslationOperation.Translate Then
-                ShowInfoMessage(String.Format(Strings2.Message238(), SR.GetString("Strings_Initial_SiteTranslator")))
+                ConfirmStopTranslation(String.Format(Strings2.Message238(), SR.GetString("Strings_Initial_SiteTranslator")))
                 If Not _cancelRequested Then
                     Exit Sub
                 End If
@@ -397,26 +411,6 @@ Partial Public Class MainForm
 #Region "Web Browser Navigation"
 
 
-    'a little helper function to do to work of blockingNavigation for different event calls
-    Private Sub SetControlsEnabled(ByVal status As Boolean)
-        ' The translate button is left out so it can act as the stop button.
-        cbxFromLanguage.Enabled = status
-        cbxToLanguage.Enabled = status
-        btnback.Enabled = status
-        btnforward.Enabled = status
-        btnHistory.Enabled = status
-        cbxUrl.Enabled = status
-        btnGo.Enabled = status
-        mnuEnterSerialNumber.Enabled = status
-        tbarActivate.Enabled = status
-        mnuDeactivateST.Enabled = status
-        mnuQuickStart.Enabled = status
-        mnuAddFilesToTranslate.Enabled = status
-        mnuAddFolderToTranslate.Enabled = status
-        tbarFileToTranslate.Enabled = status
-        tbarFolderToTranslate.Enabled = status
-        mnuCheckUpgrade.Enabled = status
-    End Sub
     'this function is helpful to navigate from different form for the retoration of the previous content on the web browser control
     Private Sub NavigateToUrl(ByVal url As String, ByVal text As String)
         If InvokeRequired Then

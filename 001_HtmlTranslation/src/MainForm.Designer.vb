@@ -154,6 +154,7 @@ Partial Class MainForm
         Me.OpenFileDialog = New System.Windows.Forms.OpenFileDialog()
         Me.OpenFileDialogSecondary = New System.Windows.Forms.OpenFileDialog()
         Me.ToolTipHelp = New System.Windows.Forms.ToolTip(Me.components)
+        Me.NotifyIcon = New System.Windows.Forms.NotifyIcon(Me.components)
         Me.ToolStripMain.SuspendLayout()
         Me.MenuStripMain.SuspendLayout()
         Me.StatusStripForShowingStatus.SuspendLayout()
@@ -885,7 +886,6 @@ Partial Class MainForm
         Me.webBrowser.IsWebBrowserContextMenuEnabled = False
         Me.webBrowser.Name = "webBrowser"
         Me.webBrowser.ScriptErrorsSuppressed = True
-        Me.webBrowser.Url = New System.Uri("", System.UriKind.Absolute)
         Me.webBrowser.WebBrowserShortcutsEnabled = False
         '
         'pnlUrlToolbar

@@ -119,14 +119,14 @@ Partial Public Class MainForm
 
     Private _currentOperation As TranslationOperation
 
-    Private _translationInput As Globals.TranslationInputForFileFolder
+    Private _translationInput As New Globals.TranslationInputForFileFolder
     Private _translationType As TranslationType
 
     ''' <summary>
     ''' Because this field is WithEvents, replacing the translator instance detaches the handlers
     ''' from the previous one. Events the old instance raises afterwards go unhandled.
     ''' </summary>
-    Friend WithEvents objTranslator As FileTranslator
+    Friend WithEvents DocumentTranslator As FileTranslator
 
     Private _cancelRequested As Boolean
 
@@ -153,8 +153,9 @@ Partial Public Class MainForm
     ''' their handlers touch controls directly, while DoWork runs on a pool thread and must not.
     ''' </summary>
     Friend WithEvents WorkerNewUpdate As BackgroundWorker
-    Friend WithEvents workerGetLanguagesFromWebService As BackgroundWorker
-    Friend WithEvents ListTranslatableFilesWorker As BackgroundWorker
+    Friend WithEvents _backgroundWorker As BackgroundWorker
+    Friend WithEvents AddFilesToKnowledgebaseBackgroundWorker As BackgroundWorker
+    Friend WithEvents RefreshProfileBackGroundWorker As BackgroundWorker
     Friend WithEvents translationWorker As BackgroundWorker
     Friend WithEvents workerDetectLanguageWhileNavigating As BackgroundWorker
 

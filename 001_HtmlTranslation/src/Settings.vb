@@ -84,6 +84,60 @@ Public Structure ProxySettings
     End Sub
 End Structure
 
+''' <summary>
+''' Which files a run takes: subfolders, copying of the files not translated, and one filter per
+''' file type.
+''' </summary>
+Public Structure FileSettings
+    Public Property IncludeSubDirectories As Boolean
+    Public Property CopyFiles As Boolean
+    Public Property TranslateAscx As Boolean
+    Public Property TranslateAsp As Boolean
+    Public Property TranslateAspx As Boolean
+    Public Property TranslateChm As Boolean
+    Public Property TranslateHtm As Boolean
+    Public Property TranslateHtml As Boolean
+    Public Property TranslatePhp As Boolean
+    Public Property TranslatePhp3 As Boolean
+    Public Property TranslatePhtml As Boolean
+    Public Property TranslateResx As Boolean
+    Public Property TranslateXlf As Boolean
+    Public Property TranslateXml As Boolean
+
+    ''' <summary>
+    ''' Stands in for a parameterless constructor: subfolders on, copying off, every type on.
+    ''' </summary>
+    Public Sub Initialize()
+        Me.IncludeSubDirectories = True
+        Me.CopyFiles = False
+        Me.ResetFilters(True)
+    End Sub
+
+    ''' <summary>
+    ''' Turns every file type filter on or off.
+    ''' </summary>
+    Public Sub ResetFilters(ByVal enable As Boolean)
+        Me.TranslateAscx = enable
+        Me.TranslateAsp = enable
+        Me.TranslateAspx = enable
+        Me.TranslateChm = enable
+        Me.TranslateHtm = enable
+        Me.TranslateHtml = enable
+        Me.TranslatePhp = enable
+        Me.TranslatePhp3 = enable
+        Me.TranslatePhtml = enable
+        Me.TranslateResx = enable
+        Me.TranslateXlf = enable
+        Me.TranslateXml = enable
+    End Sub
+End Structure
+
+''' <summary>
+''' The list view layout kept with the settings. It carries nothing yet.
+''' </summary>
+Public Class ListViewSettings
+End Class
+
 Public Structure ProfileFileInfo
     Private m_sourcePath As String
     Public Property SourcePath() As String
@@ -204,6 +258,20 @@ Partial Public Structure Settings
     ''' </summary>
     Public Sub New(ByVal value As String)
         Me.InitializeSettings()
+    End Sub
+
+    ''' <summary>
+    ''' The settings of a first start: a direct connection, every file type on, the destination
+    ''' left to the caller, English and the quick start shown.
+    ''' </summary>
+    Private Sub InitializeSettings()
+        Me.CurrentConnectionType = ConnectionType.Direct
+        Me.DestinationFolder = ""
+        Me.m_currentFileSettings.Initialize()
+        Me.CurrentListViewSettings = New ListViewSettings()
+        Me.CurrentProxySettings = New ProxySettings("")
+        Me.ShowQuickStartOnStartUp = True
+        Me.CurrentLocalizationLanguage = LocalizationLanguages.ENGLISH
     End Sub
 
     ''' <summary>

@@ -255,3 +255,14 @@ Public Class LanguageUnkown
         MyBase.New(message)
     End Sub
 End Class
+
+''' <summary>
+''' One file of a run: where it is read, where its translation is written, its row in the list
+''' and its state.
+''' </summary>
+Public Structure FileToTranslate
+    Public OriginalFileName As String
+    Public TranslatedFileName As String
+    Public index As Integer
+    Public Status As TranslationStatus
+End Structure

@@ -134,6 +134,11 @@ Public Class WaitForm
         Me.Opacity = 0.0
         Me.lblMessage.Text = LoadingMessage
         Me.tmrShowForm.Start()
+        AddHandler Microsoft.Win32.SystemEvents.UserPreferenceChanged, AddressOf OnUserPreferenceChanged
+    End Sub
+
+    Private Sub WaitForm_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
+        RemoveHandler Microsoft.Win32.SystemEvents.UserPreferenceChanged, AddressOf OnUserPreferenceChanged
     End Sub
 
     Private Sub tmrShowForm_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles tmrShowForm.Tick

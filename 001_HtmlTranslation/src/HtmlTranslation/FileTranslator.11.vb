@@ -55,7 +55,7 @@ Partial Class FileTranslator
                         substr = substr + ItTmArg.Resources.PRODUCT_KEYWORDS
                         attTrans = FormatAttributeWithValue(att, substr)
                     Else
-                        attTrans = TranslateAttribute(att)
+                        attTrans = GetAttributeAsString(att)
                     End If
                 ElseIf String.Compare(CurrentNode.Name, "a", True, Globalization.CultureInfo.InvariantCulture) = 0 AndAlso String.Compare(EncodeForCurrentCulture(att.Name), ItTmArg.Resources.ALT_ATT, True, Globalization.CultureInfo.InvariantCulture) = 0 Then
                     attTrans = FormatAttributeWithValue(att, ItTmArg.Resources.PRODUCT_KEYWORDS)
@@ -76,9 +76,9 @@ Partial Class FileTranslator
                             End If
                         Next k
                     End If
-                    attTrans = TranslateAttribute(att)
+                    attTrans = GetAttributeAsString(att)
                 Else
-                    attTrans = TranslateAttribute(att)
+                    attTrans = GetAttributeAsString(att)
                 End If
 
                 ' The last attribute's output loses its final character. Outputs of one character
@@ -102,7 +102,7 @@ Partial Class FileTranslator
         Dim content As String = String.Empty
         Dim att As HtmlAgilityPack.HtmlAttribute
         For Each att In CurrentNode.Attributes
-            sw.Write(TranslateAttribute(att))
+            sw.Write(GetAttributeAsString(att))
         Next
     End Sub
 

@@ -59,7 +59,7 @@ Partial Friend Class FileTranslator
             ' A pair is saved only when both sides are non-empty after trimming. Each pair is
             ' saved with the literal 1, today's date and the repository's next update date.
             If Not String.IsNullOrEmpty(originalText) AndAlso Not String.IsNullOrEmpty(translatedText) Then _
-                TranslationMemoryRepository.SaveTranslationRecord(currentSystemSourceLanguageID, currentSystemTargetLanguageID, originalText, translatedText, 1, Now.Date, TranslationMemoryRepository.GetNextUpdateDate(), False)
+                TranslationMemoryRepository.SaveTranslationRecord(currentSystemSourceLanguageID, currentSystemTargetLanguageID, originalText, translatedText, 1, Now.Date, TranslationMemoryRepository.ThirtyDaysFromNow(), False)
         Next
     End Sub
 

@@ -581,6 +581,127 @@ Namespace HtmlTranslation
             End Try
         End Sub
 
+        ''' <summary>
+        ''' Decompiles the help file into outputFolder with extract_chmLib (libchm), run from
+        ''' tempFolder. The help file's own system entries, whose names start with # or $, are
+        ''' removed, so the folder holds the pages, the contents and index files and the other
+        ''' files of the help project.
+        ''' </summary>
+        Private Sub ExtractFile(ByVal chmFile As String, ByVal outputFolder As String, ByVal tempFolder As String)
+            Dim toolOutput As String = String.Empty
+            Directory.CreateDirectory(outputFolder)
+            If RunTool("extract_chmLib", String.Format("""{0}"" ""{1}""", chmFile, outputFolder), tempFolder, toolOutput) <> 0 Then
+                Throw New IOException(toolOutput)
+            End If
+            For Each entry As String In Directory.GetFileSystemEntries(outputFolder)
+                If Path.GetFileName(entry).StartsWith("#") OrElse Path.GetFileName(entry).StartsWith("$") Then
+                    If Directory.Exists(entry) Then Directory.Delete(entry, True) Else File.Delete(entry)
+                End If
+            Next
+        End Sub
+
+        ''' <summary>
+        ''' Translates the topic names of a contents (.hhc) or index (.hhk) file. The values of its
+        ''' Name parameters go through the same units, chunks and CallTranslate as the text of a
+        ''' page, and everything else is written back as it was.
+        ''' </summary>
+        Private Sub TranslateNavigationFile(ByVal sourceFile As String, ByVal targetFile As String, ByVal worker As System.ComponentModel.BackgroundWorker, ByVal workArgs As System.ComponentModel.DoWorkEventArgs)
+            Dim navigation As New HtmlAgilityPack.HtmlDocument()
+            Dim topicNames As New List(Of HtmlAgilityPack.HtmlAttribute)
+            Dim topics As New ArrayList
+            navigation.Load(sourceFile)
+            Dim parameters As HtmlAgilityPack.HtmlNodeCollection = navigation.DocumentNode.SelectNodes("//param[@name='Name'][@value]")
+            If parameters IsNot Nothing Then
+                For Each parameter As HtmlAgilityPack.HtmlNode In parameters
+                    topicNames.Add(parameter.Attributes("value"))
+                    topics.Add(parameter.Attributes("value").Value)
+                Next
+            End If
+            If topics.Count > 0 Then
+                Dim translatedParts As New ArrayList
+                For Each translatedChunk As Object In CallTranslate(SplitIntoChunks(BuildChunks(topics)), _sourceLanguage, _targetLanguage, worker)
+                    translatedParts.AddRange(SplitByMarkers(translatedChunk.ToString()))
+                Next
+                ' A topic with an empty name makes no unit, so its entry comes back empty and the
+                ' name is left as it was.
+                Dim translatedTopics As ArrayList = MergeSegmentsByIndex(translatedParts)
+                For index As Integer = 0 To Math.Min(topicNames.Count, translatedTopics.Count) - 1
+                    If translatedTopics(index).ToString() <> String.Empty Then topicNames(index).Value = translatedTopics(index).ToString()
+                Next
+            End If
+            Directory.CreateDirectory(Path.GetDirectoryName(targetFile))
+            navigation.Save(targetFile)
+        End Sub
+
+        ''' <summary>
+        ''' Compiles the translated help file with chmcmd (Free Pascal) from a project file written
+        ''' into translatedFolder. The project lists every file of that folder, names its contents
+        ''' and index files, takes the first topic of the contents as the default topic and the
+        ''' target language as its language. The result is compiled into compiledFolder and copied
+        ''' to translatedChm. A compiler that fails or cannot be started raises FailedToCreateCHM.
+        ''' </summary>
+        Private Sub MergeTranslatedProjectFiles(ByVal originalChm As String, ByVal compiledChmName As String, ByVal targetLanguageName As String, ByVal compiledFolder As String, ByVal translatedFolder As String, ByVal extractedFolder As String, ByVal translatedChm As String)
+            Dim projectFile As String = Path.Combine(translatedFolder, compiledChmName & ".hhp")
+            Dim compiledChm As String = Path.Combine(compiledFolder, compiledChmName & ".chm")
+            Dim contentsFiles() As String = Directory.GetFiles(translatedFolder, "*.hhc", SearchOption.TopDirectoryOnly)
+            Dim indexFiles() As String = Directory.GetFiles(translatedFolder, "*.hhk", SearchOption.TopDirectoryOnly)
+            Dim toolOutput As String = String.Empty
+
+            Directory.CreateDirectory(compiledFolder)
+            Using project As New StreamWriter(projectFile, False)
+                project.WriteLine("[OPTIONS]")
+                project.WriteLine("Compiled file=" & compiledChm)
+                project.WriteLine("Title=" & compiledChmName)
+                For Each culture As Globalization.CultureInfo In Globalization.CultureInfo.GetCultures(Globalization.CultureTypes.NeutralCultures)
+                    If String.Compare(culture.EnglishName, targetLanguageName, True) = 0 Then project.WriteLine("Language=0x" & Globalization.CultureInfo.CreateSpecificCulture(culture.Name).LCID.ToString("x"))
+                Next
+                If contentsFiles.Length > 0 Then
+                    project.WriteLine("Contents file=" & Path.GetFileName(contentsFiles(0)))
+                    Dim contents As New HtmlAgilityPack.HtmlDocument()
+                    contents.Load(contentsFiles(0))
+                    Dim firstTopic As HtmlAgilityPack.HtmlNode = contents.DocumentNode.SelectSingleNode("//param[@name='Local']")
+                    If firstTopic IsNot Nothing Then project.WriteLine("Default topic=" & firstTopic.GetAttributeValue("value", String.Empty))
+                End If
+                If indexFiles.Length > 0 Then project.WriteLine("Index file=" & Path.GetFileName(indexFiles(0)))
+                project.WriteLine()
+                project.WriteLine("[FILES]")
+                For Each page As String In Directory.GetFiles(translatedFolder, "*", SearchOption.AllDirectories)
+                    If page <> projectFile Then project.WriteLine(page.Substring(translatedFolder.Length).TrimStart(Path.DirectorySeparatorChar))
+                Next
+            End Using
+
+            Try
+                If RunTool("chmcmd", """" & Path.GetFileName(projectFile) & """", translatedFolder, toolOutput) <> 0 Then
+                    Throw New FailedToCreateCHM(toolOutput)
+                End If
+            Catch ex As System.ComponentModel.Win32Exception
+                Throw New FailedToCreateCHM(ex.Message)
+            End Try
+            Directory.CreateDirectory(Path.GetDirectoryName(translatedChm))
+            File.Copy(compiledChm, translatedChm, True)
+        End Sub
+
+        ''' <summary>
+        ''' Runs a command-line tool in workingFolder and waits for it to end. Returns its exit code,
+        ''' with everything it printed in output.
+        ''' </summary>
+        Private Shared Function RunTool(ByVal toolName As String, ByVal arguments As String, ByVal workingFolder As String, ByRef output As String) As Integer
+            Using tool As New Process()
+                tool.StartInfo.FileName = toolName
+                tool.StartInfo.Arguments = arguments
+                tool.StartInfo.WorkingDirectory = workingFolder
+                tool.StartInfo.UseShellExecute = False
+                tool.StartInfo.CreateNoWindow = True
+                tool.StartInfo.RedirectStandardOutput = True
+                tool.StartInfo.RedirectStandardError = True
+                tool.Start()
+                Dim errors As Threading.Tasks.Task(Of String) = tool.StandardError.ReadToEndAsync()
+                output = tool.StandardOutput.ReadToEnd() & errors.Result
+                tool.WaitForExit()
+                Return tool.ExitCode
+            End Using
+        End Function
+
 
 #End Region
 

@@ -34,7 +34,7 @@ Partial Friend Class FileTranslator
     ''' <remarks></remarks>
     <MethodImpl(MethodImplOptions.NoInlining)> _
     Private Function DetectTranslationOutcome(ByVal filename As String, ByVal failedAttempts As Integer) As FileResult
-        Dim strFileContent As String = htmlparser(filename)
+        Dim strFileContent As String = ExtractHtmlText(filename, _fileExtension)
         Dim blnConfirmation As Boolean
         ' UserCancelled is the default. In registered versions it becomes the result whenever
         ' blnConfirmation is still False after the TranslationCompleted event, and
@@ -190,6 +190,35 @@ Partial Friend Class FileTranslator
         End If
 
     End Sub
+
+    ''' <summary>
+    ''' Sends each chunk of marked units to the translation web service and returns the
+    ''' translated chunks in the same order, markers included. The chunks and their translations
+    ''' are split and merged by their markers into whole units, and these new pairs are saved in
+    ''' the translation memory.
+    ''' </summary>
+    ''' <param name="units">Chunks of marked units, as SplitIntoChunks makes them</param>
+    ''' <returns>The translated chunks, one for each chunk in units</returns>
+    ''' <remarks></remarks>
+    <MethodImpl(MethodImplOptions.NoInlining)> _
+    Private Function CallTranslate(ByVal units As ArrayList, ByVal sourceLanguage As Languages.LanguageInfo, ByVal targetLanguage As Languages.LanguageInfo, ByVal worker As BackgroundWorker) As ArrayList
+        Dim translator As WebReference.Translator = WebReferenceTranslatorProvider.CreateWebreferenceTranslator()
+        Dim serviceKey As String = StringEncryption.Decrypt("9bLHHm5qNCBl8BIjxZ9U+A==")
+        Dim translatedUnits As New ArrayList
+        Dim originalParts As New ArrayList
+        Dim translatedParts As New ArrayList
+        For Each unit As String In units
+            If Not IsNothing(worker) AndAlso worker.CancellationPending Then
+                Throw New TranslationCancelled("Translation Cancelled", False)
+            End If
+            Dim translatedUnit As String = translator.Translate(unit, sourceLanguage.Id, targetLanguage.Id, serviceKey)
+            translatedUnits.Add(translatedUnit)
+            originalParts.AddRange(SplitByMarkers(unit))
+            translatedParts.AddRange(SplitByMarkers(translatedUnit))
+        Next
+        AddTranslationUnits(sourceLanguage.Id, targetLanguage.Id, MergeSegmentsByIndex(originalParts), MergeSegmentsByIndex(translatedParts))
+        Return translatedUnits
+    End Function
 
 #End Region
 

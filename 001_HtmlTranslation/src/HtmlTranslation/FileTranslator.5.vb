@@ -10,7 +10,6 @@ Namespace HtmlTranslation
 
 #Region "Member Variables"
 
-        Private lstFilesToTranslate As List(Of FileToTranslate)
 #End Region
 
 #Region "Methods"
@@ -28,28 +27,28 @@ Namespace HtmlTranslation
                 ' falls through and translates over the existing output.
                 If Globals.commandLineTranslation And Globals.SkipExistingFiles Then
 
-                    _conflictAction = TranslationModels.FileConflictAction.YesToAll
+                    _conflictAction = TranslationModels.ExistingFileAction.YesToAll
 
                 Else
                     If Globals.commandLineTranslation And Not Globals.SkipExistingFiles Then
-                        _conflictAction = TranslationModels.FileConflictAction.No
+                        _conflictAction = TranslationModels.ExistingFileAction.No
                     End If
                 End If
 
                 ' Any value other than YesToAll or No raises StatusChanged again for this file.
                 ' The checks after the event read _conflictAction anew.
-                If Not (_conflictAction = TranslationModels.FileConflictAction.YesToAll OrElse _conflictAction = TranslationModels.FileConflictAction.No) Then
+                If Not (_conflictAction = TranslationModels.ExistingFileAction.YesToAll OrElse _conflictAction = TranslationModels.ExistingFileAction.No) Then
                     If Not (Globals.commandLineTranslation) Then
                         RaiseEvent StatusChanged(sourceFile.TranslatedFileName, _conflictAction, TranslationType.FilesAndFolder)
                     End If
 
-                    If _conflictAction = TranslationModels.FileConflictAction.Cancel Then
+                    If _conflictAction = TranslationModels.ExistingFileAction.Cancel Then
                         RaiseEvent FileStarted(index, TranslationStatus.Aborted, Globals.Status.Aborted)
                         If Not IsNothing(worker) Then
                             worker.CancelAsync()
                         End If
                         Exit Sub
-                    ElseIf _conflictAction = TranslationModels.FileConflictAction.Skip Then
+                    ElseIf _conflictAction = TranslationModels.ExistingFileAction.Skip Then
                         If Globals.commandLineTranslation Then
 
                         Else
@@ -58,7 +57,7 @@ Namespace HtmlTranslation
 
                         Exit Sub
 
-                    ElseIf _conflictAction = TranslationModels.FileConflictAction.YesToAll Then
+                    ElseIf _conflictAction = TranslationModels.ExistingFileAction.YesToAll Then
                         If Globals.commandLineTranslation Then
 
                         Else
@@ -67,7 +66,7 @@ Namespace HtmlTranslation
 
                         Exit Sub
                     End If
-                ElseIf _conflictAction = TranslationModels.FileConflictAction.YesToAll Then
+                ElseIf _conflictAction = TranslationModels.ExistingFileAction.YesToAll Then
                     If Globals.commandLineTranslation Then
                         Globals.DisplayTranslationStatusOnConsole(sourceFile.OriginalFileName, Globals.ConsoleMessageType.Skipped)
                     Else
@@ -283,14 +282,14 @@ Namespace HtmlTranslation
                             RaiseEvent FileStarted(index, TranslationStatus.RetryPending, Globals.GetStatusByException(ex))
                         End If
 
-                        ' The file is queued for retry: it is appended to lstFilesToTranslate with
+                        ' The file is queued for retry: it is appended to filesList with
                         ' RetryPending and counted in _pendingFileCount. Command-line mode raises
                         ' no event here but still queues the file.
                         _pendingFileCount =
                         _pendingFileCount + 1
                         sourceFile.Status =
                         TranslationStatus.RetryPending
-                        lstFilesToTranslate.Add(sourceFile)
+                        filesList.Add(sourceFile)
                     End If
                 End If
             End Try

@@ -53,7 +53,7 @@ Partial Friend Class FileTranslator
 
             Else
 
-                GenInnerTextToList(node, originalHTML, translationMemory, memoryId, [resultCollection], globalMemoryId)
+                AnalyzeNode(node, originalHTML, translationMemory, memoryId, [resultCollection], globalMemoryId)
 
             End If
 
@@ -65,7 +65,7 @@ Partial Friend Class FileTranslator
 
             Else
 
-                GenInnerTextToList(node, originalHTML, translationMemory, memoryId, [resultCollection], globalMemoryId)
+                AnalyzeNode(node, originalHTML, translationMemory, memoryId, [resultCollection], globalMemoryId)
 
             End If
 
@@ -126,7 +126,7 @@ Partial Friend Class FileTranslator
 
         Else
 
-            GenInnerTextToList(node, originalHTML, translationMemory, memoryId, [resultCollection], globalMemoryId)
+            AnalyzeNode(node, originalHTML, translationMemory, memoryId, [resultCollection], globalMemoryId)
 
         End If
 
@@ -249,7 +249,7 @@ Partial Friend Class FileTranslator
             If .ValueStartIndex = 0 Then
                 Return String.Format(StringResources.StringLookup.SLMGMchPru(12942), .Name, .Value)
             Else
-                prev = .OwnerDocument.DocumentText(.ValueStartIndex - 1)
+                prev = .OwnerDocument.Text(.ValueStartIndex - 1)
                 If CStr(prev) = StringResources.StringLookup.SLMGMchPru(12966) OrElse CStr(prev) = StringResources.StringLookup.SLMGMchPru(12972) Then
                     Return String.Format(StringResources.StringLookup.SLMGMchPru(12978), .Name, prev, .Value)
                 Else
@@ -271,7 +271,7 @@ Partial Friend Class FileTranslator
             If .ValueStartIndex = 0 Then
                 Return String.Format(StringResources.StringLookup.SLMGMchPru(12942), .Name, value)
             Else
-                prev = .OwnerDocument.DocumentText(.ValueStartIndex - 1)
+                prev = .OwnerDocument.Text(.ValueStartIndex - 1)
                 If CStr(prev) = StringResources.StringLookup.SLMGMchPru(12966) OrElse CStr(prev) = StringResources.StringLookup.SLMGMchPru(12972) Then
                     Return String.Format(StringResources.StringLookup.SLMGMchPru(12978), .Name, prev, value)
                 Else

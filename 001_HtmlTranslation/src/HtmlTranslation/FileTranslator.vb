@@ -10,7 +10,7 @@ Partial Friend Class FileTranslator : Implements IDisposable
     Public Declare Function SetErrorMode Lib "kernel32" (ByVal mode As ErrorMode) As ErrorMode
 
 #Region "Declarations"
-    Private _conflictAction As TranslationModels.FileConflictAction = Nothing
+    Private _conflictAction As TranslationModels.ExistingFileAction = Nothing
     Private _translationType As TranslationType
 #End Region
 
@@ -41,7 +41,7 @@ Partial Friend Class FileTranslator : Implements IDisposable
         _absoluteUrlReplacements = New ArrayList
         _references = New ArrayList
         _relativeUrlReplacements = New ArrayList
-        _filesToTranslate = New List(Of FileToTranslate)
+        filesList = New List(Of FileToTranslate)
 
         _codePage = GetLanguageIdFromCode(_targetLanguage.Name)
     End Sub
@@ -98,8 +98,6 @@ Partial Friend Class FileTranslator : Implements IDisposable
 
     Private _relativeUrlReplacements As ArrayList
 
-    Private _filesToTranslate As List(Of FileToTranslate)
-
     Private _folderFiles As New List(Of FileToTranslate)
 
     Private _pendingFileCount As Integer
@@ -128,8 +126,6 @@ Partial Friend Class FileTranslator : Implements IDisposable
     Private _registeredLanguageName As String
 
     Private CountedTranslations As New ArrayList
-
-    Private _workState As TranslationStatus.ProcessState = Nothing
 
     Private _isFirstRun As Boolean = True
 
@@ -183,6 +179,21 @@ Partial Friend Class FileTranslator : Implements IDisposable
     Public Event ItemSkipped As ItemSkippedHandler
 
     Public Event WorkCancelled As DetectedLanguageHandler
+
+    ''' <summary>
+    ''' The Shared LogMessage event takes its handlers through this method.
+    ''' </summary>
+    Public Shared Sub AddLogMessage(ByVal handler As LogMessageHandler)
+        AddHandler LogMessage, handler
+    End Sub
+
+    Public Sub AddProgressChanged(ByVal handler As ProgressChangedHandler)
+        AddHandler ProgressChanged, handler
+    End Sub
+
+    Public Sub AddUrlTranslated(ByVal handler As UrlTranslatedHandler)
+        AddHandler UrlTranslated, handler
+    End Sub
 
 #End Region
 
@@ -308,6 +319,17 @@ Partial Friend Class FileTranslator : Implements IDisposable
             Globals.objDelegateProcessException.Invoke(ex)
         End Try
     End Sub
+
+    ''' <summary>
+    ''' Returns the ANSI code page of the language with this English name, for example 1252 for
+    ''' French and 1251 for Russian, or 0 when no culture has that name.
+    ''' </summary>
+    Private Shared Function GetLanguageIdFromCode(ByVal languageName As String) As Integer
+        For Each culture As Globalization.CultureInfo In Globalization.CultureInfo.GetCultures(Globalization.CultureTypes.NeutralCultures)
+            If String.Compare(culture.EnglishName, languageName, True) = 0 Then Return culture.TextInfo.ANSICodePage
+        Next
+        Return 0
+    End Function
 
 #End Region
 End Class

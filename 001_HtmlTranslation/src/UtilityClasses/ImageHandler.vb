@@ -23,6 +23,15 @@ Public Module ImageHandler
     Public Const LVM_STRING As Integer = &H4000 ' Specifies that the iImage member points to a string.
 
     ''' <summary>
+    ''' The sort arrows, as indexes of the header images: the first two images of the list's
+    ''' image list, which SetColumnIcon gives the header.
+    ''' </summary>
+    Public Enum ArrowType
+        UpArrow = 0
+        DownArrow = 1
+    End Enum
+
+    ''' <summary>
     ''' The field order must match the native LVCOLUMN, because SendMessage passes the structure's
     ''' address.
     ''' </summary>

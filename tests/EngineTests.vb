@@ -1,0 +1,142 @@
+Imports System.IO
+Imports System.Reflection
+Imports System.Runtime.ExceptionServices
+
+''' <summary>
+''' The translation engine, HtmlTranslation.FileTranslator (a Friend class, reached by reflection):
+''' the compiled help job, the retry pass, the marker rules of translated units and the attribute
+''' writer. The engine stops at the first hidden string it needs; the tests say where.
+''' </summary>
+Public Class EngineTests
+    Implements IDisposable
+
+    Private Shared ReadOnly EngineType As Type = GetType(Languages.LanguageInfo).Assembly.GetType("HtmlTranslation.FileTranslator", True)
+
+    Private ReadOnly _folder As String = Path.Combine(Path.GetTempPath(), "EngineTests" & Guid.NewGuid().ToString("N"))
+    Private _engine As Object
+    Private ReadOnly _statuses As New List(Of TranslationStatus)
+
+    Public Sub New()
+        Dim english As New Languages.LanguageInfo()
+        english.Initialize(1, "English", "en", False, False)
+        Dim french As New Languages.LanguageInfo()
+        french.Initialize(2, "French", "fr", False, False)
+        _engine = Activator.CreateInstance(EngineType, english, french)
+    End Sub
+
+    ''' <summary>
+    ''' Handler of the engine's FileStarted event.
+    ''' </summary>
+    Public Sub RecordStatus(ByVal index As Integer, ByVal status As TranslationStatus, ByVal reason As Globals.Status)
+        _statuses.Add(status)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        If Directory.Exists(_folder) Then Directory.Delete(_folder, True)
+    End Sub
+
+    Private Function Invoke(ByVal name As String, ByVal ParamArray arguments() As Object) As Object
+        Try
+            Return EngineType.GetMethod(name, BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.Instance Or BindingFlags.Static).Invoke(_engine, arguments)
+        Catch ex As TargetInvocationException
+            ExceptionDispatchInfo.Capture(ex.InnerException).Throw()
+            Throw
+        End Try
+    End Function
+
+    Private Function InFolder(ByVal ParamArray names() As String) As String
+        Return Path.Combine(_folder, Path.Combine(names))
+    End Function
+
+    Private Function WriteFile(ByVal name As String, ByVal text As String) As String
+        Dim fileName As String = InFolder(name)
+        Directory.CreateDirectory(Path.GetDirectoryName(fileName))
+        File.WriteAllText(fileName, text)
+        Return fileName
+    End Function
+
+    <Fact>
+    Public Sub CompiledHelpIsExtractedAndRebuiltAndItsTopicNamesStopAtAHiddenString()
+        Dim pageA As String = "<html><body><p>First page</p></body></html>"
+        Dim contents As String = "<html><body><ul><li><object type=""text/sitemap""><param name=""Name"" value=""First""><param name=""Local"" value=""a.htm""></object></ul></body></html>"
+        WriteFile("src/a.htm", pageA)
+        WriteFile("src/b.htm", "<html><body><p>Second page</p></body></html>")
+        WriteFile("src/toc.hhc", contents)
+        WriteFile("src/help.hhp", "[OPTIONS]" & vbLf & "Compiled file=help.chm" & vbLf & "Contents file=toc.hhc" & vbLf & vbLf & "[FILES]" & vbLf & "a.htm" & vbLf & "b.htm" & vbLf)
+        Process.Start(New ProcessStartInfo("chmcmd", "help.hhp") With {.WorkingDirectory = InFolder("src"), .UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True}).WaitForExit()
+
+        ' Extraction gives back the pages and the contents file, without the help file's system entries.
+        Invoke("ExtractFile", InFolder("src", "help.chm"), InFolder("work", "extracted"), InFolder("work"))
+        Assert.Equal(pageA, File.ReadAllText(InFolder("work", "extracted", "a.htm")))
+        Assert.True(File.Exists(InFolder("work", "extracted", "b.htm")))
+        Assert.Equal(contents, File.ReadAllText(InFolder("work", "extracted", "toc.hhc")))
+        Assert.DoesNotContain(Directory.GetFileSystemEntries(InFolder("work", "extracted")), Function(entry) Path.GetFileName(entry).StartsWith("#"))
+
+        ' The topic names go through the page units, whose format is a hidden string.
+        Dim hidden As Exception = Assert.Throws(Of NotSupportedException)(Sub() Invoke("TranslateNavigationFile", InFolder("work", "extracted", "toc.hhc"), InFolder("work", "translated", "toc.hhc"), Nothing, Nothing))
+        Assert.Contains("11480", hidden.Message)
+
+        ' The folder is compiled again, and a second extraction gives back its pages.
+        Invoke("MergeTranslatedProjectFiles", InFolder("src", "help.chm"), "help", "French", InFolder("work", "compiled"), InFolder("work", "extracted"), InFolder("work", "extracted"), InFolder("out", "fr", "help.chm"))
+        Invoke("ExtractFile", InFolder("out", "fr", "help.chm"), InFolder("work", "again"), InFolder("work"))
+        Assert.Equal(pageA, File.ReadAllText(InFolder("work", "again", "a.htm")))
+        Assert.True(File.Exists(InFolder("work", "again", "b.htm")))
+        Assert.Equal(contents, File.ReadAllText(InFolder("work", "again", "toc.hhc")))
+    End Sub
+
+    <Fact>
+    Public Sub HelpFileThatCannotBeWrittenRaisesFailedToCreateCHM()
+        WriteFile("pages/a.htm", "<html><body><p>Page</p></body></html>")
+        Directory.CreateDirectory(InFolder("compiled", "help.chm"))
+        Assert.Throws(Of FailedToCreateCHM)(Sub() Invoke("MergeTranslatedProjectFiles", "help.chm", "help", "French", InFolder("compiled"), InFolder("pages"), InFolder("pages"), InFolder("out", "help.chm")))
+    End Sub
+
+    <Fact>
+    Public Sub RetryPassGivesAQueuedFileOneMoreTryAndThenFailsIt()
+        Dim input As New Globals.TranslationInputForFileFolder()
+        input.ActiveProfile = New Profile_Old()
+        _engine = Activator.CreateInstance(EngineType, input)
+        Dim fileStarted As EventInfo = EngineType.GetEvent("FileStarted")
+        fileStarted.AddEventHandler(_engine, [Delegate].CreateDelegate(fileStarted.EventHandlerType, Me, "RecordStatus"))
+        Assert.False(CBool(Invoke("HasRetryPending")))
+
+        ' A file queued by a failed first try. Its language detection stops at a hidden string.
+        Dim queued As New FileToTranslate With {.OriginalFileName = WriteFile("a.htm", "<html><body><p>Hello</p></body></html>"), .TranslatedFileName = InFolder("out", "a.htm"), .Status = TranslationStatus.RetryPending}
+        CType(EngineType.GetField("filesList", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(_engine), List(Of FileToTranslate)).Add(queued)
+        Assert.True(CBool(Invoke("HasRetryPending")))
+        Invoke("TranslateFiles", Nothing, Nothing)
+        Assert.Equal(New TranslationStatus() {TranslationStatus.Translating, TranslationStatus.RetryPending, TranslationStatus.Translating, TranslationStatus.Failed}, _statuses.ToArray())
+        Assert.False(CBool(Invoke("HasRetryPending")))
+    End Sub
+
+    <Fact>
+    Public Sub UnitsArePackedIntoChunksAndTranslationsSplitByMarkersAndMergedByIndex()
+        ' Up to 800 UTF-8 bytes to a chunk, in order; a longer unit is a chunk of its own.
+        Dim chunks As ArrayList = CType(Invoke("SplitIntoChunks", New ArrayList From {New String("a"c, 500), New String("b"c, 400), New String("c"c, 300), New String("é"c, 500)}), ArrayList)
+        Assert.Equal(New Integer() {500, 700, 500}, chunks.Cast(Of String)().Select(Function(chunk) chunk.Length).ToArray())
+
+        Dim parts As ArrayList = CType(Invoke("SplitByMarkers", "<#0;Hello" & vbCrLf & "P0;<#0;World" & vbCrLf & "P0;<#2;Bye" & vbCrLf & "P2;"), ArrayList)
+        Assert.Equal(New Object() {"<#0;Hello" & vbCrLf & "P0;", "<#0;World" & vbCrLf & "P0;", "<#2;Bye" & vbCrLf & "P2;"}, parts.ToArray())
+        ' Parts of one index are joined, and an index with no part gives an empty entry.
+        Assert.Equal(New Object() {"HelloWorld", "", "Bye"}, CType(Invoke("MergeSegmentsByIndex", parts), ArrayList).ToArray())
+
+        ' The web service call itself needs the service key, an encrypted string.
+        Dim hidden As Exception = Assert.Throws(Of NotSupportedException)(Sub() Invoke("CallTranslate", parts, New Languages.LanguageInfo(), New Languages.LanguageInfo(), Nothing))
+        Assert.Contains("9bLHHm5qNCBl8BIjxZ9U+A==", hidden.Message)
+    End Sub
+
+    <Fact>
+    Public Sub AttributesAreWrittenThroughTheAttributeFormatWhichIsAHiddenString()
+        Dim document As New HtmlAgilityPack.HtmlDocument()
+        document.LoadHtml("<p title='Hello'>text</p>")
+        ' A parsed attribute: the character before its value is read from the document's text
+        ' and compared with the hidden quote strings.
+        Dim hidden As Exception = Assert.Throws(Of NotSupportedException)(Sub() Invoke("WriteAttributes", document.DocumentNode.FirstChild, New StringWriter()))
+        Assert.Contains("12966", hidden.Message)
+        ' An attribute made in code has no place in the text, so the plain format is asked for.
+        Dim made As HtmlAgilityPack.HtmlNode = document.CreateElement("p")
+        made.SetAttributeValue("title", "Hello")
+        hidden = Assert.Throws(Of NotSupportedException)(Sub() Invoke("WriteAttributes", made, New StringWriter()))
+        Assert.Contains("12942", hidden.Message)
+    End Sub
+End Class
