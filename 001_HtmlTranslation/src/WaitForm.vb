@@ -96,7 +96,6 @@ Public Class WaitForm
         End If
         ''draw the bounds
         DrawBounds(grph)
-        grph.Dispose()
     End Sub
 
     Private Sub OnUserPreferenceChanged(ByVal sender As Object, ByVal e As Microsoft.Win32.UserPreferenceChangedEventArgs)
