@@ -109,6 +109,57 @@ Public Class EngineTests
         Assert.False(CBool(Invoke("HasRetryPending")))
     End Sub
 
+    Private _answer As TranslationModels.ExistingFileAction
+
+    ''' <summary>
+    ''' Handler of the engine's StatusChanged event: the answer to the overwrite prompt.
+    ''' </summary>
+    Public Sub AnswerPrompt(ByVal translatedFileName As String, ByRef action As TranslationModels.ExistingFileAction, ByVal type As TranslationType)
+        action = _answer
+    End Sub
+
+    ''' <summary>
+    ''' Each detection outcome reaches the list as its own status, with the original copied as the
+    ''' output, and an existing output goes by the user's answer. Under a path holding "cshtml" the
+    ''' page names its language (GlobalLanguage), so detection needs no hidden string.
+    ''' </summary>
+    <Fact>
+    Public Sub EachDetectionOutcomeAndOverwriteAnswerGivesItsStatus()
+        Dim clientDatabase As String = Path.Combine(Globals.GetDataStorePath(), STR_CLIENTDB_NAME)
+        If Not File.Exists(clientDatabase) Then MainForm.UpdateClientDB(clientDatabase, Path.Combine(AppDomain.CurrentDomain.BaseDirectory, STR_WORKINGDB_NAME), False)
+        Dim input As New Globals.TranslationInputForFileFolder()
+        input.ActiveProfile = New Profile_Old()
+        input.FromLanguageInfo.Name = "Qy"
+        input.ToLanguageInfo.Name = "Qx"
+        _engine = Activator.CreateInstance(EngineType, input)
+        Dim fileStarted As EventInfo = EngineType.GetEvent("FileStarted")
+        fileStarted.AddEventHandler(_engine, [Delegate].CreateDelegate(fileStarted.EventHandlerType, Me, "RecordStatus"))
+        Dim statusChanged As EventInfo = EngineType.GetEvent("StatusChanged")
+        statusChanged.AddEventHandler(_engine, [Delegate].CreateDelegate(statusChanged.EventHandlerType, Me, "AnswerPrompt"))
+        Dim translate As MethodInfo = EngineType.GetMethod("TranslateFile", BindingFlags.NonPublic Or BindingFlags.Instance, Nothing, New Type() {GetType(Integer), GetType(FileToTranslate), GetType(ComponentModel.BackgroundWorker), GetType(ComponentModel.DoWorkEventArgs)}, Nothing)
+        Dim pages As Integer = Globals.trialVersionPagesCountForFile
+        Dim expected As New List(Of TranslationStatus)
+
+        ' Chinese is never translated; a page in the target language is a trial page when
+        ' unregistered; a page in neither language is not supported.
+        For Each outcome As KeyValuePair(Of String, TranslationStatus) In New Dictionary(Of String, TranslationStatus) From {{"zh", TranslationStatus.LanguageUnknown}, {"qx", TranslationStatus.PartialCompletion}, {"qz", TranslationStatus.LanguageNotSupported}}
+            Dim page As String = WriteFile(Path.Combine("cshtml", outcome.Key & ".htm"), "<!-- GlobalLanguage = " & outcome.Key & " -->")
+            translate.Invoke(_engine, New Object() {0, New FileToTranslate With {.OriginalFileName = page, .TranslatedFileName = InFolder("out", outcome.Key & ".htm")}, Nothing, Nothing})
+            Assert.Equal(File.ReadAllText(page), File.ReadAllText(InFolder("out", outcome.Key & ".htm")))
+            expected.AddRange({TranslationStatus.Translating, outcome.Value})
+        Next
+        Assert.Equal(expected.ToArray(), _statuses.ToArray())
+        Assert.Equal(pages + 1, Globals.trialVersionPagesCountForFile)
+
+        ' Outputs that exist now: Skip and Cancel end the file before detection.
+        _statuses.Clear()
+        For Each answer As TranslationModels.ExistingFileAction In New TranslationModels.ExistingFileAction() {TranslationModels.ExistingFileAction.Skip, TranslationModels.ExistingFileAction.Cancel}
+            _answer = answer
+            translate.Invoke(_engine, New Object() {0, New FileToTranslate With {.OriginalFileName = InFolder("missing.htm"), .TranslatedFileName = InFolder("out", "zh.htm")}, Nothing, Nothing})
+        Next
+        Assert.Equal(New TranslationStatus() {TranslationStatus.Skipped, TranslationStatus.Aborted}, _statuses.ToArray())
+    End Sub
+
     <Fact>
     Public Sub UnitsArePackedIntoChunksAndTranslationsSplitByMarkersAndMergedByIndex()
         ' Up to 800 UTF-8 bytes to a chunk, in order; a longer unit is a chunk of its own.

@@ -1,49 +1,10 @@
 Imports System.IO
-Imports System.Reflection
-Imports System.Runtime.Serialization
 
 ''' <summary>
-''' MainForm's constructor stops at the hidden name of its single-instance mutex, so these tests
-''' build the form without it: the Form part is constructed, the fields that the constructor would
-''' set are set, and the designer code runs. The form's own members are then called as the program
+''' The main form, built by MainFormParts.CreateForm; its own members are called as the program
 ''' calls them.
 ''' </summary>
 Public Class MainFormTests
-
-    Private Const Flags As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public
-
-    Private Shared Function CreateForm() As MainForm
-        Dim form As MainForm = DirectCast(FormatterServices.GetUninitializedObject(GetType(MainForm)), MainForm)
-        GetType(Form).GetConstructor(Type.EmptyTypes).Invoke(form, Nothing)
-        GetType(MainForm).GetField("_translationInput", Flags).SetValue(form, New Globals.TranslationInputForFileFolder())
-        GetType(MainForm).GetField("_fileIconList", Flags).SetValue(form, New ImageList())
-        CallMember(form, "InitializeComponent")
-        ' On the file tab a new target language rebuilds the list's status texts, which are
-        ' hidden strings; the web page tab leaves them alone.
-        Part(Of TabControl)(form, "tbctrlSiteTranslator").SelectedIndex = 1
-        Return form
-    End Function
-
-    Private Shared Function CallMember(ByVal form As MainForm, ByVal name As String, ByVal ParamArray args As Object()) As Object
-        Return GetType(MainForm).GetMethod(name, Flags, Nothing, Type.GetTypeArray(args), Nothing).Invoke(form, args)
-    End Function
-
-    ''' <summary>
-    ''' The designer's controls and the texts are Friend, so the tests reach them by name.
-    ''' </summary>
-    Private Shared Function Part(Of T)(ByVal form As MainForm, ByVal name As String) As T
-        Return DirectCast(GetType(MainForm).GetProperty(name, Flags).GetValue(form), T)
-    End Function
-
-    Private Shared Function ResourceText(ByVal name As String) As String
-        Return CStr(GetType(MainForm).Assembly.GetType("AppResources.Strings2").GetProperty(name, BindingFlags.Static Or BindingFlags.NonPublic Or BindingFlags.Public).GetValue(Nothing))
-    End Function
-
-    Private Shared Function NewLanguage(ByVal id As Integer, ByVal name As String, ByVal code As String) As Languages.LanguageInfo
-        Dim language As New Languages.LanguageInfo
-        language.Initialize(id, name, code, True, False)
-        Return language
-    End Function
 
     Private Shared Function NewRow(ByVal root As String, ByVal sourceFile As String, ByVal translatedFile As String, ByVal isChecked As Boolean) As TranslationListItems.TranslationListViewItem
         Dim row As New TranslationListItems.TranslationListViewItem(String.Empty, String.Empty)

@@ -254,7 +254,7 @@ Partial Public Class MainForm
         Dim uriResult As Uri = Nothing
         ' The URL must pass both the pattern and an absolute Uri parse. The pattern only admits
         ' hosts starting with "www" or a dotted four-number address.
-        If System.Text.RegularExpressions.Regex.IsMatch(uriString, "^(https?://)((([0-9]{1,3}\.){3}[0-9]{1,3})|(www.))(/?\S*)+(\.\S)+\z") Then
+        If System.Text.RegularExpressions.Regex.IsMatch(uriString, "^(https?://)((([0-9]{1,3}\.){3}[0-9]{1,3})|(www.))(/?\S*)+(\.\S+)+\z") Then
             If Uri.TryCreate(uriString, UriKind.Absolute, uriResult) Then
                 Return True
             End If
