@@ -190,4 +190,19 @@ Public Class EngineTests
         hidden = Assert.Throws(Of NotSupportedException)(Sub() Invoke("WriteAttributes", made, New StringWriter()))
         Assert.Contains("12942", hidden.Message)
     End Sub
+
+    <Fact>
+    Public Sub TopicNamesPastTheTrialWordLimitAreLeftAsTheyWere()
+        Dim contents As String = WriteFile("toc.hhc", "<html><body><ul><li><object type=""text/sitemap""><param name=""Name"" value=""First""><param name=""Local"" value=""a.htm""></object></ul></body></html>")
+        Dim words As Integer = Globals.WordsAddedForTranslation
+        Try
+            ' An unregistered copy that has used up its 200 words sends no name to translation.
+            Globals.WordsAddedForTranslation = 200
+            Invoke("TranslateNavigationFile", contents, InFolder("out", "toc.hhc"), Nothing, Nothing)
+            Assert.Contains("<param name=""Name"" value=""First"">", File.ReadAllText(InFolder("out", "toc.hhc")))
+        Finally
+            Globals.WordsAddedForTranslation = words
+        End Try
+    End Sub
+
 End Class

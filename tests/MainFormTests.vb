@@ -103,15 +103,20 @@ Public Class MainFormTests
     End Sub
 
     <Fact>
-    Public Sub ARunLocksTheFileAndBrowserControlsAndOneWorkerServesBothJobs()
+    Public Sub ARunLocksItsControlsAndOneWorkerServesBothJobs()
         Using form As MainForm = CreateForm()
+            ' A file run locks the web page's translate button with the file controls.
+            CallMember(form, "SwitchGUIAccess", False)
+            Assert.False(Part(Of Button)(form, "btnUrlTranslate").Enabled)
+            CallMember(form, "SwitchGUIAccess", True)
+            ' A web page run locks the browser controls but leaves its translate button, the stop
+            ' button of the run.
             CallMember(form, "SetControlsEnabled", False)
-            For Each name As String In New String() {"cbxFromLanguage", "cbxToLanguage", "mnuAddFilesToTranslate", "tbarActivate", "btnUrlTranslate", "btnback", "btnforward", "btnHistory", "cbxUrl", "btnGo"}
+            For Each name As String In New String() {"cbxFromLanguage", "cbxToLanguage", "mnuAddFilesToTranslate", "tbarActivate", "btnback", "btnforward", "btnHistory", "cbxUrl", "btnGo"}
                 Dim locked As Object = Part(Of Object)(form, name)
                 Assert.False(CBool(locked.GetType().GetProperty("Enabled").GetValue(locked)), name)
             Next
-            CallMember(form, "SetControlsEnabled", True)
-            Assert.True(Part(Of Button)(form, "btnback").Enabled AndAlso Part(Of ComboBox)(form, "cbxUrl").Enabled AndAlso Part(Of Button)(form, "btnGo").Enabled)
+            Assert.True(Part(Of Button)(form, "btnUrlTranslate").Enabled)
 
             ' The web page worker is the translation worker, so stopping cancels either job.
             Dim worker As New System.ComponentModel.BackgroundWorker()

@@ -154,7 +154,7 @@ Partial Public Class MainForm
                     If Not ChmTranslation Then
                         cbxFromLanguage.SelectedItem = DirectCast(objToken, Object)
                     End If
-                    GetFromLanguageDisplay().SetLanguage(objToken)
+                    GetFileTranslator().SetLanguage(objToken)
                     Exit Sub
                 End If
             Next

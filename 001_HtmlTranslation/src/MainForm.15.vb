@@ -509,14 +509,14 @@ Partial Public Class MainForm
                         ' this loop's local index.
                         _index = currentFile.index
 
-                        ' PDF files are recognised only by extension, compared without regard to
+                        ' Compiled help (.chm) files are recognised only by extension, compared without regard to
                         ' case, and take a separate translation path.
                         If (String.Compare(Path.GetExtension(currentFile.OriginalFileName), FilePdfExtension, True) = 0) Then
 
                             DocumentTranslator.TranslateFile(currentFile, _translationType, worker, e)
 
                         Else
-                            'If translation is other than pdf
+                            'If translation is other than chm
                             DocumentTranslator.ProcessFile(index, currentFile, worker, e)
 
                         End If

@@ -28,13 +28,6 @@ Partial Public Class MainForm
     End Sub
 
     ''' <summary>
-    ''' The translator of the running job also takes the source language that was detected for it.
-    ''' </summary>
-    Private Function GetFromLanguageDisplay() As HtmlTranslation.FileTranslator
-        Return DocumentTranslator
-    End Function
-
-    ''' <summary>
     ''' The worker that detects the language of a page while browsing.
     ''' </summary>
     Private Function GetPageLoadWorker() As System.ComponentModel.BackgroundWorker
@@ -456,7 +449,7 @@ Partial Public Class MainForm
     ''' Gives the controls back after a file run; a completed run shows the ready status.
     ''' </summary>
     Private Sub PrepareUiForTranslationEnd(ByVal completed As Boolean)
-        SetControlsEnabled(True)
+        SwitchGUIAccess(True)
         UpdateSelectedFilesCount()
         If completed Then
             SetStatusText(AppResources.Strings2.Message312())

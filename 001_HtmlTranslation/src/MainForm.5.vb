@@ -381,7 +381,7 @@ Partial Public Class MainForm
         End Select
     End Sub
 
-    Private Sub SetControlsEnabled(ByVal enable As Boolean)
+    Private Sub SwitchGUIAccess(ByVal enable As Boolean)
         ' from and to language. enable/disable
         Me.cbxFromLanguage.Enabled = enable
         Me.cbxToLanguage.Enabled = enable
@@ -396,13 +396,6 @@ Partial Public Class MainForm
 
         Me.tbarFileToTranslate.Enabled = enable
         Me.tbarFolderToTranslate.Enabled = enable
-
-        ' browser navigation
-        Me.btnback.Enabled = enable
-        Me.btnforward.Enabled = enable
-        Me.btnHistory.Enabled = enable
-        Me.cbxUrl.Enabled = enable
-        Me.btnGo.Enabled = enable
 
         If enable = True Then
             If Me.lvwConversion.Items.Count > 0 Then

@@ -49,7 +49,7 @@ Partial Public Class MainForm
 
             ' The GUI is locked before setup is checked. The Else branch must restore it and reset
             ' the operation, or the form stays disabled.
-            SetControlsEnabled(False)
+            SwitchGUIAccess(False)
 
             If ConfirmTranslationSetup() Then
 
@@ -69,7 +69,7 @@ Partial Public Class MainForm
                 Me._currentOperation = TranslationOperation.None
 
                 'Enable the GUI.
-                SetControlsEnabled(True)
+                SwitchGUIAccess(True)
 
             End If
 
@@ -120,7 +120,7 @@ Partial Public Class MainForm
 
         Me._currentOperation = TranslationOperation.Translate
 
-        SetControlsEnabled(False)
+        SwitchGUIAccess(False)
 
         If ConfirmTranslationSetup() Then
 
@@ -144,7 +144,7 @@ Partial Public Class MainForm
 
             Me._currentOperation = TranslationOperation.None
 
-            SetControlsEnabled(True)
+            SwitchGUIAccess(True)
 
         End If
 

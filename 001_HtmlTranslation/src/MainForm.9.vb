@@ -109,8 +109,8 @@ Partial Public Class MainForm
 
                     ' Id -1 marks the row as having no usable language; only the display name is
                     ' set.
-                    Case TranslationStatus.LanguageNotSupported : Dim language As New Languages.LanguageInfo : language.Id = -1 : language.Name = SR.GetString("Strings_ListView_LanguageNotSupported") : currentItem.SetLanguageInfo(language)
-                    Case TranslationStatus.LanguageUnknown : Dim language As New Languages.LanguageInfo : language.Id = -1 : language.Name = SR.GetString("Strings_ListView_LanguageUnknown") : currentItem.SetLanguageInfo(language)
+                    Case TranslationStatus.LanguageNotSupported : Dim language As New Languages.LanguageInfo : language.Id = -1 : language.Name = SR.GetString("Strings_ListView_LanguageNotSupported") : currentItem.SetSourceLanguage(language)
+                    Case TranslationStatus.LanguageUnknown : Dim language As New Languages.LanguageInfo : language.Id = -1 : language.Name = SR.GetString("Strings_ListView_LanguageUnknown") : currentItem.SetSourceLanguage(language)
                 End Select
             End With
             lvwConversion.EndUpdate()
@@ -411,6 +411,26 @@ Partial Public Class MainForm
 #Region "Web Browser Navigation"
 
 
+    'a little helper function to do to work of blockingNavigation for different event calls
+    Private Sub SetControlsEnabled(ByVal status As Boolean)
+        ' The translate button is left out so it can act as the stop button.
+        cbxFromLanguage.Enabled = status
+        cbxToLanguage.Enabled = status
+        btnback.Enabled = status
+        btnforward.Enabled = status
+        btnHistory.Enabled = status
+        cbxUrl.Enabled = status
+        btnGo.Enabled = status
+        mnuEnterSerialNumber.Enabled = status
+        tbarActivate.Enabled = status
+        mnuDeactivateST.Enabled = status
+        mnuQuickStart.Enabled = status
+        mnuAddFilesToTranslate.Enabled = status
+        mnuAddFolderToTranslate.Enabled = status
+        tbarFileToTranslate.Enabled = status
+        tbarFolderToTranslate.Enabled = status
+        mnuCheckUpgrade.Enabled = status
+    End Sub
     'this function is helpful to navigate from different form for the retoration of the previous content on the web browser control
     Private Sub NavigateToUrl(ByVal url As String, ByVal text As String)
         If InvokeRequired Then

@@ -81,8 +81,4 @@ Public Class Profile_Old
             AndAlso Me.ProfileFileSettings.Equals(other.ProfileFileSettings) _
             AndAlso Me.WordList.SequenceEqual(other.WordList) AndAlso Me.TagList.SequenceEqual(other.TagList)
     End Function
-
-    Public Overrides Function GetHashCode() As Integer
-        Return If(Me.Name, "").GetHashCode()
-    End Function
 End Class

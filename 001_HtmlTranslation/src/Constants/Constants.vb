@@ -49,7 +49,7 @@ Public Module Constants
     Public Const htmlTags As String = "{0}{1}{2}"
     Public Const wordSegment As String = "b"
     Public Const italicSegment As String = "i"
-    Public Const FilePdfExtension As String = ".pdf"
+    Public Const FilePdfExtension As String = ".chm"
     ''' <summary>Number of the next saved page of a URL translation.</summary>
     Public translateUrlFileCount As Integer
 #End Region

@@ -603,7 +603,9 @@ Namespace HtmlTranslation
         ''' <summary>
         ''' Translates the topic names of a contents (.hhc) or index (.hhk) file. The values of its
         ''' Name parameters go through the same units, chunks and CallTranslate as the text of a
-        ''' page, and everything else is written back as it was.
+        ''' page, and everything else is written back as it was. Unless the language pair is
+        ''' licensed, the names count towards the pages' 200-word trial limit, and the names after
+        ''' it are left as they were.
         ''' </summary>
         Private Sub TranslateNavigationFile(ByVal sourceFile As String, ByVal targetFile As String, ByVal worker As System.ComponentModel.BackgroundWorker, ByVal workArgs As System.ComponentModel.DoWorkEventArgs)
             Dim navigation As New HtmlAgilityPack.HtmlDocument()
@@ -613,6 +615,8 @@ Namespace HtmlTranslation
             Dim parameters As HtmlAgilityPack.HtmlNodeCollection = navigation.DocumentNode.SelectNodes("//param[@name='Name'][@value]")
             If parameters IsNot Nothing Then
                 For Each parameter As HtmlAgilityPack.HtmlNode In parameters
+                    If Not (Globals.IsRegisteredVersion() AndAlso Globals.CanTranslateForLanguages(_sourceLanguage, _targetLanguage)) AndAlso Globals.WordsAddedForTranslation >= 200 Then Exit For
+                    Globals.WordsAddedForTranslation += Globals.WordCountForLimitation(parameter.Attributes("value").Value)
                     topicNames.Add(parameter.Attributes("value"))
                     topics.Add(parameter.Attributes("value").Value)
                 Next

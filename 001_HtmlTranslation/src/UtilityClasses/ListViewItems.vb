@@ -69,13 +69,6 @@ Namespace TranslationListItems
         Public Sub SetTargetLanguage(ByVal value As Languages.LanguageInfo)
             _targetLanguage = value
         End Sub
-
-        ''' <summary>
-        ''' Sets the language detected for the file, which is the row's source language.
-        ''' </summary>
-        Public Sub SetLanguageInfo(ByVal value As Languages.LanguageInfo)
-            _sourceLanguage = value
-        End Sub
     End Class
 End Namespace
 
