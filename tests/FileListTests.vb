@@ -129,27 +129,14 @@ Public Class FileListTests
         Directory.CreateDirectory(_root)
         saved.WriteToXML()
 
-        Dim prompt As String = Nothing
-        Dim timer As New Timer()
-        timer.Interval = 100
-        AddHandler timer.Tick, Sub()
-                                   For Each open As Form In Application.OpenForms
-                                       If open.Modal Then
-                                           timer.Stop()
-                                           prompt = open.Text
-                                           open.DialogResult = DialogResult.No
-                                           Return
-                                       End If
-                                   Next
-                               End Sub
         Using form As MainForm = CreateFileForm()
             Dim toCombo As ToolStripComboBox = Part(Of ToolStripComboBox)(form, "cbxToLanguage")
             toCombo.Items.Insert(0, NewLanguage(3, "German", "de"))
             toCombo.SelectedIndex = 0
-            timer.Start()
+            Dim prompt As Func(Of String) = AnswerNextDialog(DialogResult.No)
             CallMember(form, "OpenProfileFromXml", saved.Name)
 
-            Assert.Equal(ResourceText("ErrorCaption"), prompt)
+            Assert.Equal(ResourceText("ErrorCaption"), prompt())
             Assert.True(File.Exists(saved.Name))
             Assert.EndsWith(" - site", form.Text)
             Assert.Equal("French", toCombo.SelectedItem.ToString())
@@ -238,6 +225,48 @@ Public Class FileListTests
             Part(Of TabControl)(form, "tbctrlSiteTranslator").SelectedIndex = 1
             CallMember(form, "UpdateMenuState")
             Assert.False(offered("cmnuOpenOriginalFile"))
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' Job D6: the file name column sorts on its key column 6, not on the name shown, and a second
+    ''' click turns the order round; the target column sorts on its key column 7.
+    ''' </summary>
+    <Fact>
+    Public Sub HeaderClicksSortTheFileListOnTheKeyColumns()
+        Using form As MainForm = CreateFileForm()
+            Dim list As ListView = Part(Of ListView)(form, "lvwConversion")
+            For Each keys As String() In New String()() {New String() {"a.htm", "2", "3"}, New String() {"b.htm", "3", "1"}, New String() {"c.htm", "1", "2"}}
+                NewRow(list, keys(0)).SubItems.AddRange(New String() {keys(1), keys(2)})
+            Next
+            Dim order As Func(Of String) = Function() String.Concat(list.Items.Cast(Of ListViewItem)().Select(Function(row) row.SubItems(1).Text(0)))
+            CallMember(form, "OnColumnClick", list, New ColumnClickEventArgs(1))
+            Dim first As String = order()
+            Assert.Contains(first, New String() {"cab", "bac"})
+            CallMember(form, "OnColumnClick", list, New ColumnClickEventArgs(1))
+            Assert.Equal(StrReverse(first), order())
+            CallMember(form, "OnColumnClick", list, New ColumnClickEventArgs(3))
+            Assert.Equal(If(first = "cab", "bca", "acb"), order())
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' Job D7: Yes on the warning removes the selected rows and shows the new total.
+    ''' </summary>
+    <Fact>
+    Public Sub RemovingTheSelectedRowsAsksAndKeepsTheOthers()
+        Using form As MainForm = CreateFileForm()
+            Dim list As ListView = Part(Of ListView)(form, "lvwConversion")
+            For Each name As String In New String() {"a.htm", "b.htm", "c.htm"}
+                NewRow(list, name)
+            Next
+            list.Items(0).Selected = True
+            list.Items(2).Selected = True
+            Dim caption As Func(Of String) = AnswerNextDialog(DialogResult.Yes)
+            CallMember(form, "RemoveSelectedItems")
+            Assert.Equal(ResourceText("Message190"), caption())
+            Assert.Equal("b.htm", list.Items.Cast(Of ListViewItem)().Single().SubItems(1).Text)
+            Assert.Equal(ResourceText("Message283") & " 1", Part(Of ToolStripStatusLabel)(form, "statusStripLblTotalNoOfFiles").Text)
         End Using
     End Sub
 

@@ -17,6 +17,7 @@ Friend Module MainFormParts
         GetType(Form).GetConstructor(Type.EmptyTypes).Invoke(form, Nothing)
         GetType(MainForm).GetField("_translationInput", Flags).SetValue(form, New Globals.TranslationInputForFileFolder())
         GetType(MainForm).GetField("_fileIconList", Flags).SetValue(form, New ImageList())
+        GetType(MainForm).GetProperty("NavigationToolTip", Flags).SetValue(form, New ToolTip())
         CallMember(form, "InitializeComponent")
         ' On the file tab a new target language rebuilds the list's status texts, which are
         ' hidden strings; the web page tab leaves them alone.
@@ -45,6 +46,28 @@ Friend Module MainFormParts
 
     Friend Function ResourceText(ByVal name As String) As String
         Return CStr(GetType(MainForm).Assembly.GetType("AppResources.Strings2").GetProperty(name, BindingFlags.Static Or BindingFlags.NonPublic Or BindingFlags.Public).GetValue(Nothing))
+    End Function
+
+    ''' <summary>
+    ''' Answers the next modal dialog with the given result; the function handed back gives its
+    ''' caption once answered.
+    ''' </summary>
+    Friend Function AnswerNextDialog(ByVal answer As DialogResult) As Func(Of String)
+        Dim caption As String = Nothing
+        Dim timer As New Timer()
+        timer.Interval = 100
+        AddHandler timer.Tick, Sub()
+                                   For Each open As Form In Application.OpenForms
+                                       If open.Modal Then
+                                           timer.Stop()
+                                           caption = open.Text
+                                           open.DialogResult = answer
+                                           Return
+                                       End If
+                                   Next
+                               End Sub
+        timer.Start()
+        Return Function() caption
     End Function
 
     Friend Function NewLanguage(ByVal id As Integer, ByVal name As String, ByVal code As String) As Languages.LanguageInfo

@@ -1,4 +1,6 @@
 Imports System.IO
+Imports System.Reflection
+Imports FirebirdSql.Data.FirebirdClient
 
 ''' <summary>
 ''' The main form, built by MainFormParts.CreateForm; its own members are called as the program
@@ -122,6 +124,115 @@ Public Class MainFormTests
             Dim worker As New System.ComponentModel.BackgroundWorker()
             CallMember(form, "SetUrlTranslationWorker", worker)
             Assert.Same(worker, Part(Of System.ComponentModel.BackgroundWorker)(form, "TranslationBgWorker"))
+        End Using
+    End Sub
+
+    Private Shared Sub SetField(ByVal form As MainForm, ByVal name As String, ByVal value As Object)
+        GetType(MainForm).GetField(name, BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(form, value)
+    End Sub
+
+    ''' <summary>
+    ''' Job J1 with languages in the local database: both boxes list them in one group without a
+    ''' separator on an unregistered copy, from English to the interface language.
+    ''' </summary>
+    <Fact>
+    Public Sub LanguagesAreLoadedFromTheLocalDatabaseIntoBothBoxes()
+        Dim clientDatabase As String = Path.Combine(Globals.GetDataStorePath(), STR_CLIENTDB_NAME)
+        If Not File.Exists(clientDatabase) Then
+            MainForm.UpdateClientDB(clientDatabase, Path.Combine(AppDomain.CurrentDomain.BaseDirectory, STR_WORKINGDB_NAME), False)
+        End If
+        Dim stored As New Languages.LanguageInfo
+        stored.Initialize(9011, "English", "en", False, False)
+        Languages.Language.Add(stored)
+        stored.Initialize(9012, "Testish", "tt", True, False)
+        Languages.Language.Add(stored)
+        Dim previous As New List(Of Languages.LanguageInfo)(Globals.LanguageList)
+        Globals.LanguageList.Clear()
+        Try
+            Using form As MainForm = CreateForm()
+                CallMember(form, "AddLanguages")
+                Assert.Equal(Languages.Language.RetrieveLanguagesCount(), Globals.LanguageList.Count)
+                For Each name As String In New String() {"cbxFromLanguage", "cbxToLanguage"}
+                    Dim combo As ToolStripComboBox = Part(Of ToolStripComboBox)(form, name)
+                    Dim listed As Languages.LanguageInfo() = combo.Items.Cast(Of Languages.LanguageInfo)().ToArray()
+                    Assert.Contains(listed, Function(language) language.Id = 9012)
+                    Assert.DoesNotContain(listed, Function(language) language.Id = -1)
+                    Assert.Equal("English", CType(combo.SelectedItem, Languages.LanguageInfo).Name)
+                Next
+            End Using
+        Finally
+            Globals.LanguageList.Clear()
+            Globals.LanguageList.AddRange(previous)
+            Using connection As New FbConnection(DatabaseManager.ConnectionString())
+                connection.Open()
+                Using command As New FbCommand("DELETE FROM LANGUAGES WHERE ID IN (9011, 9012)", connection)
+                    command.ExecuteNonQuery()
+                End Using
+            End Using
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Job K3. No texts are written for German, so the vendor check refuses it: the warning is
+    ''' shown and the culture and setting roll back. English is taken, and the controls' texts and
+    ''' tooltips are read again from the resources.
+    ''' </summary>
+    <Fact>
+    Public Sub SwitchingTheLanguageRefusesOneWithoutTextsAndReappliesEnglish()
+        Dim culture As Globalization.CultureInfo = Globals._currentCultureInfo
+        Dim threadCulture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Dim threadUICulture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentUICulture
+        Dim language As LocalizationLanguages = Globals.objGeneralSettings.CurrentLocalizationLanguage
+        Globals._currentCultureInfo = New Globalization.CultureInfo("en-US")
+        Globals.InitializeDSAppReg()
+        Try
+            Using form As MainForm = CreateForm()
+                Dim fileMenu As ToolStripMenuItem = Part(Of ToolStripMenuItem)(form, "mnuFile")
+                Dim text As String = fileMenu.Text
+                fileMenu.Text = "changed"
+                ' With an empty list the status bar is reset through the hidden count format.
+                Dim row As New TranslationListItems.TranslationListViewItem(String.Empty, String.Empty)
+                row.SubItems.AddRange(New String() {"a.htm", "", "fr\a.htm", "French", "changed"})
+                row.SetTranslationStatus(TranslationStatus.Pending)
+                Part(Of ListView)(form, "lvwConversion").Items.Add(row)
+                Globals.objGeneralSettings.CurrentLocalizationLanguage = LocalizationLanguages.GERMAN
+                Dim caption As Func(Of String) = AnswerNextDialog(DialogResult.OK)
+                CallMember(form, "ApplyLocalization")
+                Assert.Equal(ResourceText("Language"), caption())
+                Assert.Equal("en-US", Globals._currentCultureInfo.Name)
+                Assert.Equal(LocalizationLanguages.ENGLISH, Globals.objGeneralSettings.CurrentLocalizationLanguage)
+                Assert.Equal("changed", fileMenu.Text)
+
+                CallMember(form, "ApplyLocalization")
+                Assert.Equal(text, fileMenu.Text)
+                Assert.Equal("Pending", row.SubItems(5).Text)
+                Assert.Equal(ResourceText("Message15"), Part(Of ToolTip)(form, "NavigationToolTip").GetToolTip(Part(Of Button)(form, "btnback")))
+            End Using
+        Finally
+            Globals._currentCultureInfo = culture
+            Threading.Thread.CurrentThread.CurrentCulture = threadCulture
+            Threading.Thread.CurrentThread.CurrentUICulture = threadUICulture
+            Globals.objGeneralSettings.CurrentLocalizationLanguage = language
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Job K4: during a run the tab change is refused with a status text, until a stop is asked.
+    ''' </summary>
+    <Fact>
+    Public Sub TabChangeIsRefusedDuringARunUntilAStopIsAsked()
+        Using form As MainForm = CreateForm()
+            Dim tabs As TabControl = Part(Of TabControl)(form, "tbctrlSiteTranslator")
+            SetField(form, "_currentOperation", MainForm.TranslationOperation.Translate)
+            Dim change As New TabControlCancelEventArgs(tabs.TabPages(0), 0, False, TabControlAction.Selecting)
+            CallMember(form, "ConfirmTabChange", tabs, change)
+            Assert.True(change.Cancel)
+            Assert.Equal(String.Format(ResourceText("Message238"), ""), Part(Of ToolStripStatusLabel)(form, "lblStatus").Text)
+
+            SetField(form, "_cancelRequested", True)
+            change = New TabControlCancelEventArgs(tabs.TabPages(0), 0, False, TabControlAction.Selecting)
+            CallMember(form, "ConfirmTabChange", tabs, change)
+            Assert.False(change.Cancel)
         End Using
     End Sub
 

@@ -1,5 +1,3 @@
-Imports System.Windows.Forms
-
 Namespace UtilityClasses
 ''' <summary>
 ''' Renders status strip texts that do not fit with an ellipsis in the middle of a path, so the

@@ -1,5 +1,3 @@
-Imports System.Windows.Forms
-
 Namespace TranslationListItems
     ''' <summary>
     ''' A row of the file list with the data of its file. The names keep the meaning the form

@@ -1,5 +1,3 @@
-Imports System.Windows.Forms
-
 Namespace UtilityClasses
 ''' <summary>
 ''' Sorts a list view when a column header is clicked, with the comparer type given for that
