@@ -109,6 +109,44 @@ Public Class EngineTests
         Assert.False(CBool(Invoke("HasRetryPending")))
     End Sub
 
+    <Fact>
+    Public Sub QueuedFileWhoseOriginalIsGoneIsRetriedAndThenFailed()
+        Dim input As New Globals.TranslationInputForFileFolder()
+        input.ActiveProfile = New Profile_Old()
+        _engine = Activator.CreateInstance(EngineType, input)
+        Dim fileStarted As EventInfo = EngineType.GetEvent("FileStarted")
+        fileStarted.AddEventHandler(_engine, [Delegate].CreateDelegate(fileStarted.EventHandlerType, Me, "RecordStatus"))
+
+        ' The file was removed after it was listed: reading it is an IO error like any other failure.
+        Dim queued As New FileToTranslate With {.OriginalFileName = InFolder("gone.htm"), .TranslatedFileName = InFolder("out", "gone.htm"), .Status = TranslationStatus.RetryPending}
+        CType(EngineType.GetField("filesList", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(_engine), List(Of FileToTranslate)).Add(queued)
+        Invoke("TranslateFiles", Nothing, Nothing)
+        Assert.Equal(New TranslationStatus() {TranslationStatus.Translating, TranslationStatus.RetryPending, TranslationStatus.Translating, TranslationStatus.Failed}, _statuses.ToArray())
+        Assert.False(CBool(Invoke("HasRetryPending")))
+    End Sub
+
+    ''' <summary>
+    ''' A file whose detection outcome ends it with a copy of the original is done: no second
+    ''' pass takes it up again.
+    ''' </summary>
+    <Fact>
+    Public Sub QueuedFileCopiedForItsDetectionOutcomeIsNotTakenUpAgain()
+        Dim clientDatabase As String = Path.Combine(Globals.GetDataStorePath(), STR_CLIENTDB_NAME)
+        If Not File.Exists(clientDatabase) Then MainForm.UpdateClientDB(clientDatabase, Path.Combine(AppDomain.CurrentDomain.BaseDirectory, STR_WORKINGDB_NAME), False)
+        Dim input As New Globals.TranslationInputForFileFolder()
+        input.ActiveProfile = New Profile_Old()
+        _engine = Activator.CreateInstance(EngineType, input)
+        Dim fileStarted As EventInfo = EngineType.GetEvent("FileStarted")
+        fileStarted.AddEventHandler(_engine, [Delegate].CreateDelegate(fileStarted.EventHandlerType, Me, "RecordStatus"))
+
+        Dim page As String = WriteFile(Path.Combine("cshtml", "qz.htm"), "<!-- GlobalLanguage = qz -->")
+        Dim queued As New FileToTranslate With {.OriginalFileName = page, .TranslatedFileName = InFolder("out", "qz.htm"), .Status = TranslationStatus.RetryPending}
+        CType(EngineType.GetField("filesList", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(_engine), List(Of FileToTranslate)).Add(queued)
+        Invoke("TranslateFiles", Nothing, Nothing)
+        Assert.Equal(New TranslationStatus() {TranslationStatus.Translating, TranslationStatus.LanguageNotSupported}, _statuses.ToArray())
+        Assert.False(CBool(Invoke("HasRetryPending")))
+    End Sub
+
     Private _answer As TranslationModels.ExistingFileAction
 
     ''' <summary>
@@ -160,6 +198,30 @@ Public Class EngineTests
         Assert.Equal(New TranslationStatus() {TranslationStatus.Skipped, TranslationStatus.Aborted}, _statuses.ToArray())
     End Sub
 
+    ''' <summary>
+    ''' Under a path holding "cshtml", a page that does not name its language is detected from
+    ''' its text like any other page. A page of comments only has no text, which the language
+    ''' service does not recognize: its language is not supported.
+    ''' </summary>
+    <Fact>
+    Public Sub PageUnderCshtmlPathThatNamesNoLanguageIsDetectedFromItsText()
+        Dim clientDatabase As String = Path.Combine(Globals.GetDataStorePath(), STR_CLIENTDB_NAME)
+        If Not File.Exists(clientDatabase) Then MainForm.UpdateClientDB(clientDatabase, Path.Combine(AppDomain.CurrentDomain.BaseDirectory, STR_WORKINGDB_NAME), False)
+        Dim page As String = WriteFile(Path.Combine("cshtml", "menu.htm"), "<!-- Menu -->")
+        Assert.Equal(FileResult.Failure, CType(Invoke("DetectTranslationOutcome", page, 0), FileResult))
+    End Sub
+
+    ''' <summary>
+    ''' Text the language service does not recognize (it answers an empty code) has no language
+    ''' name: an empty one.
+    ''' </summary>
+    <Fact>
+    Public Sub TextOfNoKnownLanguageIsDetectedAsNoLanguage()
+        Dim clientDatabase As String = Path.Combine(Globals.GetDataStorePath(), STR_CLIENTDB_NAME)
+        If Not File.Exists(clientDatabase) Then MainForm.UpdateClientDB(clientDatabase, Path.Combine(AppDomain.CurrentDomain.BaseDirectory, STR_WORKINGDB_NAME), False)
+        Assert.Equal(String.Empty, Invoke("DetectLanguage", "1, 2, 3", False, False))
+    End Sub
+
     <Fact>
     Public Sub UnitsArePackedIntoChunksAndTranslationsSplitByMarkersAndMergedByIndex()
         ' Up to 800 UTF-8 bytes to a chunk, in order; a longer unit is a chunk of its own.
@@ -174,6 +236,12 @@ Public Class EngineTests
         ' The web service call itself needs the service key, an encrypted string.
         Dim hidden As Exception = Assert.Throws(Of NotSupportedException)(Sub() Invoke("CallTranslate", parts, New Languages.LanguageInfo(), New Languages.LanguageInfo(), Nothing))
         Assert.Contains("9bLHHm5qNCBl8BIjxZ9U+A==", hidden.Message)
+    End Sub
+
+    <Fact>
+    Public Sub TextTooLongForAChunkIsCutAtTheByteLimit()
+        ' 500 two-byte characters: the first 400 make 800 UTF-8 bytes.
+        Assert.Equal(New String("é"c, 400), Invoke("FindUtf8CutLength", New String("é"c, 500), 0))
     End Sub
 
     <Fact>

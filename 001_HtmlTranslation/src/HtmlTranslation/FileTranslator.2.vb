@@ -114,6 +114,8 @@ Partial Friend Class FileTranslator
                             ' translated file reports the completed count.
                             bwTranslateFilesOrFolders.ReportProgress(fileIndex + 1)
                         End If
+                        currentFileNode.Status = TranslationStatus.LimitExceed
+                        Me.filesList(fileIndex) = currentFileNode
                         Continue For
                     End If
                     If (Not IsNothing(bwTranslateFilesOrFolders)) AndAlso bwTranslateFilesOrFolders.CancellationPending Then
@@ -138,6 +140,8 @@ Partial Friend Class FileTranslator
 
                     If exceptionOrStatus = FileResult.LanguageNotSupported Then
                         CopyOriginalFile(currentFileNode)
+                        currentFileNode.Status = TranslationStatus.LanguageNotSupported
+                        Me.filesList(fileIndex) = currentFileNode
                         If Globals.commandLineTranslation Then
                             Globals.DisplayTranslationStatusOnConsole(currentFileNode.OriginalFileName, Globals.ConsoleMessageType.Failed)
                             Continue For
@@ -153,6 +157,8 @@ Partial Friend Class FileTranslator
                     End If
                     If exceptionOrStatus = FileResult.NoTextToTranslate Then
                         CopyOriginalFile(currentFileNode)
+                        currentFileNode.Status = TranslationStatus.NoTextToTranslate
+                        Me.filesList(fileIndex) = currentFileNode
                         If Globals.commandLineTranslation Then
                             Globals.DisplayTranslationStatusOnConsole(currentFileNode.OriginalFileName, Globals.ConsoleMessageType.NoTextToTranslate)
                             Continue For
@@ -164,6 +170,8 @@ Partial Friend Class FileTranslator
                     End If
                     If exceptionOrStatus = FileResult.LanguageUnknown Then
                         CopyOriginalFile(currentFileNode)
+                        currentFileNode.Status = TranslationStatus.LanguageUnknown
+                        Me.filesList(fileIndex) = currentFileNode
                         If Globals.commandLineTranslation Then
                             Globals.DisplayTranslationStatusOnConsole(currentFileNode.OriginalFileName, Globals.ConsoleMessageType.LanguageUnknown)
                             Continue For
@@ -179,9 +187,13 @@ Partial Friend Class FileTranslator
                     If exceptionOrStatus = FileResult.DestinationAlreadyTranslated Then
                         If Globals.ChmTranslation Then
                             CopyOriginalFile(currentFileNode)
+                            currentFileNode.Status = TranslationStatus.Completed
+                            Me.filesList(fileIndex) = currentFileNode
                             Continue For
                         Else
                             CopyOriginalFile(currentFileNode) '' last one
+                            currentFileNode.Status = TranslationStatus.Completed
+                            Me.filesList(fileIndex) = currentFileNode
 
                             If Globals.IsRegisteredVersion Then
                                 If Not Globals.CanTranslateForLanguages(Me._targetLanguage, Me._targetLanguage) Then
@@ -297,8 +309,8 @@ Partial Friend Class FileTranslator
                     ' below, so _passCount keeps its current value.
                     Exit Sub
 
-                Catch ex2 As IO.IOException
-                    'IO exception thrown if file is open and free sapce is less than 1 MB(not maintained otherwise)
+                Catch ex2 As IO.IOException When ex2.Message.Contains("Cannot complete this function")
+                    'IO exception thrown if file is open and free sapce is less than 1 MB; other IO errors go to the general handler below
                     If ex2.Message.Contains("Cannot complete this function") Then
                         ' Low disk space stops the whole run, not just this file. The file is
                         ' marked Failed and the worker is asked to cancel.

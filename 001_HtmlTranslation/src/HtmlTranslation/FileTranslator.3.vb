@@ -28,22 +28,25 @@ Partial Friend Class FileTranslator
             End If
 
             Dim translated As String, detectedLanguageCode As String
-            Dim process As New Process()
-            process.StartInfo.FileName = "DTextTranslator.exe"
-            process.StartInfo.WorkingDirectory = Application.StartupPath
-            process.StartInfo.ErrorDialog = False
-            process.StartInfo.CreateNoWindow = True
-            process.StartInfo.RedirectStandardError = True
-            process.StartInfo.RedirectStandardOutput = True
-            process.StartInfo.WindowStyle = ProcessWindowStyle.Hidden
-            process.StartInfo.UseShellExecute = False
-            process.StartInfo.Arguments = "ParseTranslate[" & text & "]"
-            process.Start()
-            process.WaitForExit()
-            translated = process.StandardOutput.ReadToEnd()
-            process.Dispose()
+            Using process As New Process()
+                process.StartInfo.FileName = "DTextTranslator.exe"
+                process.StartInfo.WorkingDirectory = Application.StartupPath
+                process.StartInfo.ErrorDialog = False
+                process.StartInfo.CreateNoWindow = True
+                process.StartInfo.RedirectStandardError = True
+                process.StartInfo.RedirectStandardOutput = True
+                process.StartInfo.WindowStyle = ProcessWindowStyle.Hidden
+                process.StartInfo.UseShellExecute = False
+                process.StartInfo.Arguments = "ParseTranslate[" & text & "]"
+                process.Start()
+                ' The error stream is drained in the background and the output read before waiting,
+                ' so a helper that fills either pipe cannot block while this waits for its exit.
+                process.BeginErrorReadLine()
+                translated = process.StandardOutput.ReadToEnd()
+                process.WaitForExit()
+            End Using
             If translated.StartsWith("OUTPUT[") Then
-                detectedLanguageCode = translated.Substring(translated.IndexOf("[") + 1, translated.IndexOf("]") - 1)
+                detectedLanguageCode = translated.Substring(translated.IndexOf("[") + 1, translated.IndexOf("]") - translated.IndexOf("[") - 1)
                 Dim resultFlag As Integer = 0
                 If detectedLanguageCode = "FAILSAFE" Then
                     If translated.Contains(text) Then
@@ -115,7 +118,7 @@ Partial Friend Class FileTranslator
                 text = text.Substring(0, 50)
                 mReturnString = client.OnDetectLanguage(text)
             End If
-            mReturnString = mReturnString.Substring(0, 2)
+            If mReturnString.Length > 2 Then mReturnString = mReturnString.Substring(0, 2)
             If mReturnString = "zh" Then
                 mReturnString = "zh-CHS"
             End If

@@ -42,8 +42,8 @@ Partial Friend Class FileTranslator
         DetectTranslationOutcome = FileResult.UserCancelled
 
         ' The match is on the whole path, so a folder name containing "cshtml" also takes this
-        ' branch.
-        If filename.Contains("cshtml") Then
+        ' branch when the page names its language; other pages are detected from their text.
+        If filename.Contains("cshtml") AndAlso File.ReadAllText(filename).Contains("GlobalLanguage") Then
             Dim projectFileContent As String = File.ReadAllText(filename)
             Dim lineNumber As Integer = projectFileContent.IndexOf("GlobalLanguage")
             ' Reads the two characters that start 17 characters after the start of
@@ -501,8 +501,8 @@ Partial Friend Class FileTranslator
                 End If
             Else
                 ' A general failure reruns the whole method, including language detection and
-                ' status events. After a successful run or a final failure _passCount is set back
-                ' to 1, so each later file gets exactly one retry. It is also shown as the attempt
+                ' status events. However an attempt ends, _passCount is set back to 1 (Finally
+                ' below), so each later file gets exactly one retry. It is also shown as the attempt
                 ' number in the log message, out of 2.
                 If (_passCount < 2) Then
                     _passCount = _passCount + 1
@@ -527,6 +527,9 @@ Partial Friend Class FileTranslator
                     End If
                 End If
             End If
+        Finally
+            ' Whichever way this attempt ends, the next file starts again at attempt 1.
+            _passCount = 1
         End Try
     End Sub
 

@@ -522,8 +522,10 @@ Namespace HtmlTranslation
         ''' <returns>path of the temporary file.</returns>
         Private Function PreprocessFile(ByVal strFileName As String) As String
             ' The reader detects the source encoding from byte order marks.
-            Dim sr As StreamReader = New StreamReader(strFileName, True)
-            Dim strContents As String = sr.ReadToEnd()
+            Dim strContents As String
+            Using sr As StreamReader = New StreamReader(strFileName, True)
+                strContents = sr.ReadToEnd()
+            End Using
             ' An empty file skips FindPhp and yields an empty temporary file.
             If Not strContents = "" Then
                 strContents = FindPhp(strContents)
@@ -531,10 +533,9 @@ Namespace HtmlTranslation
             ' GetTempFileName creates the file, and ParseDocument deletes it after loading.
             ' StreamWriter(path) writes UTF-8 whatever encoding the source had.
             Dim temp As String = System.IO.Path.GetTempFileName()
-            Dim wfl As StreamWriter = New StreamWriter(temp)
-            wfl.Write(strContents)
-            wfl.Close()
-            sr.Close()
+            Using wfl As StreamWriter = New StreamWriter(temp)
+                wfl.Write(strContents)
+            End Using
             Return temp
         End Function
 

@@ -19,8 +19,10 @@ Partial Friend Class FileTranslator
 
         ' The second argument makes the reader honour a byte order mark. The temp copy is written
         ' with StreamWriter's default UTF-8, whatever the input encoding was.
-        Dim filestream As StreamReader = New StreamReader(filename, True)
-        Dim fileContents As String = filestream.ReadToEnd()
+        Dim fileContents As String
+        Using filestream As StreamReader = New StreamReader(filename, True)
+            fileContents = filestream.ReadToEnd()
+        End Using
 
         ' An empty file skips protection but still yields an empty temp file.
         If (String.IsNullOrEmpty(fileContents) = False) Then
@@ -29,11 +31,10 @@ Partial Friend Class FileTranslator
 
         ' GetTempFileName creates the file on disk, and nothing here deletes it.
         Dim newFilename As String = Path.GetTempFileName()
-        Dim fs As StreamWriter = New StreamWriter(newFilename)
-        fs.Write(fileContents)
-        fs.Close()
+        Using fs As StreamWriter = New StreamWriter(newFilename)
+            fs.Write(fileContents)
+        End Using
 
-        filestream.Close()
         Return newFilename
 
     End Function
@@ -491,10 +492,10 @@ Partial Friend Class FileTranslator
     Private Function FindUtf8CutLength(ByVal itemToSubstring As String, ByVal upperbound As Integer) As String
 
         Dim l As Integer = itemToSubstring.Length
-        ' l starts at the full length and drops by one character until the measured count is no
-        ' more than 800 minus upperbound. The result is the first l characters. upperbound is the
-        ' caller's reserve, not a length.
-        While System.Text.Encoding.UTF8.GetCharCount(System.Text.Encoding.UTF8.GetBytes(itemToSubstring.ToCharArray, 0, l)) > (800 - upperbound)
+        ' l starts at the full length and drops by one character until the UTF-8 byte count of the
+        ' first l characters is no more than 800 minus upperbound. The result is the first l
+        ' characters. upperbound is the caller's reserve, not a length.
+        While System.Text.Encoding.UTF8.GetByteCount(itemToSubstring.ToCharArray, 0, l) > (800 - upperbound)
             l -= 1
         End While
 

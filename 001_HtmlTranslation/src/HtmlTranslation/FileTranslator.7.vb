@@ -184,7 +184,7 @@ Namespace HtmlTranslation
 
             For i As Integer = 0 To arr.Length - 1
                 Dim sTemp As String = arr(i)
-                sTemp.Replace(Environment.NewLine, StringResources.StringLookup.SLMGMchPru(8952))
+                sTemp = sTemp.Replace(Environment.NewLine, StringResources.StringLookup.SLMGMchPru(8952))
                 sTemp = sTemp.Replace(StringResources.StringLookup.SLMGMchPru(5194), StringResources.StringLookup.SLMGMchPru(12050)).Replace(StringResources.StringLookup.SLMGMchPru(5188), StringResources.StringLookup.SLMGMchPru(12062))
 
                 If Not String.IsNullOrEmpty(sTemp) Then
@@ -204,12 +204,12 @@ Namespace HtmlTranslation
             If Not String.IsNullOrEmpty(ditaAttributeName) Then 'This is added to make the check real and make difference between tags that have content and tags that do not have content ( example: "<lq></lq>")
                 If str.Contains(ditaAttributeName) Then
                     Dim pos As Integer = str.IndexOf(ditaAttributeName)
-                    If str.Length > pos + ditaAttributeName.Length - 1 Then
+                    If str.Length > pos + ditaAttributeName.Length Then
 
                         ' Only the first occurrence of the name is examined, and the character
-                        ' tested is the one at pos + length - 1. Newlines were turned into the
-                        ' marker first, so a line break there counts as a boundary.
-                        Dim c As Char = str(pos + ditaAttributeName.Length - 1)
+                        ' tested is the one right after it, at pos + length. Newlines were turned
+                        ' into the marker first, so a line break there counts as a boundary.
+                        Dim c As Char = str(pos + ditaAttributeName.Length)
 
                         If String.Compare(CStr(c), StringResources.StringLookup.SLMGMchPru(8952)) = 0 Or CStr(c) = StringResources.StringLookup.SLMGMchPru(8208) Or CStr(c) = StringResources.StringLookup.SLMGMchPru(8214) Or CStr(c) = StringResources.StringLookup.SLMGMchPru(2244) Or c = ControlChars.Tab Then
                             Return True
