@@ -114,6 +114,22 @@ Public Class FileListTests
     End Sub
 
     ''' <summary>
+    ''' An error that ends the preparation of the added folder is shown, and the status no longer
+    ''' says the files are being prepared.
+    ''' </summary>
+    <Fact>
+    Public Sub AFailedPreparationIsShownAndClearsThePreparingText()
+        Using form As MainForm = CreateFileForm()
+            Dim status As ToolStripStatusLabel = Part(Of ToolStripStatusLabel)(form, "lblStatus")
+            status.Text = ResourceText("Message11")
+            Dim caption As Func(Of String) = AnswerNextDialog(DialogResult.OK)
+            CallMember(form, "OnPrepareFilesCompleted", New BackgroundWorker(), New RunWorkerCompletedEventArgs(Nothing, New IOException("The device is not ready."), False))
+            Assert.Equal("MainForm", caption())
+            Assert.Equal("", status.Text)
+        End Using
+    End Sub
+
+    ''' <summary>
     ''' Job F2. The profile's title, destination, languages and lists are applied; the file list
     ''' is then cleared through the hidden count format (offset 7604), which the program takes for
     ''' an unreadable profile: it offers to delete the file, and No keeps it.
@@ -284,6 +300,19 @@ Public Class FileListTests
             Assert.True(CBool(CallMember(form, "IsValidUrl", "http://www.example.com")))
             Assert.True(CBool(CallMember(form, "IsValidUrl", "https://127.0.0.1/a.html")))
             Assert.False(CBool(CallMember(form, "IsValidUrl", "ftp://www.example.com")))
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' Ctrl+Enter completes a bare domain in the address bar to its www address.
+    ''' </summary>
+    <Fact>
+    Public Sub CtrlEnterPutsWwwBeforeABareDomain()
+        Using form As MainForm = CreateForm()
+            Dim address As ComboBox = Part(Of ComboBox)(form, "cbxUrl")
+            address.Text = "example.com"
+            CallMember(form, "OnUrlKeyDown", address, New KeyEventArgs(Keys.Control Or Keys.Enter))
+            Assert.Equal("http://www.example.com", address.Text)
         End Using
     End Sub
 

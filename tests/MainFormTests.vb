@@ -127,6 +127,26 @@ Public Class MainFormTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' The engine asks for a bar's maximum from its worker thread; the form's thread answers it.
+    ''' </summary>
+    <Fact>
+    Public Sub ProgressMaximumIsAnsweredToTheWorkerThread()
+        Using form As MainForm = CreateForm()
+            Part(Of ToolStripProgressBar)(form, "pbarOverAllProgress").Maximum = 42
+            ' The handle ties the form to this thread, so the worker's call is invoked here.
+            Assert.NotEqual(IntPtr.Zero, form.Handle)
+            Dim args As Object() = New Object() {0, Progress.ProgressStage.OverallProgressBar}
+            Dim method As MethodInfo = GetType(MainForm).GetMethod("GetProgressMaximum", BindingFlags.Instance Or BindingFlags.NonPublic)
+            Dim worker As New Threading.Thread(Sub() method.Invoke(form, args))
+            worker.Start()
+            While Not worker.Join(10)
+                Application.DoEvents()
+            End While
+            Assert.Equal(42, CInt(args(0)))
+        End Using
+    End Sub
+
     Private Shared Sub SetField(ByVal form As MainForm, ByVal name As String, ByVal value As Object)
         GetType(MainForm).GetField(name, BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(form, value)
     End Sub
@@ -200,6 +220,7 @@ Public Class MainFormTests
                 CallMember(form, "ApplyLocalization")
                 Assert.Equal(ResourceText("Language"), caption())
                 Assert.Equal("en-US", Globals._currentCultureInfo.Name)
+                Assert.Equal("en-US", AppText.ImageResources.Culture.Name)
                 Assert.Equal(LocalizationLanguages.ENGLISH, Globals.objGeneralSettings.CurrentLocalizationLanguage)
                 Assert.Equal("changed", fileMenu.Text)
 

@@ -94,6 +94,7 @@ Partial Public Class MainForm
             objRegKey.Flush()
 
         End If
+        objRegKey.Close()
     End Sub
 
     ''' <summary>
@@ -194,6 +195,8 @@ Partial Public Class MainForm
             ' DS does not allow us to switch to this culture
             System.Threading.Thread.CurrentThread.CurrentUICulture = oldCultureInfo
             System.Threading.Thread.CurrentThread.CurrentCulture = oldCultureInfo
+            AppText.ImageResources.Culture = oldCultureInfo
+            Globals.HelpMenu.UpdateLocale()
             DisplayMessage(Strings2.Message189(), Strings2.Language, MessageBoxButtons.OK, MessageBoxIcon.Warning _
                                             , MessageBoxDefaultButton.Button1)
 

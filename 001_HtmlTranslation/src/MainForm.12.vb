@@ -279,7 +279,9 @@ Partial Public Class MainForm
     Private Sub InitializeMainForm(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
         ' Ratio of the screen's horizontal DPI to the 96 DPI baseline. For example, 120 DPI gives
         ' 1.25 and 144 DPI gives 1.5.
-        _dpiScale = Me.CreateGraphics.DpiX / 96
+        Using dpiGraphics As Graphics = Me.CreateGraphics
+            _dpiScale = dpiGraphics.DpiX / 96
+        End Using
         'Create Delegate to be used to communicate with Main Thread.
         objDelegate_OpenProfile = New Delegate_OpenProfile(AddressOf OpenProfile)
         objDelegateProcessException = New Delegate_ProcessException(AddressOf HandleTranslationError)
@@ -764,7 +766,7 @@ Partial Public Class MainForm
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
     Private Sub HandleUpdateClick(ByVal sender As Object, ByVal e As EventArgs) Handles mnuView.Click
-        ' This handles a click on the View menu itself, so each click on that menu toggles the
+        ' mnuView is the Status Bar item of the Tools menu, so each click on it toggles the
         ' status bar.
         ShowOrHideStatusBar()
     End Sub

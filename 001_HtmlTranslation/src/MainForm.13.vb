@@ -184,6 +184,7 @@ Partial Public Class MainForm
                 ElseIf (o.KeyCode = Keys.Up) Then
                     cbxFromLanguage.SelectedIndex = cbxFromLanguage.SelectedIndex - 2
                 End If
+                o.Handled = True
 
             End If
         End If
@@ -261,6 +262,7 @@ Partial Public Class MainForm
                 ElseIf (o.KeyCode = Keys.Up) Then
                     cbxToLanguage.SelectedIndex = cbxToLanguage.SelectedIndex - 2
                 End If
+                o.Handled = True
 
             End If
         End If
@@ -638,6 +640,7 @@ Partial Public Class MainForm
             o.NewWidth = minimumColumnWidth
             ' Cancel stops the drag from going below the minimum width.
             o.Cancel = True
+            p_g_measureTextWidth.Dispose()
         Else
             If (Not IsNothing(p_g_measureTextWidth)) Then
                 p_g_measureTextWidth.Dispose()
@@ -907,7 +910,7 @@ Partial Public Class MainForm
             If o.KeyCode = Keys.Enter AndAlso o.Modifiers = Keys.Control Then
                 Dim input As String = cbxUrl.Text.Trim().ToString()
                 If Not input.StartsWith("http://") Then
-                    input = "http://" & input.Replace("http://", String.Empty).Replace("www.", String.Empty).Replace("www", String.Empty) & "www."
+                    input = "http://www." & input.Replace("http://", String.Empty).Replace("www.", String.Empty).Replace("www", String.Empty)
 
                 End If
                 cbxUrl.Text = input

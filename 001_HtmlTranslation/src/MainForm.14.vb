@@ -40,9 +40,10 @@ Partial Public Class MainForm
         ' Make sure that the value does not stray outside the valid range. 
         If e.MaximumProgress > 0 Then
             ' Progress is scaled to a percentage, e.g. 50 of 200 becomes 25. A value above the
-            ' bar's Maximum would throw, so it is skipped. The MaximumProgress > 0 check keeps the
-            ' division from yielding infinity, which CInt cannot convert.
-            If CInt((e.CurrentProgress * 100) / e.MaximumProgress) <= pbarFileProgress.Maximum Then
+            ' bar's Maximum or below 0 (the -1 sent when the download completes) would throw, so
+            ' it is skipped. The MaximumProgress > 0 check keeps the division from yielding
+            ' infinity, which CInt cannot convert.
+            If e.CurrentProgress >= 0 AndAlso CInt((e.CurrentProgress * 100) / e.MaximumProgress) <= pbarFileProgress.Maximum Then
                 pbarFileProgress.Value = CInt((e.CurrentProgress * 100) / e.MaximumProgress)
             End If
         End If
@@ -353,12 +354,17 @@ Partial Public Class MainForm
             AddFilesToList(files)
             AddHandler lvwConversion.ItemChecked, AddressOf OnItemChecked
         Catch ex As UnauthorizedAccessException
+            ' The error replaces the preparing text, so the completion starts no translation.
+            SetStatusText(ex.Message)
         Catch ex As IOException
+            SetStatusText(ex.Message)
         End Try
     End Sub
 
     Private Sub OnPrepareFilesCompleted(ByVal sender As Object, ByVal e As RunWorkerCompletedEventArgs) Handles AddFilesToKnowledgebaseBackgroundWorker.RunWorkerCompleted
         If e.Error IsNot Nothing Then
+            Globals.ShowErrorReport("MainForm", e.Error)
+            SetStatusText(String.Empty)
             Return
         End If
         ' Translation starts only if the status still shows the preparing message set in DoWork. A

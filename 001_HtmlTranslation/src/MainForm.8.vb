@@ -224,6 +224,7 @@ Partial Public Class MainForm
                         _lastShellResult = NativeInterop.DiskSpaceChecker.SHGetFileInfo(MainSourceFile.FullName, 0,
                            _shellFileInfo, Marshal.SizeOf(_shellFileInfo),
                            257)
+                        fileIcon = Nothing
                         If Not (_shellFileInfo.Handle = IntPtr.Zero) Then
                             fileIcon = System.Drawing.Icon.FromHandle(_shellFileInfo.Handle)
                         End If
@@ -285,11 +286,11 @@ Partial Public Class MainForm
 
 
                 Catch et As PathTooLongException
-                    ' In FilesAndFolder mode a too-long path ends the whole method, so the item
-                    ' count, selection, cursor and button updates after the loop are skipped. In
-                    ' other modes only this item is dropped.
+                    ' In FilesAndFolder mode a too-long path ends the loop, and the item count,
+                    ' selection, cursor and button updates after it still run. In other modes only
+                    ' this item is dropped.
                     If Me._translationType = TranslationType.FilesAndFolder Then
-                        Exit Sub
+                        Exit For
                     Else
                         Exit Try
                     End If
@@ -501,7 +502,10 @@ Partial Public Class MainForm
     Private Sub GetProgressMaximum(ByRef currentVal As Integer, ByVal bar As Progress.ProgressStage)
         If Me.InvokeRequired Then
             Dim d As New GetProgressMaximumDelegate(AddressOf GetProgressMaximum)
-            Me.Invoke(d, New Object() {currentVal, bar})
+            ' Invoke writes the ByRef result into its argument array, so it is read back from there.
+            Dim args As Object() = New Object() {currentVal, bar}
+            Me.Invoke(d, args)
+            currentVal = CInt(args(0))
         Else
             Select Case bar
                 Case Progress.ProgressStage.FileProgressBar
