@@ -53,6 +53,21 @@ Public Class DatabaseTests
     End Sub
 
     <Fact>
+    Public Sub EngineFindsTheTranslationItKeptForItsLanguagePair()
+        Dim engineType As Type = GetType(Languages.LanguageInfo).Assembly.GetType("HtmlTranslation.FileTranslator", True)
+        Dim source As New Languages.LanguageInfo()
+        source.Initialize(9001, "Testish", "tt", False, False)
+        Dim target As New Languages.LanguageInfo()
+        target.Initialize(9002, "Otherish", "ot", False, False)
+        Dim engine As Object = Activator.CreateInstance(engineType, source, target)
+        Dim flags As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+
+        engineType.GetMethod("SaveStoredTranslation", flags).Invoke(engine, New Object() {"Good morning", "Bonjour"})
+        Assert.Equal("Bonjour", engineType.GetMethod("FindStoredTranslation", flags).Invoke(engine, New Object() {"Good morning"}))
+        Assert.Equal("", engineType.GetMethod("FindStoredTranslation", flags).Invoke(engine, New Object() {"Good evening"}))
+    End Sub
+
+    <Fact>
     Public Sub TranslationHistoryIsInsertedSelectedCountedAndDeleted()
         Dim firstId As Long = TranslationHistory.AddTranslationHistory("/tmp/in/x.htm", "/tmp/out/x.htm")
         Dim secondId As Long = TranslationHistory.AddTranslationHistory("/tmp/in/y.htm", "/tmp/out/y.htm")
@@ -146,6 +161,9 @@ Public Class DatabaseTests
         Using connection As New FbConnection(DatabaseManager.ConnectionString())
             connection.Open()
             Using command As New FbCommand("DELETE FROM LANGUAGES WHERE ID IN (9001, 9002)", connection)
+                command.ExecuteNonQuery()
+            End Using
+            Using command As New FbCommand("DELETE FROM GOOGLETRANSLATIONS WHERE SYSTEMSOURCELANGUAGEID = 9001", connection)
                 command.ExecuteNonQuery()
             End Using
         End Using

@@ -245,6 +245,13 @@ Public Class EngineTests
     End Sub
 
     <Fact>
+    Public Sub EachSegmentEndsAtItsClosingMarkerEvenWhenItsOpeningHoldsTheSameLetters()
+        ' The closing "P0;" is looked for after the opening's first two characters.
+        Dim parts As ArrayList = CType(Invoke("SplitByMarkers", "<P0;Hello" & vbCrLf & "P0;<P1;Bye" & vbCrLf & "P1;"), ArrayList)
+        Assert.Equal(New Object() {"<P0;Hello" & vbCrLf & "P0;", "<P1;Bye" & vbCrLf & "P1;"}, parts.ToArray())
+    End Sub
+
+    <Fact>
     Public Sub AttributesAreWrittenThroughTheAttributeFormatWhichIsAHiddenString()
         Dim document As New HtmlAgilityPack.HtmlDocument()
         document.LoadHtml("<p title='Hello'>text</p>")
@@ -257,6 +264,19 @@ Public Class EngineTests
         made.SetAttributeValue("title", "Hello")
         hidden = Assert.Throws(Of NotSupportedException)(Sub() Invoke("WriteAttributes", made, New StringWriter()))
         Assert.Contains("12942", hidden.Message)
+    End Sub
+
+    <Fact>
+    Public Sub MetaContentAfterTheLanguageMarkerTakesTheTargetLanguageCode()
+        Dim document As New HtmlAgilityPack.HtmlDocument()
+        document.LoadHtml("<meta name='language' content='en'>")
+        Dim meta As HtmlAgilityPack.HtmlNode = document.DocumentNode.FirstChild
+        Dim written As New StringWriter()
+        written.Write("Page_Language_between_head_tags")
+        ' The attributes are then written, and their names pass a culture test on a hidden string.
+        Dim hidden As Exception = Assert.Throws(Of NotSupportedException)(Sub() Invoke("AnalyzeNode", meta, written, New ArrayList(), 0, New List(Of TranslationMemoryInfo), 0))
+        Assert.Contains("4320", hidden.Message)
+        Assert.Equal("fr", meta.GetAttributeValue("content", ""))
     End Sub
 
     <Fact>

@@ -186,13 +186,13 @@ Partial Friend Class FileTranslator
                     ff = p.IndexOf(b.SourceText)
                     WriteAttributeByMode(e, ff, o, PlaceholderStyle.Token)
                 End If
+                TranslationMemoryRepository.DeleteTranslation(b.Id)
             Else
                 Dim tempValue As String = b.TargetText
                 ' The stored target text is converted back before it is written into the
                 ' attribute.
                 tempValue = tempValue.Replace(StringLookup.GetString(12916), StringLookup.GetString(11568)).Replace(StringLookup.GetString(5194), StringLookup.GetString(12050)).Replace(StringLookup.GetString(5188), StringLookup.GetString(12062))
                 WriteAttributeValue(e, tempValue, o)
-                TranslationMemoryRepository.DeleteTranslation(b.Id)
             End If
         End If
 
@@ -451,6 +451,7 @@ Partial Friend Class FileTranslator
                     ff = p.IndexOf(D.SourceText)
                     WriteAttributeByMode(e, ff, o, PlaceholderStyle.Token)
                 End If
+                TranslationMemoryRepository.DeleteTranslation(D.Id)
             Else
 
                 'otherwise replace the Tokens in the main source string
@@ -463,7 +464,6 @@ Partial Friend Class FileTranslator
                     temp2 = String.Empty
                 End If
                 temp2 = String.Empty
-                TranslationMemoryRepository.DeleteTranslation(D.Id)
             End If
         End If
 

@@ -19,7 +19,7 @@ Partial Class FileTranslator
     Private Sub AnalyzeNode(ByVal CurrentNode As HtmlAgilityPack.HtmlNode, ByRef sw As IO.StringWriter, ByRef nodes As ArrayList, ByRef position As Integer, ByRef translationMemory As List(Of TranslationMemoryInfo), ByRef memoryIndex As Integer)
         If sw.ToString.Contains("Page_Language_between_head_tags") AndAlso CurrentNode.HasAttributes AndAlso CurrentNode.Name.ToLower.Equals("meta") Then
             Dim att As HtmlAgilityPack.HtmlAttribute
-            For Each att In CurrentNode.Attributes
+            For Each att In CurrentNode.Attributes.ToList()
                 If att.Name.Equals("content") Then
                     CurrentNode.Attributes.Remove(att)
                     If _targetLanguage.Code.Contains("zh") Then
@@ -162,8 +162,8 @@ Partial Class FileTranslator
 
     ''' <summary>
     ''' Splits the text into segments. Each segment reads its number after its first two characters
-    ''' and ends at the first "P&lt;n&gt;;" in the remaining text. The input must keep that shape,
-    ''' or Substring throws.
+    ''' and ends at the first "P&lt;n&gt;;" after those two characters. The input must keep that
+    ''' shape, or Substring throws.
     ''' </summary>
     Private Shared Function SplitByMarkers(ByVal nextPack As String) As ArrayList
         Dim posOfColon As Integer
@@ -173,7 +173,7 @@ Partial Class FileTranslator
             workerString2 = workerString2.Substring(2)
             Dim numberOfItem As String = workerString2.Substring(0, workerString2.IndexOf(";"))
             Dim itemDescription As String = "P" & numberOfItem & ";"
-            posOfColon = nextPack.IndexOf(itemDescription)
+            posOfColon = nextPack.IndexOf(itemDescription, 2)
             FinList.Add(nextPack.Substring(0, posOfColon + itemDescription.Length))
             nextPack = nextPack.Substring(posOfColon + itemDescription.Length)
             workerString2 = nextPack

@@ -162,13 +162,13 @@ Partial Friend Class FileTranslator
                 Dim parameter As DbParameter = providerFactory.CreateParameter()
                 parameter.ParameterName = "@SystemSourceLanguageID"
                 parameter.DbType = DbType.Int32
-                parameter.Value = _sourceLanguage
+                parameter.Value = _sourceLanguage.Id
                 command.Parameters.Add(parameter)
 
                 parameter = providerFactory.CreateParameter()
                 parameter.ParameterName = "@SystemTargetLanguageID"
                 parameter.DbType = DbType.Int32
-                parameter.Value = _targetLanguage
+                parameter.Value = _targetLanguage.Id
                 command.Parameters.Add(parameter)
 
                 parameter = providerFactory.CreateParameter()
@@ -210,13 +210,13 @@ Partial Friend Class FileTranslator
                 Dim parameter As DbParameter = providerFactory.CreateParameter()
                 parameter.ParameterName = "@SystemSourceLanguageID"
                 parameter.DbType = DbType.Int32
-                parameter.Value = _sourceLanguage
+                parameter.Value = _sourceLanguage.Id
                 command.Parameters.Add(parameter)
 
                 parameter = providerFactory.CreateParameter()
                 parameter.ParameterName = "@SystemTargetLanguageID"
                 parameter.DbType = DbType.Int32
-                parameter.Value = _targetLanguage
+                parameter.Value = _targetLanguage.Id
                 command.Parameters.Add(parameter)
 
                 parameter = providerFactory.CreateParameter()
@@ -258,13 +258,13 @@ Partial Friend Class FileTranslator
                 ' in the other two procedures.
                 parameter.ParameterName = StringLookup.SLMGMchPru(14230)
                 parameter.DbType = DbType.Int32
-                parameter.Value = _sourceLanguage
+                parameter.Value = _sourceLanguage.Id
                 command.Parameters.Add(parameter)
 
                 parameter = providerFactory.CreateParameter()
                 parameter.ParameterName = StringLookup.SLMGMchPru(14264)
                 parameter.DbType = DbType.Int32
-                parameter.Value = _targetLanguage
+                parameter.Value = _targetLanguage.Id
                 command.Parameters.Add(parameter)
 
                 parameter = providerFactory.CreateParameter()

@@ -150,6 +150,7 @@ Namespace HtmlTranslation
                     hhcFile.OriginalFileName = hhcfiles(0)
                     hhcFile.TranslatedFileName = Path.Combine(strTempChmOutputFolder, Path.GetFileName(hhcFile.OriginalFileName))
                     hhcFile.Status = TranslationStatus.Pending
+                    hhcFile.index = helpFile.index
                     lstFilesToTranslate.Add(hhcFile)
 
                 End If
@@ -162,6 +163,7 @@ Namespace HtmlTranslation
                     hhkfile.OriginalFileName = hhkfiles(0)
                     hhkfile.TranslatedFileName = Path.Combine(strTempChmOutputFolder, Path.GetFileName(hhkfiles(0)))
                     hhkfile.Status = TranslationStatus.Pending
+                    hhkfile.index = helpFile.index
                     lstFilesToTranslate.Add(hhkfile)
 
                 End If
@@ -454,7 +456,9 @@ Namespace HtmlTranslation
 
                         strFileName = dNode.GetAttributeValue(StringResources.StringLookup.GetString(8850), "")
 
-
+                        ' An entry with no matching page adds nothing, and a page listed again is
+                        ' not added a second time.
+                        iTempCounter = -1
                         For counter As Integer = 0 To lstTotranslate.Count - 1 Step 1
                             If String.Compare(strFileName, Path.GetFileName(lstTotranslate(counter).OriginalFileName), True) = 0 Then
                                 iTempCounter = counter
@@ -462,9 +466,10 @@ Namespace HtmlTranslation
                             End If
                         Next
 
+                        If iTempCounter = -1 Then Continue For
                         fileToTranslate = lstTotranslate(iTempCounter)
 
-                        lstTemp.Add(fileToTranslate)
+                        If Not lstTemp.Contains(fileToTranslate) Then lstTemp.Add(fileToTranslate)
                     Next
                 End If
             End If
@@ -569,7 +574,7 @@ Namespace HtmlTranslation
                     If Not IsNothing(worker) AndAlso worker.CancellationPending Then
                         Throw ex
                     End If
-                    If sourceFile.OriginalFileName.EndsWith(StringResources.StringLookup.GetString(15246), StringComparison.CurrentCultureIgnoreCase) And sourceFile.OriginalFileName.EndsWith(StringResources.StringLookup.GetString(15258), StringComparison.CurrentCultureIgnoreCase) Then
+                    If sourceFile.OriginalFileName.EndsWith(StringResources.StringLookup.GetString(15246), StringComparison.CurrentCultureIgnoreCase) Or sourceFile.OriginalFileName.EndsWith(StringResources.StringLookup.GetString(15258), StringComparison.CurrentCultureIgnoreCase) Then
                         CopyOriginalFile(sourceFile)
                     Else
                         ' Any other failure is queued in _folderFiles. TranslateFile retries it

@@ -232,6 +232,9 @@ Partial Friend Class FileTranslator
                         count = textsToTranslate.IndexOf(translation_From_Db.SourceText)
                         WriteNumberedPlaceholder(strEditor, count, blnTranslate, WriteMode.PlaceholderStyle.TranslationFound)
                     End If
+                    ' An entry queued again is deleted; its new translation is saved in its place.
+                    ' An entry written from memory is kept.
+                    TranslationMemoryRepository.DeleteTranslation(translation_From_Db.Id)
                 Else
                     'translated from local db 
                     Dim finalTxt = translation_From_Db.TargetText
@@ -244,9 +247,6 @@ Partial Friend Class FileTranslator
                     End If
                     WriteWithLineEnding(strEditor, finalTxt, blnTranslate)
                 End If
-                ' This runs for every memory hit, whether it was queued again or written from
-                ' memory.
-                TranslationMemoryRepository.DeleteTranslation(translation_From_Db.Id)
             End If
         Next
     End Sub
@@ -491,6 +491,8 @@ Partial Friend Class FileTranslator
                         Dim sourceIndex As Integer = textsToTranslate.IndexOf(translation_From_Db.SourceText)
                         WriteNumberedPlaceholder(strEditor, sourceIndex, blnTranslate, WriteMode.PlaceholderStyle.TranslationFound)
                     End If
+                    ' Here the entry is deleted only when it is queued again, as in TranslateSegments.
+                    TranslationMemoryRepository.DeleteTranslation(translation_From_Db.Id)
                 Else
                     'translated from local db 
                     Dim finalTxt = translation_From_Db.TargetText
@@ -500,8 +502,6 @@ Partial Friend Class FileTranslator
                         finalTxt = finalTxt.Replace(StringResources.StringLookup.SLMGMchPru(12916), StringResources.StringLookup.SLMGMchPru(11568)).Replace(StringResources.StringLookup.SLMGMchPru(5194), StringResources.StringLookup.SLMGMchPru(12050)).Replace(StringResources.StringLookup.SLMGMchPru(5188), StringResources.StringLookup.SLMGMchPru(12062))
                     End If
                     WriteWithLineEnding(strEditor, finalTxt, blnTranslate)
-                    ' Here the entry is deleted only when its stored target text has been written.
-                    TranslationMemoryRepository.DeleteTranslation(translation_From_Db.Id)
                 End If
             End If
         Next

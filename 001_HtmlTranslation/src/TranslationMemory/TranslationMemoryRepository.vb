@@ -582,6 +582,7 @@ Friend Class TranslationMemoryRepository
                 Try
                     translated = translator.Translate(objTranslationMemoryInfo.SourceText, objTranslationMemoryInfo.SourceLanguageId, objTranslationMemoryInfo.TargetLanguageId, StringEncryption.Decrypt("9bLHHm5qNCBl8BIjxZ9U+A=="))
                 Catch ex As Exception
+                    Globals.WriteLog("Error while getting translation" & ex.ToString())
                 End Try
             End If
 
@@ -592,9 +593,9 @@ Friend Class TranslationMemoryRepository
                     objTranslationMemoryInfo.TargetText = translated
                     objTranslationMemoryInfo.NextUpdateDate = TranslationMemoryRepository.ThirtyDaysFromNow()
                 End If
+                objTranslationMemoryInfo.LastUpdatedDate = Now.Date
+                TranslationMemoryRepository.UpdateTranslationText(objTranslationMemoryInfo)
             End If
-            objTranslationMemoryInfo.LastUpdatedDate = Now.Date
-            TranslationMemoryRepository.UpdateTranslationText(objTranslationMemoryInfo)
 
             If worker.CancellationPending Then
                 e.Cancel = True
