@@ -148,6 +148,60 @@ Public Class DialogsTests
     End Sub
 
     ''' <summary>
+    ''' The settings file holds the proxy password encrypted for the user, and reads it back; a
+    ''' file that still holds it in clear text reads as before.
+    ''' </summary>
+    <Fact>
+    Public Sub ProxyPasswordIsWrittenEncryptedAndReadBack()
+        Dim settings As New Settings("")
+        settings.CurrentProxySettings.Password = "Secret42"
+        Dim serializer As New Xml.Serialization.XmlSerializer(GetType(Settings))
+        Dim file As New IO.StringWriter()
+        serializer.Serialize(file, settings)
+        Assert.DoesNotContain("Secret42", file.ToString())
+        Dim read As Settings = DirectCast(serializer.Deserialize(New IO.StringReader(file.ToString())), Settings)
+        Assert.Equal("Secret42", read.CurrentProxySettings.Password)
+        Dim oldFile As String = Text.RegularExpressions.Regex.Replace(file.ToString(), "<ProtectedPassword>.*</ProtectedPassword>", "<Password>Secret42</Password>")
+        Assert.Equal("Secret42", DirectCast(serializer.Deserialize(New IO.StringReader(oldFile)), Settings).CurrentProxySettings.Password)
+    End Sub
+
+    ''' <summary>
+    ''' A symbol typed with a shifted digit key gives back the digits typed before it.
+    ''' </summary>
+    <Fact>
+    Public Sub NumberBoxTakesBackOnlyTheSymbolTyped()
+        Using form As New Form()
+            Dim box As New UtilityClasses.NumericTextBox()
+            form.Controls.Add(box)
+            form.Show()
+            box.Text = "12"
+            box.Text = "12*"
+            Assert.Equal("12", box.Text)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' Picking an entry while an earlier one is still selected asks for the entry picked only.
+    ''' </summary>
+    <Fact>
+    Public Sub HistoryListAsksToTranslateOnlyTheEntryPicked()
+        Dim asked As New List(Of String)
+        Using form As New HistoryForm()
+            AddHandler form.TranslateUrl, Sub(source, target, url) asked.Add(url)
+            form.Show()
+            Dim history As ListView = FindControl(Of ListView)(form, "lvwHistory")
+            history.Items.Clear()
+            history.Items.Add(New UtilityClasses.CustomHistoryListViewItem With {.Text = "http://localhost/a.html"})
+            history.Items.Add(New UtilityClasses.CustomHistoryListViewItem With {.Text = "http://localhost/b.html"})
+            history.Items(0).Selected = True
+            ' A click on the second entry leaves the first and selects the second.
+            history.Items(0).Selected = False
+            history.Items(1).Selected = True
+        End Using
+        Assert.Equal(New String() {"http://localhost/a.html", "http://localhost/b.html"}, asked.ToArray())
+    End Sub
+
+    ''' <summary>
     ''' Listing the memory of a pair stops at the hidden name of its stored procedure.
     ''' </summary>
     <Fact>

@@ -165,6 +165,12 @@ Public Class GlobalsTests
     End Function
 
     <Fact>
+    Public Sub NumberSortTakesAnEmptyCellAsZero()
+        Dim byNumber As New ListItemSorter(ListItemSorter.Sort_Type.Number, SortOrder.Ascending, 0)
+        Assert.True(byNumber.Compare(Row(""), Row("5 ms")) > 0)
+    End Sub
+
+    <Fact>
     Public Sub ListSortersOrderAsTheListsShowThem()
         ' ListItemSorter puts the higher text first when ascending, and rows lacking the column
         ' compare equal.

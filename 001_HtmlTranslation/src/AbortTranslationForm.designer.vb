@@ -9,6 +9,7 @@ Partial Class AbortTranslationForm
             If disposing AndAlso components IsNot Nothing Then
                 components.Dispose()
             End If
+            If disposing AndAlso m_SafePen IsNot Nothing Then m_SafePen.Dispose()
         Finally
             MyBase.Dispose(disposing)
         End Try

@@ -157,6 +157,8 @@ Public Class HistoryForm
     End Sub
 
     Private Sub lvwHistory_ItemSelectionChanged(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ListViewItemSelectionChangedEventArgs) Handles lvwHistory.ItemSelectionChanged
+        ' The entry left by a new selection raises this too; only the entry picked is translated.
+        If Not e.IsSelected Then Exit Sub
         ' DirectCast holds because GetHistory adds only CustomHistoryListViewItem entries.
         Dim item As CustomHistoryListViewItem = DirectCast(e.Item, CustomHistoryListViewItem)
         ' The list is hidden before TranslateUrl is raised, so it is already gone while handlers

@@ -2,8 +2,8 @@ Imports System.Xml.Serialization
 Imports System.IO
 
 ''' <summary>
-''' Holds the proxy connection details. Every public property, including Password, is written to the
-''' settings file when the enclosing Settings is serialized.
+''' Holds the proxy connection details. Every public property but Password is written to the
+''' settings file when the enclosing Settings is serialized; ProtectedPassword carries the password.
 ''' </summary>
 Public Structure ProxySettings
 
@@ -59,12 +59,29 @@ Public Structure ProxySettings
         End Set
     End Property
     Private m_proxyPassword As String
+    ''' <summary>
+    ''' Read from settings files that still hold it in clear text, but never written again.
+    ''' </summary>
     Public Property Password() As String
         Get
             Return Me.m_proxyPassword
         End Get
         Set(ByVal Value As String)
             Me.m_proxyPassword = Value
+        End Set
+    End Property
+    Public Function ShouldSerializePassword() As Boolean
+        Return False
+    End Function
+    ''' <summary>
+    ''' The password as the settings file holds it: encrypted for the current user (DPAPI), in base64.
+    ''' </summary>
+    Public Property ProtectedPassword() As String
+        Get
+            Return Convert.ToBase64String(Security.Cryptography.ProtectedData.Protect(Text.Encoding.UTF8.GetBytes(If(Me.m_proxyPassword, "")), Nothing, Security.Cryptography.DataProtectionScope.CurrentUser))
+        End Get
+        Set(ByVal Value As String)
+            Me.m_proxyPassword = Text.Encoding.UTF8.GetString(Security.Cryptography.ProtectedData.Unprotect(Convert.FromBase64String(Value), Nothing, Security.Cryptography.DataProtectionScope.CurrentUser))
         End Set
     End Property
     ''' <summary>
@@ -324,9 +341,9 @@ Partial Public Structure Settings
         Dim xmlFile As String = datastorePath & StringResources.StringLookup.ReadFromResourceString(1232)
         Dim xmlSerializer As New XmlSerializer(GetType(Settings))
         ' Creates the file or truncates an existing one.
-        Dim xmlTextWriter As New StreamWriter(xmlFile)
-        xmlSerializer.Serialize(xmlTextWriter, Me)
-        xmlTextWriter.Close()
+        Using xmlTextWriter As New StreamWriter(xmlFile)
+            xmlSerializer.Serialize(xmlTextWriter, Me)
+        End Using
     End Sub
     ''' <summary>
     ''' Maps 0 and 1 to the same resource strings that StringToConnectionType accepts. Any other

@@ -71,12 +71,11 @@ Public Structure Profile
         End Try
     End Function
     Public Sub WriteToXML()
-        Dim streamWriter As StreamWriter
         Dim serialization As New System.Xml.Serialization.XmlSerializer(GetType(Profile))
         ' Name is used as the file path, the same path ReadFromXml takes.
-        streamWriter = New StreamWriter(Me.Name)
-        serialization.Serialize(streamWriter, Me)
-        streamWriter.Close()
+        Using streamWriter As New StreamWriter(Me.Name)
+            serialization.Serialize(streamWriter, Me)
+        End Using
     End Sub
     ''' <summary>
     ''' A TranslationStatus value not listed below falls out of the Select and returns the default

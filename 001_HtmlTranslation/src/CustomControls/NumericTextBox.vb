@@ -21,8 +21,8 @@ Namespace UtilityClasses
 ''' </summary>
 Public Class NumericTextBox
     ''' <summary>
-    ''' Text saved at the last right-click, restored when the text becomes non-numeric. It starts
-    ''' empty.
+    ''' The last text that held digits only or nothing, saved on each change and at a right-click,
+    ''' restored when the text takes anything else. It starts empty.
     ''' </summary>
     Private sClipBoardText As String = ""
     Public Sub New()
@@ -72,7 +72,7 @@ Public Class NumericTextBox
                     e.SuppressKeyPress = True
                 ElseIf (e.KeyCode = Keys.V AndAlso e.Modifiers = Keys.Control) Then
                     ' IsNumeric also accepts signs and decimal points, so such pastes get through
-                    ' here and are checked again in TextChanged1.
+                    ' here and are checked again, for digits only, in TextChanged1.
                     If Not IsNumeric(RetrieveClipboardText()) Then
                         ttipForPort.Show(My.Resources.strClipBoardWarning, Me, 3, -70, 5000)
                         e.SuppressKeyPress = True
@@ -110,7 +110,7 @@ Public Class NumericTextBox
     Private Sub TextChanged1(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.TextChanged
         ' Empty text is allowed, so clearing the box is never reverted.
         If String.Compare(Me.Text, "", False, System.Globalization.CultureInfo.InvariantCulture) <> 0 Then
-            If Not IsNumeric(Me.Text) Then
+            If Me.Text Like "*[!0-9]*" Then
                 ttipForPort.RemoveAll()
                 ttipForPort.Show(My.Resources.strWrongKey, Me, 3, -70, 5000)
                 ' Setting Text raises TextChanged again with the restored value.
@@ -119,6 +119,7 @@ Public Class NumericTextBox
                 Me.SelectionStart = Me.Text.Length
             End If
         End If
+        sClipBoardText = Me.Text
     End Sub
     ''' <summary>
     ''' Returns an empty string when the clipboard holds no text.

@@ -192,11 +192,11 @@ Friend Class StartupApplication
         Else
             ShowErrorReport(String.Empty, e.Exception)
 
-            ' Any failure while sending the report is swallowed, including a missing inner
-            ' exception, so the process still exits.
+            ' Any failure while sending the report is swallowed, so the process still exits. With no
+            ' inner exception, no details are sent.
             Try
                 Dim objWebReferenceTranslator As WebReference.Translator = WebReferenceTranslatorProvider.CreateWebreferenceTranslator()
-                objWebReferenceTranslator.InsertError(e.Exception.Message, e.Exception.InnerException.ToString())
+                objWebReferenceTranslator.InsertError(e.Exception.Message, e.Exception.InnerException?.ToString())
             Catch ex As Exception
             End Try
 

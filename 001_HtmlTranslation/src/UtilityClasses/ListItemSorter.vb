@@ -61,11 +61,15 @@ Public Class ListItemSorter
                 'Compare as Number by reversing order - lowest number first
             Case (Sort_Type.Number)
                 'Remove the formatting first and
-                Dim ln1 As Integer = CInt(x1.SubItems(m_ColumnNumber).Text.Replace(My.Resources.strMS, ""))
-                ' CInt throws if the text is still not a number once strMS is removed.
-                Dim ln2 As Integer = CInt(x2.SubItems(m_ColumnNumber).Text.Replace(My.Resources.strMS, ""))
-                ' Never returns 0. For example, with Ascending, 5 against 3 gives -1, so larger
-                ' numbers come first, and equal numbers give 1.
+                Dim ln1 As Double
+                Dim ln2 As Double
+                ' A text that is still not a number once strMS is removed, or an empty cell, counts
+                ' as 0.
+                Double.TryParse(x1.SubItems(m_ColumnNumber).Text.Replace(My.Resources.strMS, ""), Globalization.NumberStyles.Number, Nothing, ln1)
+                Double.TryParse(x2.SubItems(m_ColumnNumber).Text.Replace(My.Resources.strMS, ""), Globalization.NumberStyles.Number, Nothing, ln2)
+                ' Equal numbers give 0. Otherwise, with Ascending, 5 against 3 gives -1, so larger
+                ' numbers come first.
+                If ln1 = ln2 Then Return 0
                 If ((m_SortOrder = SortOrder.Ascending)) Then
                     If ln1 > ln2 Then
                         Return -1
@@ -86,6 +90,7 @@ Public Class ListItemSorter
                 Dim b2 As Integer = CInt(x2.Checked)
 
 
+                If b1 = b2 Then Return 0
                 If ((m_SortOrder = SortOrder.Ascending)) Then
                     If b1 > b2 Then
                         Return -1

@@ -125,8 +125,8 @@ Public Class ListViewInt32Sort
         Dim yIsInt32 As Boolean = Int32.TryParse(y, NumberStyles.Number, CultureInfo.InvariantCulture, yInt32)
 
         If xIsInt32 AndAlso yIsInt32 Then
-            ' For example, 7 and 12 give -5, so 7 sorts first when ascending.
-            Return xInt32 - yInt32
+            ' For example, 7 against 12 gives -1, so 7 sorts first when ascending.
+            Return xInt32.CompareTo(yInt32)
         End If
 
         Return String.Compare(x, y, True, CultureInfo.CurrentCulture)
