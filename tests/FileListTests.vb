@@ -84,6 +84,19 @@ Public Class FileListTests
     End Sub
 
     ''' <summary>
+    ''' A Word file is renamed after the first dot of its own name; a dot in a folder name is no
+    ''' part of it. (The code added there is the output root's last folder after a "\", which
+    ''' Mono's paths lack, so only the part kept is compared.)
+    ''' </summary>
+    <Fact>
+    Public Sub WordFileIsRenamedInItsOwnNameUnderADottedFolder()
+        WriteFiles(Path.Combine("v1.2", "doc.docx"))
+        Using form As MainForm = CreateFileForm()
+            Assert.StartsWith(Slashed(InRoot("out", "v1.2", "fr", "doc.")), Slashed(CallMember(form, "BuildTranslatedFilePath", InRoot("v1.2"), InRoot("v1.2", "doc.docx"), MainForm.TranslatedFilePathType.Absolute)))
+        End Using
+    End Sub
+
+    ''' <summary>
     ''' Job C2. The folder's translatable files are listed as Pending, checked, with their targets;
     ''' the file count in the status bar is a hidden format (offset 7604).
     ''' </summary>
@@ -154,6 +167,8 @@ Public Class FileListTests
 
             Assert.Equal(ResourceText("ErrorCaption"), prompt())
             Assert.True(File.Exists(saved.Name))
+            ' The list is no longer frozen for the update (Mono keeps BeginUpdate in "updating").
+            Assert.False(CBool(GetType(ListView).GetField("updating", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(Part(Of ListView)(form, "lvwConversion"))))
             Assert.EndsWith(" - site", form.Text)
             Assert.Equal("French", toCombo.SelectedItem.ToString())
             Assert.Equal(InRoot("out"), Part(Of ToolStripStatusLabel)(form, "statusStripLblDestinationFolder").Text)
@@ -208,6 +223,22 @@ Public Class FileListTests
             CallMember(form, "SaveReport", report)
             Assert.Equal("""a.htm"",""fr\a.htm"",""Completed""", File.ReadAllLines(report)(0))
             Assert.Equal(4, File.ReadAllLines(report).Length)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' An output folder with a character that paths refuse (on Mono only NUL) fails its row with
+    ''' the reason, which a command-line run prints.
+    ''' </summary>
+    <Fact>
+    Public Sub OutputFolderWithAnIllegalCharacterFailsItsRowWithTheReason()
+        Using form As MainForm = CreateFileForm()
+            Dim row As TranslationListItems.TranslationListViewItem = NewRow(Part(Of ListView)(form, "lvwConversion"), "a.htm")
+            Dim args As Object() = {0, InRoot("a.htm"), InRoot("out") & ChrW(0), ""}
+            Assert.False(CBool(GetType(MainForm).GetMethod("PrepareOutputFolder", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(form, args)))
+            Assert.Equal(Globals.Status.OutputPathHasInvalidCharacters, row.GetFileStatus())
+            Assert.Equal(TranslationStatus.Failed, row.GetTranslationStatus())
+            Assert.Equal("Output path has invalid characters", args(3))
         End Using
     End Sub
 

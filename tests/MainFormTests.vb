@@ -104,6 +104,30 @@ Public Class MainFormTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' A recent-profiles list that is not well-formed XML is deleted at the start, and the menu
+    ''' starts empty.
+    ''' </summary>
+    <Fact>
+    Public Sub MalformedRecentProfilesListIsDeletedAndTheMenuStartsEmpty()
+        Dim list As String = Path.Combine(Globals.GetDataStorePath(), FileFormat.recentProfilesListFilename)
+        Dim previous As Byte() = If(File.Exists(list), File.ReadAllBytes(list), Nothing)
+        File.WriteAllText(list, "<RecentProfiles><Profile>a.xml</Profile>")
+        Try
+            Using form As MainForm = CreateForm()
+                CallMember(form, "LoadRecentProfiles")
+                Assert.False(File.Exists(list))
+                Assert.False(Part(Of ToolStripMenuItem)(form, "mnuRecentProfiles").Enabled)
+            End Using
+        Finally
+            If previous IsNot Nothing Then
+                File.WriteAllBytes(list, previous)
+            ElseIf File.Exists(list) Then
+                File.Delete(list)
+            End If
+        End Try
+    End Sub
+
     <Fact>
     Public Sub ARunLocksItsControlsAndOneWorkerServesBothJobs()
         Using form As MainForm = CreateForm()

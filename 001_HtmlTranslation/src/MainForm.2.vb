@@ -412,7 +412,7 @@ Partial Public Class MainForm
                         errorService.InsertError(e.Message, String.Empty)
                     End If
                 Catch ex As Exception
-                    Globals.WriteLog(StringResources.StringLookup.GetString(43518) & e.ToString())
+                    Globals.WriteLog(StringResources.StringLookup.GetString(43518) & ex.ToString())
                 End Try
                 Globals.ShowErrorReport("MainForm", e)
             End If

@@ -156,6 +156,7 @@ Partial Public Class MainForm
 
                 ' If the icon is not here.
                 If _fileIconList.Images.IndexOfKey(Path.GetExtension(currentFileInfo.SourceFile)) = -1 Then
+                    imageFetched = Nothing
                     _lastShellResult = NativeInterop.DiskSpaceChecker.SHGetFileInfo(currentFileInfo.SourceFile, 0, _shellFileInfo, Marshal.SizeOf(_shellFileInfo), 257)
                     If Not _shellFileInfo.Handle = IntPtr.Zero Then
                         imageFetched = Icon.FromHandle(_shellFileInfo.Handle)
@@ -284,6 +285,8 @@ Partial Public Class MainForm
             End If
 
         Catch ex As Exception
+            ' The list was frozen by BeginUpdate above; it repaints again before the message.
+            lvwConversion.EndUpdate()
             ' Any failure while building the list is treated as an unreadable profile, and the
             ' user is offered deletion of the profile file itself.
             If DisplayMessage(String.Format(Strings2.Message21(), profileFileName, Program.SiteTranslator), Strings2.ErrorCaption(), MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1) = Windows.Forms.DialogResult.Yes Then
@@ -388,8 +391,8 @@ Partial Public Class MainForm
                 Else
                     mnuRecentProfiles.Enabled = False
                 End If
-            Catch ex As IOException
-                ' An unreadable list file is deleted so the next start begins with an empty menu.
+            Catch ex As Exception When TypeOf ex Is IOException OrElse TypeOf ex Is System.Xml.XmlException
+                ' An unreadable or malformed list file is deleted so the next start begins with an empty menu.
                 File.Delete(fnRecentFilesPath)
                 mnuRecentProfiles.Enabled = False
             End Try

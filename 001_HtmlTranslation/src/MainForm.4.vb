@@ -473,8 +473,8 @@ Partial Public Class MainForm
             End If
 
         Catch ex As PathTooLongException
-            UpdateItemStatus2(itemIndex, TranslationStatus.Failed, Status.SourcePathTooLongException)
-            exceptionString = GetStatusMessage(Status.SourcePathTooLongException)
+            UpdateItemStatus2(itemIndex, TranslationStatus.Failed, Status.OutputPathTooLongException)
+            exceptionString = GetStatusMessage(Status.OutputPathTooLongException)
             Return False
         Catch ex As UnauthorizedAccessException
             UpdateItemStatus2(itemIndex, TranslationStatus.Failed, Status.OutputPathAccessDenied)
@@ -484,6 +484,9 @@ Partial Public Class MainForm
             If ex.Message.Contains(Constants.NOT_VALID_FORMATS) Then
                 UpdateItemStatus2(itemIndex, TranslationStatus.Failed, Status.URIFormatsNotSupported)
                 exceptionString = GetStatusMessage(Status.URIFormatsNotSupported)
+            ElseIf ex.Message.Contains(Constants.INVALID_FORMATS) Then
+                UpdateItemStatus2(itemIndex, TranslationStatus.Failed, Status.OutputPathHasInvalidCharacters)
+                exceptionString = GetStatusMessage(Status.OutputPathHasInvalidCharacters)
             End If
             Return False
         Catch ex As Exception

@@ -569,7 +569,7 @@ Partial Public Class MainForm
                     End If
                     Languages.Language.Add(tempLanguageInfo)
                     If IsNothing(Me._addedLanguagesForm) = False Then
-                        Me._addedLanguagesForm.lbxLanguages.Items.Add(tempLanguageInfo.Name)
+                        Me.ListAddedLanguage(tempLanguageInfo.Name)
                     End If
                 End If
             Next
@@ -597,7 +597,7 @@ Partial Public Class MainForm
                     tempLanguageInfo = langInfo
                     Globals.LanguageList.Remove(tempLanguageInfo)
                     If IsNothing(Me._addedLanguagesForm) = False Then
-                        Me._addedLanguagesForm.lbxLanguages.Items.Add(tempLanguageInfo.Name)
+                        Me.ListAddedLanguage(tempLanguageInfo.Name)
                     End If
                 Next
             End If
@@ -612,6 +612,18 @@ Partial Public Class MainForm
         End If
         Me.UpdateLanguagePairs()
 
+    End Sub
+
+    ''' <summary>
+    ''' Lists a language in the added-languages form. The sync also runs on worker threads, so the
+    ''' call is moved to the UI thread, where the form is still looked for.
+    ''' </summary>
+    Private Sub ListAddedLanguage(ByVal languageName As String)
+        If Me.InvokeRequired Then
+            Me.Invoke(New Action(Of String)(AddressOf ListAddedLanguage), languageName)
+        ElseIf IsNothing(Me._addedLanguagesForm) = False Then
+            Me._addedLanguagesForm.lbxLanguages.Items.Add(languageName)
+        End If
     End Sub
     Private Sub OnLoadLanguagesCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles _backgroundWorker.RunWorkerCompleted
         If e.Error IsNot Nothing Then

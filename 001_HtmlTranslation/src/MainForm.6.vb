@@ -108,7 +108,8 @@ Partial Public Class MainForm
                     ' The pause gives the started window time to take focus. SendWait types into
                     ' whichever window has focus at that moment.
                     Thread.Sleep(500)
-                    SendKeys.SendWait(objFileInfo.Name)
+                    ' Braces make SendKeys type its command characters (+ ^ % ~ ( ) { } [ ]) as they are.
+                    SendKeys.SendWait(System.Text.RegularExpressions.Regex.Replace(objFileInfo.Name, "[+^%~(){}\[\]]", "{$0}"))
                 Catch ex As Exception
                     ' The new exception keeps the original message, so the outer handler's message
                     ' comparison still matches.

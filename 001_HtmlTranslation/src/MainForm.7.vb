@@ -445,10 +445,10 @@ Partial Public Class MainForm
                 translatedFilePath = translatedFilePath.Substring(0, translatedFilePath.Length - 1)
             End If
 
-            ' Keeps everything up to and including the first dot in the whole path, then adds the
+            ' Keeps everything up to and including the first dot of the file name, then adds the
             ' last folder name of the output root. Example: "D:\out\fr\doc.docx" with root
             ' "D:\out\fr" becomes "D:\out\fr\doc.fr.docx".
-            temptargetFile = (TargetFileName.Substring(0, TargetFileName.IndexOf(".") + 1) + _
+            temptargetFile = (TargetFileName.Substring(0, TargetFileName.IndexOf(".", TargetFileName.LastIndexOf("\") + 1) + 1) + _
                             translatedFilePath.Substring(translatedFilePath.LastIndexOf("\") + 1) + _
                             ".docx")
 
