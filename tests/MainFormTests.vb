@@ -217,6 +217,50 @@ Public Class MainFormTests
     End Sub
 
     ''' <summary>
+    ''' A language sync on a worker thread, as a translation run starts one, lists a language the
+    ''' service no longer serves in the added-languages form on the form's own thread.
+    ''' </summary>
+    <Fact>
+    Public Sub LanguagesSyncedOnAWorkerAreListedOnTheFormThread()
+        Dim clientDatabase As String = Path.Combine(Globals.GetDataStorePath(), STR_CLIENTDB_NAME)
+        If Not File.Exists(clientDatabase) Then
+            MainForm.UpdateClientDB(clientDatabase, Path.Combine(AppDomain.CurrentDomain.BaseDirectory, STR_WORKINGDB_NAME), False)
+        End If
+        Dim previous As New List(Of Languages.LanguageInfo)(Globals.LanguageList)
+        Globals.LanguageList.Clear()
+        For Each served As WebReference.SupportedLanguage In WebReferenceTranslatorProvider.CreateWebreferenceTranslator().GetTranslatableLanguages(String.Empty)
+            Dim language As New Languages.LanguageInfo
+            language.Initialize(served.Id, served.Name, served.Code, served.IsPurchased, served.IsExpired)
+            Globals.LanguageList.Add(language)
+        Next
+        Globals.LanguageList.Add(NewLanguage(9013, "Testish", "tt"))
+        Try
+            Using form As MainForm = CreateForm()
+                Using added As New DisplayAddedLanguagesForm()
+                    SetField(form, "_addedLanguagesForm", added)
+                    Assert.NotEqual(IntPtr.Zero, form.Handle)
+                    Assert.NotEqual(IntPtr.Zero, added.lbxLanguages.Handle)
+                    ' The list box formats an item for display on the thread that adds it.
+                    Dim addingThreads As New List(Of Integer)
+                    AddHandler added.lbxLanguages.Format, Sub() addingThreads.Add(Threading.Thread.CurrentThread.ManagedThreadId)
+                    Dim sync As Task = Task.Run(Sub() CallMember(form, "SyncLanguagesFromService"))
+                    While Not sync.IsCompleted
+                        Application.DoEvents()
+                    End While
+                    sync.Wait()
+                    Assert.Equal("Testish", added.lbxLanguages.Items.Cast(Of String)().Single())
+                    Dim formThread As Integer = Threading.Thread.CurrentThread.ManagedThreadId
+                    Assert.NotEmpty(addingThreads)
+                    Assert.All(addingThreads, Sub(id) Assert.Equal(formThread, id))
+                End Using
+            End Using
+        Finally
+            Globals.LanguageList.Clear()
+            Globals.LanguageList.AddRange(previous)
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' Job K3. No texts are written for German, so the vendor check refuses it: the warning is
     ''' shown and the culture and setting roll back. English is taken, and the controls' texts and
     ''' tooltips are read again from the resources.
