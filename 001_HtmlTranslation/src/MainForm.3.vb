@@ -392,7 +392,8 @@ Partial Public Class MainForm
                     mnuRecentProfiles.Enabled = False
                 End If
             Catch ex As Exception When TypeOf ex Is IOException OrElse TypeOf ex Is System.Xml.XmlException
-                ' An unreadable or malformed list file is deleted so the next start begins with an empty menu.
+                ' An unreadable or malformed list file is deleted so the next start begins with an
+                ' empty menu.
                 File.Delete(fnRecentFilesPath)
                 mnuRecentProfiles.Enabled = False
             End Try
