@@ -13,10 +13,7 @@ Public Class DatabaseTests
     Private Shared ReadOnly ScriptPath As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, STR_WORKINGDB_NAME)
 
     Public Sub New()
-        Dim clientDatabase As String = Path.Combine(Globals.GetDataStorePath(), STR_CLIENTDB_NAME)
-        If Not File.Exists(clientDatabase) Then
-            MainForm.UpdateClientDB(clientDatabase, ScriptPath, False)
-        End If
+        EnsureClientDatabase()
         UrlTranslation.DeleteBrowsingHistory()
         UrlTranslation.DeleteFileUrlMappings()
         TranslationHistory.DeleteTranslatedFileHistory()

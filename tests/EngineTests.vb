@@ -55,6 +55,23 @@ Public Class EngineTests
         Return fileName
     End Function
 
+    ''' <summary>
+    ''' An engine for the files and folder job, with its FileStarted event recorded.
+    ''' </summary>
+    Private Sub UseFileEngine(ByVal input As Globals.TranslationInputForFileFolder)
+        _engine = Activator.CreateInstance(EngineType, input)
+        Dim fileStarted As EventInfo = EngineType.GetEvent("FileStarted")
+        fileStarted.AddEventHandler(_engine, [Delegate].CreateDelegate(fileStarted.EventHandlerType, Me, "RecordStatus"))
+    End Sub
+
+    ''' <summary>
+    ''' Puts a file in the engine's list as a failed first try queues it.
+    ''' </summary>
+    Private Sub QueueForRetry(ByVal originalFileName As String, ByVal translatedName As String)
+        Dim queued As New FileToTranslate With {.OriginalFileName = originalFileName, .TranslatedFileName = InFolder("out", translatedName), .Status = TranslationStatus.RetryPending}
+        CType(EngineType.GetField("filesList", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(_engine), List(Of FileToTranslate)).Add(queued)
+    End Sub
+
     <Fact>
     Public Sub CompiledHelpIsExtractedAndRebuiltAndItsTopicNamesStopAtAHiddenString()
         Dim pageA As String = "<html><body><p>First page</p></body></html>"
@@ -95,14 +112,11 @@ Public Class EngineTests
     Public Sub RetryPassGivesAQueuedFileOneMoreTryAndThenFailsIt()
         Dim input As New Globals.TranslationInputForFileFolder()
         input.ActiveProfile = New Profile_Old()
-        _engine = Activator.CreateInstance(EngineType, input)
-        Dim fileStarted As EventInfo = EngineType.GetEvent("FileStarted")
-        fileStarted.AddEventHandler(_engine, [Delegate].CreateDelegate(fileStarted.EventHandlerType, Me, "RecordStatus"))
+        UseFileEngine(input)
         Assert.False(CBool(Invoke("HasRetryPending")))
 
         ' A file queued by a failed first try. Its language detection stops at a hidden string.
-        Dim queued As New FileToTranslate With {.OriginalFileName = WriteFile("a.htm", "<html><body><p>Hello</p></body></html>"), .TranslatedFileName = InFolder("out", "a.htm"), .Status = TranslationStatus.RetryPending}
-        CType(EngineType.GetField("filesList", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(_engine), List(Of FileToTranslate)).Add(queued)
+        QueueForRetry(WriteFile("a.htm", "<html><body><p>Hello</p></body></html>"), "a.htm")
         Assert.True(CBool(Invoke("HasRetryPending")))
         Invoke("TranslateFiles", Nothing, Nothing)
         Assert.Equal(New TranslationStatus() {TranslationStatus.Translating, TranslationStatus.RetryPending, TranslationStatus.Translating, TranslationStatus.Failed}, _statuses.ToArray())
@@ -113,13 +127,10 @@ Public Class EngineTests
     Public Sub QueuedFileWhoseOriginalIsGoneIsRetriedAndThenFailed()
         Dim input As New Globals.TranslationInputForFileFolder()
         input.ActiveProfile = New Profile_Old()
-        _engine = Activator.CreateInstance(EngineType, input)
-        Dim fileStarted As EventInfo = EngineType.GetEvent("FileStarted")
-        fileStarted.AddEventHandler(_engine, [Delegate].CreateDelegate(fileStarted.EventHandlerType, Me, "RecordStatus"))
+        UseFileEngine(input)
 
         ' The file was removed after it was listed: reading it is an IO error like any other failure.
-        Dim queued As New FileToTranslate With {.OriginalFileName = InFolder("gone.htm"), .TranslatedFileName = InFolder("out", "gone.htm"), .Status = TranslationStatus.RetryPending}
-        CType(EngineType.GetField("filesList", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(_engine), List(Of FileToTranslate)).Add(queued)
+        QueueForRetry(InFolder("gone.htm"), "gone.htm")
         Invoke("TranslateFiles", Nothing, Nothing)
         Assert.Equal(New TranslationStatus() {TranslationStatus.Translating, TranslationStatus.RetryPending, TranslationStatus.Translating, TranslationStatus.Failed}, _statuses.ToArray())
         Assert.False(CBool(Invoke("HasRetryPending")))
@@ -131,17 +142,13 @@ Public Class EngineTests
     ''' </summary>
     <Fact>
     Public Sub QueuedFileCopiedForItsDetectionOutcomeIsNotTakenUpAgain()
-        Dim clientDatabase As String = Path.Combine(Globals.GetDataStorePath(), STR_CLIENTDB_NAME)
-        If Not File.Exists(clientDatabase) Then MainForm.UpdateClientDB(clientDatabase, Path.Combine(AppDomain.CurrentDomain.BaseDirectory, STR_WORKINGDB_NAME), False)
+        EnsureClientDatabase()
         Dim input As New Globals.TranslationInputForFileFolder()
         input.ActiveProfile = New Profile_Old()
-        _engine = Activator.CreateInstance(EngineType, input)
-        Dim fileStarted As EventInfo = EngineType.GetEvent("FileStarted")
-        fileStarted.AddEventHandler(_engine, [Delegate].CreateDelegate(fileStarted.EventHandlerType, Me, "RecordStatus"))
+        UseFileEngine(input)
 
         Dim page As String = WriteFile(Path.Combine("cshtml", "qz.htm"), "<!-- GlobalLanguage = qz -->")
-        Dim queued As New FileToTranslate With {.OriginalFileName = page, .TranslatedFileName = InFolder("out", "qz.htm"), .Status = TranslationStatus.RetryPending}
-        CType(EngineType.GetField("filesList", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(_engine), List(Of FileToTranslate)).Add(queued)
+        QueueForRetry(page, "qz.htm")
         Invoke("TranslateFiles", Nothing, Nothing)
         Assert.Equal(New TranslationStatus() {TranslationStatus.Translating, TranslationStatus.LanguageNotSupported}, _statuses.ToArray())
         Assert.False(CBool(Invoke("HasRetryPending")))
@@ -163,15 +170,12 @@ Public Class EngineTests
     ''' </summary>
     <Fact>
     Public Sub EachDetectionOutcomeAndOverwriteAnswerGivesItsStatus()
-        Dim clientDatabase As String = Path.Combine(Globals.GetDataStorePath(), STR_CLIENTDB_NAME)
-        If Not File.Exists(clientDatabase) Then MainForm.UpdateClientDB(clientDatabase, Path.Combine(AppDomain.CurrentDomain.BaseDirectory, STR_WORKINGDB_NAME), False)
+        EnsureClientDatabase()
         Dim input As New Globals.TranslationInputForFileFolder()
         input.ActiveProfile = New Profile_Old()
         input.FromLanguageInfo.Name = "Qy"
         input.ToLanguageInfo.Name = "Qx"
-        _engine = Activator.CreateInstance(EngineType, input)
-        Dim fileStarted As EventInfo = EngineType.GetEvent("FileStarted")
-        fileStarted.AddEventHandler(_engine, [Delegate].CreateDelegate(fileStarted.EventHandlerType, Me, "RecordStatus"))
+        UseFileEngine(input)
         Dim statusChanged As EventInfo = EngineType.GetEvent("StatusChanged")
         statusChanged.AddEventHandler(_engine, [Delegate].CreateDelegate(statusChanged.EventHandlerType, Me, "AnswerPrompt"))
         Dim translate As MethodInfo = EngineType.GetMethod("TranslateFile", BindingFlags.NonPublic Or BindingFlags.Instance, Nothing, New Type() {GetType(Integer), GetType(FileToTranslate), GetType(ComponentModel.BackgroundWorker), GetType(ComponentModel.DoWorkEventArgs)}, Nothing)
@@ -205,8 +209,7 @@ Public Class EngineTests
     ''' </summary>
     <Fact>
     Public Sub PageUnderCshtmlPathThatNamesNoLanguageIsDetectedFromItsText()
-        Dim clientDatabase As String = Path.Combine(Globals.GetDataStorePath(), STR_CLIENTDB_NAME)
-        If Not File.Exists(clientDatabase) Then MainForm.UpdateClientDB(clientDatabase, Path.Combine(AppDomain.CurrentDomain.BaseDirectory, STR_WORKINGDB_NAME), False)
+        EnsureClientDatabase()
         Dim page As String = WriteFile(Path.Combine("cshtml", "menu.htm"), "<!-- Menu -->")
         Assert.Equal(FileResult.Failure, CType(Invoke("DetectTranslationOutcome", page, 0), FileResult))
     End Sub
@@ -217,8 +220,7 @@ Public Class EngineTests
     ''' </summary>
     <Fact>
     Public Sub TextOfNoKnownLanguageIsDetectedAsNoLanguage()
-        Dim clientDatabase As String = Path.Combine(Globals.GetDataStorePath(), STR_CLIENTDB_NAME)
-        If Not File.Exists(clientDatabase) Then MainForm.UpdateClientDB(clientDatabase, Path.Combine(AppDomain.CurrentDomain.BaseDirectory, STR_WORKINGDB_NAME), False)
+        EnsureClientDatabase()
         Assert.Equal(String.Empty, Invoke("DetectLanguage", "1, 2, 3", False, False))
     End Sub
 

@@ -70,6 +70,16 @@ Friend Module MainFormParts
         Return Function() caption
     End Function
 
+    ''' <summary>
+    ''' Creates the client database from the shipped script on the first run, as the program does.
+    ''' </summary>
+    Friend Sub EnsureClientDatabase()
+        Dim clientDatabase As String = IO.Path.Combine(Globals.GetDataStorePath(), STR_CLIENTDB_NAME)
+        If Not IO.File.Exists(clientDatabase) Then
+            MainForm.UpdateClientDB(clientDatabase, IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, STR_WORKINGDB_NAME), False)
+        End If
+    End Sub
+
     Friend Function NewLanguage(ByVal id As Integer, ByVal name As String, ByVal code As String) As Languages.LanguageInfo
         Dim language As New Languages.LanguageInfo
         language.Initialize(id, name, code, True, False)

@@ -181,10 +181,7 @@ Public Class MainFormTests
     ''' </summary>
     <Fact>
     Public Sub LanguagesAreLoadedFromTheLocalDatabaseIntoBothBoxes()
-        Dim clientDatabase As String = Path.Combine(Globals.GetDataStorePath(), STR_CLIENTDB_NAME)
-        If Not File.Exists(clientDatabase) Then
-            MainForm.UpdateClientDB(clientDatabase, Path.Combine(AppDomain.CurrentDomain.BaseDirectory, STR_WORKINGDB_NAME), False)
-        End If
+        EnsureClientDatabase()
         Dim stored As New Languages.LanguageInfo
         stored.Initialize(9011, "English", "en", False, False)
         Languages.Language.Add(stored)
@@ -222,10 +219,7 @@ Public Class MainFormTests
     ''' </summary>
     <Fact>
     Public Sub LanguagesSyncedOnAWorkerAreListedOnTheFormThread()
-        Dim clientDatabase As String = Path.Combine(Globals.GetDataStorePath(), STR_CLIENTDB_NAME)
-        If Not File.Exists(clientDatabase) Then
-            MainForm.UpdateClientDB(clientDatabase, Path.Combine(AppDomain.CurrentDomain.BaseDirectory, STR_WORKINGDB_NAME), False)
-        End If
+        EnsureClientDatabase()
         Dim previous As New List(Of Languages.LanguageInfo)(Globals.LanguageList)
         Globals.LanguageList.Clear()
         For Each served As WebReference.SupportedLanguage In WebReferenceTranslatorProvider.CreateWebreferenceTranslator().GetTranslatableLanguages(String.Empty)
