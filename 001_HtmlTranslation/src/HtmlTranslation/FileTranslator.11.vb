@@ -47,19 +47,19 @@ Partial Class FileTranslator
                 Dim attTrans As String = ""
                 'Check if it is a meta node. In that case, translate contents="..."
                 If String.Compare(CurrentNode.Name, "meta", True, Globalization.CultureInfo.InvariantCulture) = 0 AndAlso String.Compare(att.Name, "content", True) = 0 Then
-                    Dim posOfKeyWordsInAtt As Integer = att.Value.IndexOf(ItTmArg.Resources.PRODUCT_KEYWORDS)
+                    Dim posOfKeyWordsInAtt As Integer = att.Value.IndexOf(TranslationTexts.Resources.PRODUCT_KEYWORDS)
                     ' Meta content that contains the product keywords is not translated. It is cut
                     ' off right after the keywords, so any text that followed them is dropped.
                     If (posOfKeyWordsInAtt <> -1) Then
                         Dim substr As String = att.Value.Substring(0, posOfKeyWordsInAtt)
-                        substr = substr + ItTmArg.Resources.PRODUCT_KEYWORDS
+                        substr = substr + TranslationTexts.Resources.PRODUCT_KEYWORDS
                         attTrans = FormatAttributeWithValue(att, substr)
                     Else
                         attTrans = GetAttributeAsString(att)
                     End If
-                ElseIf String.Compare(CurrentNode.Name, "a", True, Globalization.CultureInfo.InvariantCulture) = 0 AndAlso String.Compare(EncodeForCurrentCulture(att.Name), ItTmArg.Resources.ALT_ATT, True, Globalization.CultureInfo.InvariantCulture) = 0 Then
-                    attTrans = FormatAttributeWithValue(att, ItTmArg.Resources.PRODUCT_KEYWORDS)
-                ElseIf String.Compare(EncodeForCurrentCulture(att.Name), ItTmArg.Resources.ALT_ATT, True, Globalization.CultureInfo.InvariantCulture) = 0 AndAlso (att.Value <> "") Then
+                ElseIf String.Compare(CurrentNode.Name, "a", True, Globalization.CultureInfo.InvariantCulture) = 0 AndAlso String.Compare(EncodeForCurrentCulture(att.Name), TranslationTexts.Resources.ALT_ATT, True, Globalization.CultureInfo.InvariantCulture) = 0 Then
+                    attTrans = FormatAttributeWithValue(att, TranslationTexts.Resources.PRODUCT_KEYWORDS)
+                ElseIf String.Compare(EncodeForCurrentCulture(att.Name), TranslationTexts.Resources.ALT_ATT, True, Globalization.CultureInfo.InvariantCulture) = 0 AndAlso (att.Value <> "") Then
                     WriteAttribute(att, sw, nodes, position, translationMemory, memoryIndex)
                 ElseIf _translationType = TranslationType.Url Then
                     If _isRunning Then
@@ -93,7 +93,7 @@ Partial Class FileTranslator
 
             Next
             ' The keywords meta tag is written straight after the head element's attributes.
-            If String.Compare(CurrentNode.Name.ToLower(), "head", True, Globalization.CultureInfo.InvariantCulture) = 0 Then sw.Write("<META NAME=""keywords"" CONTENT = """ + ItTmArg.Resources.PRODUCT_KEYWORDS + """ >")
+            If String.Compare(CurrentNode.Name.ToLower(), "head", True, Globalization.CultureInfo.InvariantCulture) = 0 Then sw.Write("<META NAME=""keywords"" CONTENT = """ + TranslationTexts.Resources.PRODUCT_KEYWORDS + """ >")
         End If
 
     End Sub
@@ -226,7 +226,7 @@ Partial Class FileTranslator
     ''' Returns the name built from the current counter and only then increments it.
     ''' </summary>
     Private Function NextTranslateUrlFileName() As String
-        Dim fName As String = String.Format(ItTmArg.Resources.TOOLS_FILE_FORMAT, "translate_url", translateUrlFileCount, ItTmArg.Resources.HTML_EXT)
+        Dim fName As String = String.Format(TranslationTexts.Resources.TOOLS_FILE_FORMAT, "translate_url", translateUrlFileCount, TranslationTexts.Resources.HTML_EXT)
         translateUrlFileCount += 1
         Return fName
     End Function
@@ -259,7 +259,7 @@ Partial Class FileTranslator
         Contents = Contents.Replace("û".ToLower().Trim(), Environment.NewLine)
 
         If ChmTranslation Then
-            Contents = Contents.Replace("&lt;""", "<META NAME=""keywords"" CONTENT = """ + ItTmArg.Resources.PRODUCT_KEYWORDS + """ >")
+            Contents = Contents.Replace("&lt;""", "<META NAME=""keywords"" CONTENT = """ + TranslationTexts.Resources.PRODUCT_KEYWORDS + """ >")
         End If
 
         ' Protected segments are restored after the replacements above, so their contents are not
@@ -282,7 +282,7 @@ Partial Class FileTranslator
             Throw ioex
         End Try
         _isRunning = False
-        WriteLog(ItTmArg.Resources.TRANSLATION_COMPLEATE)
+        WriteLog(TranslationTexts.Resources.TRANSLATION_COMPLEATE)
     End Sub
 
     ''' <summary>

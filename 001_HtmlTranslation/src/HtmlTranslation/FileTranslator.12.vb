@@ -27,13 +27,13 @@ Partial Friend Class FileTranslator
             ' TrimStart, TrimEnd and Trim with an empty Char array strip white space, so this
             ' chain also catches Crlf with its padding removed on one or both sides. The full form
             ' is replaced first so a padded occurrence is not left with stray spaces.
-            originalTextArray(index) = originalTextArray(index).ToString.Replace(Crlf, StringLookup.SLMGMchPru(8920)).Replace(Crlf.TrimStart(New Char() {}), StringLookup.SLMGMchPru(8920)).Replace(Crlf.TrimEnd(New Char() {}), StringLookup.SLMGMchPru(8920)).Replace(Crlf.Trim, StringLookup.SLMGMchPru(8920))
-            translatedTextArray(index) = translatedTextArray(index).ToString.Replace(Crlf, StringLookup.SLMGMchPru(8920)).Replace(Crlf.TrimStart(New Char() {}), StringLookup.SLMGMchPru(8920)).Replace(Crlf.TrimEnd(New Char() {}), StringLookup.SLMGMchPru(8920)).Replace(Crlf.Trim, StringLookup.SLMGMchPru(8920))
+            originalTextArray(index) = originalTextArray(index).ToString.Replace(Crlf, StringLookup.GetString(8920)).Replace(Crlf.TrimStart(New Char() {}), StringLookup.GetString(8920)).Replace(Crlf.TrimEnd(New Char() {}), StringLookup.GetString(8920)).Replace(Crlf.Trim, StringLookup.GetString(8920))
+            translatedTextArray(index) = translatedTextArray(index).ToString.Replace(Crlf, StringLookup.GetString(8920)).Replace(Crlf.TrimStart(New Char() {}), StringLookup.GetString(8920)).Replace(Crlf.TrimEnd(New Char() {}), StringLookup.GetString(8920)).Replace(Crlf.Trim, StringLookup.GetString(8920))
 
             ' String.Replace is case-sensitive, so the lower-case spelling of Crlf needs its own
             ' pass.
-            originalTextArray(index) = originalTextArray(index).ToString.Replace(Crlf.ToLower, StringLookup.SLMGMchPru(8920)).Replace(Crlf.ToLower.TrimStart(New Char() {}), StringLookup.SLMGMchPru(8920)).Replace(Crlf.ToLower.TrimEnd(New Char() {}), StringLookup.SLMGMchPru(8920)).Replace(Crlf.ToLower.Trim, StringLookup.SLMGMchPru(8920))
-            translatedTextArray(index) = translatedTextArray(index).ToString.Replace(Crlf.ToLower, StringLookup.SLMGMchPru(8920)).Replace(Crlf.ToLower.TrimStart(New Char() {}), StringLookup.SLMGMchPru(8920)).Replace(Crlf.ToLower.TrimEnd(New Char() {}), StringLookup.SLMGMchPru(8920)).Replace(Crlf.ToLower.Trim, StringLookup.SLMGMchPru(8920))
+            originalTextArray(index) = originalTextArray(index).ToString.Replace(Crlf.ToLower, StringLookup.GetString(8920)).Replace(Crlf.ToLower.TrimStart(New Char() {}), StringLookup.GetString(8920)).Replace(Crlf.ToLower.TrimEnd(New Char() {}), StringLookup.GetString(8920)).Replace(Crlf.ToLower.Trim, StringLookup.GetString(8920))
+            translatedTextArray(index) = translatedTextArray(index).ToString.Replace(Crlf.ToLower, StringLookup.GetString(8920)).Replace(Crlf.ToLower.TrimStart(New Char() {}), StringLookup.GetString(8920)).Replace(Crlf.ToLower.TrimEnd(New Char() {}), StringLookup.GetString(8920)).Replace(Crlf.ToLower.Trim, StringLookup.GetString(8920))
 
             ' This runs after the Crlf passes. slashCrlf forms become real line breaks, while Crlf
             ' forms have already become the lookup token.
@@ -87,14 +87,14 @@ Partial Friend Class FileTranslator
 
                 ' This uses lookup entry 8952, where AddTranslationUnits uses 8920, so the two
                 ' methods can store different tokens for Crlf.
-                memoryInfo.SourceText = memoryInfo.SourceText.Replace(Crlf, StringLookup.SLMGMchPru(8952)).Replace(Crlf.TrimStart(New Char() {}), StringLookup.SLMGMchPru(8952)).Replace(Crlf.TrimEnd(New Char() {}), StringLookup.SLMGMchPru(8952)).Replace(Crlf.Trim, StringLookup.SLMGMchPru(8952))
-                memoryInfo.SourceText = memoryInfo.SourceText.Replace(Crlf.ToLower, StringLookup.SLMGMchPru(8952)).Replace(Crlf.ToLower.TrimStart(New Char() {}), StringLookup.SLMGMchPru(8952)).Replace(Crlf.ToLower.TrimEnd(New Char() {}), StringLookup.SLMGMchPru(8952)).Replace(Crlf.ToLower.Trim, StringLookup.SLMGMchPru(8952))
+                memoryInfo.SourceText = memoryInfo.SourceText.Replace(Crlf, StringLookup.GetString(8952)).Replace(Crlf.TrimStart(New Char() {}), StringLookup.GetString(8952)).Replace(Crlf.TrimEnd(New Char() {}), StringLookup.GetString(8952)).Replace(Crlf.Trim, StringLookup.GetString(8952))
+                memoryInfo.SourceText = memoryInfo.SourceText.Replace(Crlf.ToLower, StringLookup.GetString(8952)).Replace(Crlf.ToLower.TrimStart(New Char() {}), StringLookup.GetString(8952)).Replace(Crlf.ToLower.TrimEnd(New Char() {}), StringLookup.GetString(8952)).Replace(Crlf.ToLower.Trim, StringLookup.GetString(8952))
 
                 memoryInfo.SourceText = memoryInfo.SourceText.Replace(slashCrLf, Environment.NewLine).Replace(slashCrlf.TrimStart(New Char() {}), Environment.NewLine).Replace(slashCrlf.TrimEnd(New Char() {}), Environment.NewLine).Replace(slashCrlf.Trim, Environment.NewLine)
                 memoryInfo.SourceText = memoryInfo.SourceText.Replace(slashCrlf.ToLower, Environment.NewLine).Replace(slashCrlf.ToLower.TrimStart(New Char() {}), Environment.NewLine).Replace(slashCrlf.ToLower.TrimEnd(New Char() {}), Environment.NewLine).Replace(slashCrlf.ToLower.Trim, Environment.NewLine)
 
-                memoryInfo.TargetText = memoryInfo.TargetText.Replace(Crlf, StringLookup.SLMGMchPru(8952)).Replace(Crlf.TrimStart(New Char() {}), StringLookup.SLMGMchPru(8952)).Replace(Crlf.TrimEnd(New Char() {}), StringLookup.SLMGMchPru(8952)).Replace(Crlf.Trim, StringLookup.SLMGMchPru(8952))
-                memoryInfo.TargetText = memoryInfo.TargetText.Replace(Crlf.ToLower, StringLookup.SLMGMchPru(8952)).Replace(Crlf.ToLower.TrimStart(New Char() {}), StringLookup.SLMGMchPru(8952)).Replace(Crlf.ToLower.TrimEnd(New Char() {}), StringLookup.SLMGMchPru(8952)).Replace(Crlf.ToLower.Trim, StringLookup.SLMGMchPru(8952))
+                memoryInfo.TargetText = memoryInfo.TargetText.Replace(Crlf, StringLookup.GetString(8952)).Replace(Crlf.TrimStart(New Char() {}), StringLookup.GetString(8952)).Replace(Crlf.TrimEnd(New Char() {}), StringLookup.GetString(8952)).Replace(Crlf.Trim, StringLookup.GetString(8952))
+                memoryInfo.TargetText = memoryInfo.TargetText.Replace(Crlf.ToLower, StringLookup.GetString(8952)).Replace(Crlf.ToLower.TrimStart(New Char() {}), StringLookup.GetString(8952)).Replace(Crlf.ToLower.TrimEnd(New Char() {}), StringLookup.GetString(8952)).Replace(Crlf.ToLower.Trim, StringLookup.GetString(8952))
 
                 memoryInfo.TargetText = memoryInfo.TargetText.Replace(slashCrLf, Environment.NewLine).Replace(slashCrlf.TrimStart(New Char() {}), Environment.NewLine).Replace(slashCrlf.TrimEnd(New Char() {}), Environment.NewLine).Replace(slashCrlf.Trim, Environment.NewLine)
                 memoryInfo.TargetText = memoryInfo.TargetText.Replace(slashCrlf.ToLower, Environment.NewLine).Replace(slashCrlf.ToLower.TrimStart(New Char() {}), Environment.NewLine).Replace(slashCrlf.ToLower.TrimEnd(New Char() {}), Environment.NewLine).Replace(slashCrlf.ToLower.Trim, Environment.NewLine)
@@ -134,12 +134,12 @@ Partial Friend Class FileTranslator
         ' Or does not short-circuit, so every StartsWith call runs. This only costs time, because
         ' none of them has side effects.
         If _
-            stringValue.StartsWith(StringLookup.SLMGMchPru(10796)) Or stringValue.StartsWith(StringLookup.SLMGMchPru(3856)) Or stringValue.StartsWith(StringLookup.SLMGMchPru(12972)) Or _
-            stringValue.StartsWith(StringLookup.SLMGMchPru(2492)) Or stringValue.StartsWith(StringLookup.SLMGMchPru(13990)) Or stringValue.StartsWith(StringLookup.SLMGMchPru(7668)) Or _
-            stringValue.StartsWith(StringLookup.SLMGMchPru(5188)) Or stringValue.StartsWith(StringLookup.SLMGMchPru(5194)) Or stringValue.StartsWith(StringLookup.SLMGMchPru(12966)) Or _
-            stringValue.StartsWith(StringLookup.SLMGMchPru(13996)) Or stringValue.StartsWith(StringLookup.SLMGMchPru(14002)) Or stringValue.StartsWith(StringLookup.SLMGMchPru(14008)) Or _
-            stringValue.StartsWith(StringLookup.SLMGMchPru(14014)) Or stringValue.StartsWith(StringLookup.SLMGMchPru(14020)) Or stringValue.StartsWith(StringLookup.SLMGMchPru(14026)) Or _
-            stringValue.StartsWith(StringLookup.SLMGMchPru(14032)) Or stringValue.StartsWith(StringLookup.SLMGMchPru(10504)) Then Return True
+            stringValue.StartsWith(StringLookup.GetString(10796)) Or stringValue.StartsWith(StringLookup.GetString(3856)) Or stringValue.StartsWith(StringLookup.GetString(12972)) Or _
+            stringValue.StartsWith(StringLookup.GetString(2492)) Or stringValue.StartsWith(StringLookup.GetString(13990)) Or stringValue.StartsWith(StringLookup.GetString(7668)) Or _
+            stringValue.StartsWith(StringLookup.GetString(5188)) Or stringValue.StartsWith(StringLookup.GetString(5194)) Or stringValue.StartsWith(StringLookup.GetString(12966)) Or _
+            stringValue.StartsWith(StringLookup.GetString(13996)) Or stringValue.StartsWith(StringLookup.GetString(14002)) Or stringValue.StartsWith(StringLookup.GetString(14008)) Or _
+            stringValue.StartsWith(StringLookup.GetString(14014)) Or stringValue.StartsWith(StringLookup.GetString(14020)) Or stringValue.StartsWith(StringLookup.GetString(14026)) Or _
+            stringValue.StartsWith(StringLookup.GetString(14032)) Or stringValue.StartsWith(StringLookup.GetString(10504)) Then Return True
 
         Return False
     End Function
@@ -256,13 +256,13 @@ Partial Friend Class FileTranslator
                 Dim parameter As DbParameter = providerFactory.CreateParameter()
                 ' The parameter names come from lookup entries here, unlike the literal names used
                 ' in the other two procedures.
-                parameter.ParameterName = StringLookup.SLMGMchPru(14230)
+                parameter.ParameterName = StringLookup.GetString(14230)
                 parameter.DbType = DbType.Int32
                 parameter.Value = _sourceLanguage.Id
                 command.Parameters.Add(parameter)
 
                 parameter = providerFactory.CreateParameter()
-                parameter.ParameterName = StringLookup.SLMGMchPru(14264)
+                parameter.ParameterName = StringLookup.GetString(14264)
                 parameter.DbType = DbType.Int32
                 parameter.Value = _targetLanguage.Id
                 command.Parameters.Add(parameter)

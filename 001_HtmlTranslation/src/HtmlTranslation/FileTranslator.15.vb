@@ -140,12 +140,12 @@ Namespace HtmlTranslation
 				text = CStr(translatedElements(index))
 				' An element counts as untranslated when it still equals its source, ignoring
 				' case, after the character substitutions.
-				If (String.Compare(text, CStr(constToTranslate(index)).Replace(StringResources.StringLookup.SLMGMchPru(11854), StringResources.StringLookup.SLMGMchPru(5194)).Replace(StringResources.StringLookup.SLMGMchPru(17966), StringResources.StringLookup.SLMGMchPru(5188)), True) = 0) Then
+				If (String.Compare(text, CStr(constToTranslate(index)).Replace(StringResources.StringLookup.GetString(11854), StringResources.StringLookup.GetString(5194)).Replace(StringResources.StringLookup.GetString(17966), StringResources.StringLookup.GetString(5188)), True) = 0) Then
 					infoToAdd.IndexInTranslatedElementsList = index
 					segmentText = ExtractSegmentText(text, stringConst)
 					' Text already all lower-case is skipped. The lower-cased copy is sent for
 					' another try.
-					If (Not segmentText.StartsWith(StringResources.StringLookup.SLMGMchPru(12384)) And Not segmentText = StringResources.StringLookup.SLMGMchPru(1686) And Not segmentText = StringResources.StringLookup.SLMGMchPru(11582) AndAlso String.Compare(segmentText, segmentText.ToLower()) <> 0) Then
+					If (Not segmentText.StartsWith(StringResources.StringLookup.GetString(12384)) And Not segmentText = StringResources.StringLookup.GetString(1686) And Not segmentText = StringResources.StringLookup.GetString(11582) AndAlso String.Compare(segmentText, segmentText.ToLower()) <> 0) Then
 						infoToAdd.StringToTranslate = WrapWithTag(segmentText.ToLower(), stringConst)
 						listToReturn.Add(infoToAdd)
 					End If
@@ -167,9 +167,9 @@ Namespace HtmlTranslation
 			' character, and a missing one makes Substring throw.
 			remainder = remainder.Substring(2)
 
-			segmentId = remainder.Substring(0, remainder.IndexOf(StringResources.StringLookup.SLMGMchPru(5194)))
-			startMarker = StringResources.StringLookup.SLMGMchPru(13218) & segmentId & StringResources.StringLookup.SLMGMchPru(5194)
-			endMarker = StringResources.StringLookup.SLMGMchPru(13208) & segmentId & StringResources.StringLookup.SLMGMchPru(5194)
+			segmentId = remainder.Substring(0, remainder.IndexOf(StringResources.StringLookup.GetString(5194)))
+			startMarker = StringResources.StringLookup.GetString(13218) & segmentId & StringResources.StringLookup.GetString(5194)
+			endMarker = StringResources.StringLookup.GetString(13208) & segmentId & StringResources.StringLookup.GetString(5194)
 
 			Return text.Replace(startMarker, String.Empty).Replace(endMarker, String.Empty)
 		End Function
@@ -226,9 +226,9 @@ Namespace HtmlTranslation
 
 				text = text.Substring(2)
 
-				Dim segmentId As String = text.Substring(0, text.IndexOf(StringResources.StringLookup.SLMGMchPru(5194)))
-				Dim startMarker As String = StringResources.StringLookup.SLMGMchPru(13218) & segmentId & StringResources.StringLookup.SLMGMchPru(5194)
-				Dim endMarker As String = StringResources.StringLookup.SLMGMchPru(13208) & segmentId & StringResources.StringLookup.SLMGMchPru(5194)
+				Dim segmentId As String = text.Substring(0, text.IndexOf(StringResources.StringLookup.GetString(5194)))
+				Dim startMarker As String = StringResources.StringLookup.GetString(13218) & segmentId & StringResources.StringLookup.GetString(5194)
+				Dim endMarker As String = StringResources.StringLookup.GetString(13208) & segmentId & StringResources.StringLookup.GetString(5194)
 				texts.Add(CStr(segments(index)).Replace(startMarker, String.Empty).Replace(endMarker, String.Empty))
 			Next
 
@@ -259,7 +259,7 @@ Namespace HtmlTranslation
 		Private Function FormatUnitMarkup(text As String, unitNumber As Double) As String
 			' Both the opening and closing markers carry the unit number in numberFormat, so
 			' ParseStringInfos can parse it back with the same format.
-			Return (StringResources.StringLookup.SLMGMchPru(13218) & unitNumber.ToString(numberFormat) & StringResources.StringLookup.SLMGMchPru(5194) & text & StringResources.StringLookup.SLMGMchPru(13208) & unitNumber.ToString(numberFormat) & StringResources.StringLookup.SLMGMchPru(5194))
+			Return (StringResources.StringLookup.GetString(13218) & unitNumber.ToString(numberFormat) & StringResources.StringLookup.GetString(5194) & text & StringResources.StringLookup.GetString(13208) & unitNumber.ToString(numberFormat) & StringResources.StringLookup.GetString(5194))
 		End Function
 
 		Private Function ParseStringInfos(segments As ArrayList) As List(Of StringInfo)
@@ -272,10 +272,10 @@ Namespace HtmlTranslation
 
 				textFromSpan = segments(index).ToString()
 				textFromSpan = textFromSpan.Substring(2)
-				Dim unitNumber As Double = Double.Parse(textFromSpan.Substring(0, textFromSpan.IndexOf(StringResources.StringLookup.SLMGMchPru(5194))), numberFormat)
-				textFromSpan = textFromSpan.Substring(textFromSpan.IndexOf(StringResources.StringLookup.SLMGMchPru(5194)) + 1)
+				Dim unitNumber As Double = Double.Parse(textFromSpan.Substring(0, textFromSpan.IndexOf(StringResources.StringLookup.GetString(5194))), numberFormat)
+				textFromSpan = textFromSpan.Substring(textFromSpan.IndexOf(StringResources.StringLookup.GetString(5194)) + 1)
 				' The text stops at the first following marker and is trimmed.
-				textFromSpan = textFromSpan.Substring(0, textFromSpan.IndexOf(StringResources.StringLookup.SLMGMchPru(5200)))
+				textFromSpan = textFromSpan.Substring(0, textFromSpan.IndexOf(StringResources.StringLookup.GetString(5200)))
 				info.StringUnitNumber = unitNumber
 				info.StringTotranslate = textFromSpan.Trim()
 				textToReturn.Add(info)
@@ -309,12 +309,12 @@ Namespace HtmlTranslation
 			Dim translatedText As String = String.Empty
 			Try
 				Dim objtranslation As New BingTranslationService.SoapService
-				translatedText = objtranslation.Translate(StringResources.StringLookup.SLMGMchPru(4338), textToTranslate, scrLang, dstLang)
+				translatedText = objtranslation.Translate(StringResources.StringLookup.GetString(4338), textToTranslate, scrLang, dstLang)
 			Catch ex As Exception
 				' Any failure returns an empty string with textIsBig set. On success textIsBig
 				' keeps the caller's value.
 				textIsBig = True
-				WriteLog(StringResources.StringLookup.SLMGMchPru(17974) & ex.ToString)
+				WriteLog(StringResources.StringLookup.GetString(17974) & ex.ToString)
 			End Try
 
 			Return translatedText

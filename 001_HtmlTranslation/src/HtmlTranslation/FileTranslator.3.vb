@@ -164,8 +164,8 @@ Partial Friend Class FileTranslator
                     If mXMLText.Contains("{") And mXMLText.Contains("}") Or mXMLText.Contains("type") Or (mXMLText.StartsWith("<") And mXMLText.EndsWith(">")) Then
                         Exit Select
                     ElseIf FileExtension = Globals.FileExtensions.Resx Then
-                        If String.Compare(m_node.ParentNode.Name, StringLookup.SLMGMchPru(8850)) = 0 And String.Compare(m_node.ParentNode.ParentNode.Name, "data") = 0 Then
-                            If Not HasTranslatableAttribute(m_node.ParentNode.ParentNode, "name") And Not HasTranslatableAttribute(m_node.ParentNode.ParentNode, StringLookup.SLMGMchPru(8896)) AndAlso Not HasTranslatableAttribute(m_node.ParentNode.ParentNode, StringLookup.SLMGMchPru(8908)) Then
+                        If String.Compare(m_node.ParentNode.Name, StringLookup.GetString(8850)) = 0 And String.Compare(m_node.ParentNode.ParentNode.Name, "data") = 0 Then
+                            If Not HasTranslatableAttribute(m_node.ParentNode.ParentNode, "name") And Not HasTranslatableAttribute(m_node.ParentNode.ParentNode, StringLookup.GetString(8896)) AndAlso Not HasTranslatableAttribute(m_node.ParentNode.ParentNode, StringLookup.GetString(8908)) Then
                                 mXMLText = NormalizeSegments(mXMLText)
                                 mXMLText = mXMLText.Replace("&", String.Empty).Replace(Environment.NewLine, String.Empty).Replace("''", String.Empty)
                                 mXMLText &= "."
@@ -225,39 +225,39 @@ Partial Friend Class FileTranslator
         AttributeAvailable.Add("alt")
 
         If String.Compare(LocalName, "img", True, Globalization.CultureInfo.InvariantCulture) = 0 Then
-            If HasAttributeValue(m_node, StringLookup.SLMGMchPru(8896), "image") Then
-                AttributeAvailable.Add(StringLookup.SLMGMchPru(8850))
-            ElseIf HasAttributeValue(m_node, StringLookup.SLMGMchPru(8896), "binary") Then
-                AttributeAvailable.Add(StringLookup.SLMGMchPru(8850))
+            If HasAttributeValue(m_node, StringLookup.GetString(8896), "image") Then
+                AttributeAvailable.Add(StringLookup.GetString(8850))
+            ElseIf HasAttributeValue(m_node, StringLookup.GetString(8896), "binary") Then
+                AttributeAvailable.Add(StringLookup.GetString(8850))
             End If
         ElseIf String.Compare(LocalName, "a", True) = 0 Then
-            If HasAttributeValue(m_node, StringLookup.SLMGMchPru(8908), "xref") Then
+            If HasAttributeValue(m_node, StringLookup.GetString(8908), "xref") Then
                 AttributeAvailable.Add("href")
-            ElseIf HasAttributeValue(m_node, StringLookup.SLMGMchPru(8908), "link") Then
+            ElseIf HasAttributeValue(m_node, StringLookup.GetString(8908), "link") Then
                 AttributeAvailable.Add("href")
             End If
         ElseIf String.Compare(LocalName, "meta", True, Globalization.CultureInfo.InvariantCulture) = 0 Then
             AttributeAvailable.Add("value")
         ElseIf String.Compare(LocalName, "MadCap:conceptualText", True, Globalization.CultureInfo.InvariantCulture) = 0 OrElse String.Compare(LocalName, "MadCap:concept", True, Globalization.CultureInfo.InvariantCulture) = 0 OrElse String.Compare(LocalName, "MadCap:term", True, Globalization.CultureInfo.InvariantCulture) = 0 OrElse String.Compare(LocalName, "MadCap:keyword", True, Globalization.CultureInfo.InvariantCulture) = 0 OrElse String.Compare(LocalName, "MadCap:glossaryItem", True, Globalization.CultureInfo.InvariantCulture) = 0 Then
             AttributeAvailable.Add("value")
-            AttributeAvailable.Add(StringLookup.SLMGMchPru(9414))
-        ElseIf String.Compare(LocalName, "MadCap:variable", True, Globalization.CultureInfo.InvariantCulture) = 0 OrElse String.Compare(LocalName, "MadCap:Screen", True, Globalization.CultureInfo.InvariantCulture) = 0 OrElse String.Compare(LocalName, StringLookup.SLMGMchPru(9482), True, Globalization.CultureInfo.InvariantCulture) = 0 OrElse String.Compare(LocalName, StringLookup.SLMGMchPru(9510), True, Globalization.CultureInfo.InvariantCulture) = 0 OrElse String.Compare(LocalName, StringLookup.SLMGMchPru(9532), True, Globalization.CultureInfo.InvariantCulture) = 0 OrElse String.Compare(LocalName, StringLookup.SLMGMchPru(9560), True, Globalization.CultureInfo.InvariantCulture) = 0 OrElse String.Compare(LocalName, StringLookup.SLMGMchPru(9586), True, Globalization.CultureInfo.InvariantCulture) = 0 OrElse String.Compare(LocalName, StringLookup.SLMGMchPru(9612), True, Globalization.CultureInfo.InvariantCulture) = 0 OrElse String.Compare(LocalName, StringLookup.SLMGMchPru(9640), True, Globalization.CultureInfo.InvariantCulture) = 0 Then
-            AttributeAvailable.Add(StringLookup.SLMGMchPru(9414))
-        ElseIf String.Compare(LocalName, "MadCap:snippetText", True, Globalization.CultureInfo.InvariantCulture) = 0 OrElse String.Compare(LocalName, "XRefIncludeReplacedText", True, Globalization.CultureInfo.InvariantCulture) = 0 OrElse String.Compare(LocalName, StringLookup.SLMGMchPru(9742), True, Globalization.CultureInfo.InvariantCulture) = 0 Then
-            AttributeAvailable.Add(StringLookup.SLMGMchPru(9782))
-            AttributeAvailable.Add(StringLookup.SLMGMchPru(9806))
-        ElseIf String.Compare(LocalName, "NotTranslated", True, Globalization.CultureInfo.InvariantCulture) = 0 OrElse String.Compare(LocalName, StringLookup.SLMGMchPru(9872), True, Globalization.CultureInfo.InvariantCulture) = 0 Then
-            AttributeAvailable.Add(StringLookup.SLMGMchPru(9782))
-            AttributeAvailable.Add(StringLookup.SLMGMchPru(9806))
-            AttributeAvailable.Add(StringLookup.SLMGMchPru(9414))
+            AttributeAvailable.Add(StringLookup.GetString(9414))
+        ElseIf String.Compare(LocalName, "MadCap:variable", True, Globalization.CultureInfo.InvariantCulture) = 0 OrElse String.Compare(LocalName, "MadCap:Screen", True, Globalization.CultureInfo.InvariantCulture) = 0 OrElse String.Compare(LocalName, StringLookup.GetString(9482), True, Globalization.CultureInfo.InvariantCulture) = 0 OrElse String.Compare(LocalName, StringLookup.GetString(9510), True, Globalization.CultureInfo.InvariantCulture) = 0 OrElse String.Compare(LocalName, StringLookup.GetString(9532), True, Globalization.CultureInfo.InvariantCulture) = 0 OrElse String.Compare(LocalName, StringLookup.GetString(9560), True, Globalization.CultureInfo.InvariantCulture) = 0 OrElse String.Compare(LocalName, StringLookup.GetString(9586), True, Globalization.CultureInfo.InvariantCulture) = 0 OrElse String.Compare(LocalName, StringLookup.GetString(9612), True, Globalization.CultureInfo.InvariantCulture) = 0 OrElse String.Compare(LocalName, StringLookup.GetString(9640), True, Globalization.CultureInfo.InvariantCulture) = 0 Then
+            AttributeAvailable.Add(StringLookup.GetString(9414))
+        ElseIf String.Compare(LocalName, "MadCap:snippetText", True, Globalization.CultureInfo.InvariantCulture) = 0 OrElse String.Compare(LocalName, "XRefIncludeReplacedText", True, Globalization.CultureInfo.InvariantCulture) = 0 OrElse String.Compare(LocalName, StringLookup.GetString(9742), True, Globalization.CultureInfo.InvariantCulture) = 0 Then
+            AttributeAvailable.Add(StringLookup.GetString(9782))
+            AttributeAvailable.Add(StringLookup.GetString(9806))
+        ElseIf String.Compare(LocalName, "NotTranslated", True, Globalization.CultureInfo.InvariantCulture) = 0 OrElse String.Compare(LocalName, StringLookup.GetString(9872), True, Globalization.CultureInfo.InvariantCulture) = 0 Then
+            AttributeAvailable.Add(StringLookup.GetString(9782))
+            AttributeAvailable.Add(StringLookup.GetString(9806))
+            AttributeAvailable.Add(StringLookup.GetString(9414))
         ElseIf String.Compare(LocalName, "XRefUntranslatedText", True, Globalization.CultureInfo.InvariantCulture) = 0 Then
             AttributeAvailable.Add("value")
-            AttributeAvailable.Add(StringLookup.SLMGMchPru(9980))
-            AttributeAvailable.Add(StringLookup.SLMGMchPru(10000))
-            AttributeAvailable.Add(StringLookup.SLMGMchPru(10024))
-            AttributeAvailable.Add(StringLookup.SLMGMchPru(10048))
-        ElseIf String.Compare(LocalName, StringLookup.SLMGMchPru(10072), True, Globalization.CultureInfo.InvariantCulture) = 0 OrElse String.Compare(LocalName, StringLookup.SLMGMchPru(10094), True, Globalization.CultureInfo.InvariantCulture) = 0 Then
-            AttributeAvailable.Add(StringLookup.SLMGMchPru(10128))
+            AttributeAvailable.Add(StringLookup.GetString(9980))
+            AttributeAvailable.Add(StringLookup.GetString(10000))
+            AttributeAvailable.Add(StringLookup.GetString(10024))
+            AttributeAvailable.Add(StringLookup.GetString(10048))
+        ElseIf String.Compare(LocalName, StringLookup.GetString(10072), True, Globalization.CultureInfo.InvariantCulture) = 0 OrElse String.Compare(LocalName, StringLookup.GetString(10094), True, Globalization.CultureInfo.InvariantCulture) = 0 Then
+            AttributeAvailable.Add(StringLookup.GetString(10128))
         End If
 
         AttributeValue = FormatAttributes(m_node, AttributeAvailable)
@@ -285,7 +285,7 @@ Partial Friend Class FileTranslator
             Case HtmlNodeType.Element
                 If m_node.HasAttributes Then
                     For Each m_attribute As HtmlAttribute In m_node.Attributes
-                        If String.Compare(EncodeForCurrentCulture(m_node.Name), "FlareStream", True) = 0 And HasAttributeValue(m_node, "value", StringLookup.SLMGMchPru(8908)) And String.Compare(m_attribute.Name, StringLookup.SLMGMchPru(8850), True) = 0 Then
+                        If String.Compare(EncodeForCurrentCulture(m_node.Name), "FlareStream", True) = 0 And HasAttributeValue(m_node, "value", StringLookup.GetString(8908)) And String.Compare(m_attribute.Name, StringLookup.GetString(8850), True) = 0 Then
                             m_HashBuffer &= String.Format("{0}|", m_attribute.Value)
                         End If
                     Next

@@ -49,10 +49,10 @@ Partial Friend Class FileTranslator
 
         ' Singleline lets "." match line breaks, so this pattern and regex3 can cover markup that
         ' spans several lines, while regex2 and regex4 cannot.
-        Dim regex As New System.Text.RegularExpressions.Regex(StringResources.StringLookup.SLMGMchPru(11074), System.Text.RegularExpressions.RegexOptions.Singleline)
-        Dim regex2 As New System.Text.RegularExpressions.Regex(StringResources.StringLookup.SLMGMchPru(11122))
-        Dim regex3 As New System.Text.RegularExpressions.Regex(StringResources.StringLookup.SLMGMchPru(11332), System.Text.RegularExpressions.RegexOptions.Singleline)
-        Dim regex4 As New System.Text.RegularExpressions.Regex(StringResources.StringLookup.SLMGMchPru(11406))
+        Dim regex As New System.Text.RegularExpressions.Regex(StringResources.StringLookup.GetString(11074), System.Text.RegularExpressions.RegexOptions.Singleline)
+        Dim regex2 As New System.Text.RegularExpressions.Regex(StringResources.StringLookup.GetString(11122))
+        Dim regex3 As New System.Text.RegularExpressions.Regex(StringResources.StringLookup.GetString(11332), System.Text.RegularExpressions.RegexOptions.Singleline)
+        Dim regex4 As New System.Text.RegularExpressions.Regex(StringResources.StringLookup.GetString(11406))
 
         ' Order matters: each later pattern runs over text that already holds the placeholders
         ' written by the earlier ones, not the markup they replaced.
@@ -92,7 +92,7 @@ Partial Friend Class FileTranslator
             If (index = -1) Then index = PlaceholderValues.Add(match.Value)
 
             'Now we need to replace ALL match value in the raw with the index value.
-            sanitized = sanitized.Replace(match.Value, String.Format(StringResources.StringLookup.SLMGMchPru(11444), index))
+            sanitized = sanitized.Replace(match.Value, String.Format(StringResources.StringLookup.GetString(11444), index))
 
         Next
 
@@ -117,8 +117,8 @@ Partial Friend Class FileTranslator
         Dim index As Integer
         Dim endIndex As Integer = -1
 
-        Dim searchTerm As String = StringResources.StringLookup.SLMGMchPru(11464)
-        Dim closingSearchTerm As String = StringResources.StringLookup.SLMGMchPru(11472)
+        Dim searchTerm As String = StringResources.StringLookup.GetString(11464)
+        Dim closingSearchTerm As String = StringResources.StringLookup.GetString(11472)
 
         ' raw works as a cursor that is cut forward past each segment, while sanitized keeps the
         ' whole text and receives the placeholders. The close is searched for only from the start
@@ -155,7 +155,7 @@ Partial Friend Class FileTranslator
             sanitized = sanitized.Remove(index, contentsToSanitize.Length)
 
             'Insert index number.
-            sanitized = sanitized.Insert(index, StringResources.StringLookup.SLMGMchPru(11052) & posIndex & StringResources.StringLookup.SLMGMchPru(11064))
+            sanitized = sanitized.Insert(index, StringResources.StringLookup.GetString(11052) & posIndex & StringResources.StringLookup.GetString(11064))
 
             'search for the next start term.
             'If its not present, then end loop
@@ -185,9 +185,9 @@ Partial Friend Class FileTranslator
         Dim alternateClosingTerm As String
         Dim index As Integer
         Dim sanitized As String
-        Dim searchTerm As String = StringResources.StringLookup.SLMGMchPru(10802)
+        Dim searchTerm As String = StringResources.StringLookup.GetString(10802)
         closingSearchTerm = Environment.NewLine
-        alternateClosingTerm = StringResources.StringLookup.SLMGMchPru(8214)
+        alternateClosingTerm = StringResources.StringLookup.GetString(8214)
         closingLength = closingSearchTerm.Length
         Dim startIndex As Integer = -1
         endIndex = -1
@@ -226,7 +226,7 @@ Partial Friend Class FileTranslator
             sanitized = sanitized.Remove(index, contentsToSanitize.Length)
 
             'Insert index number.
-            sanitized = sanitized.Insert(index, StringResources.StringLookup.SLMGMchPru(11052) & posIndex & StringResources.StringLookup.SLMGMchPru(11064))
+            sanitized = sanitized.Insert(index, StringResources.StringLookup.GetString(11052) & posIndex & StringResources.StringLookup.GetString(11064))
 
             raw = raw.Substring(endIndex + closingLength)
             startIndex = raw.IndexOf(searchTerm, StringComparison.CurrentCultureIgnoreCase)
@@ -321,7 +321,7 @@ Partial Friend Class FileTranslator
         ' The piece taken runs through one character past the delimiter's start. With no
         ' delimiter, Substring(0, 0) gives an empty piece and the loop does not run, so the text
         ' comes back unchanged.
-        Dim indexOfNewLine As Integer = itemToTranslate.IndexOf(StringResources.StringLookup.SLMGMchPru(10504))
+        Dim indexOfNewLine As Integer = itemToTranslate.IndexOf(StringResources.StringLookup.GetString(10504))
         Dim substringResult As String = itemToTranslate.Substring(0, indexOfNewLine + 1)
 
         While indexOfNewLine <> -1
@@ -349,7 +349,7 @@ Partial Friend Class FileTranslator
                 End If
             End If
 
-            indexOfNewLine = itemToTranslate.IndexOf(StringResources.StringLookup.SLMGMchPru(10504))
+            indexOfNewLine = itemToTranslate.IndexOf(StringResources.StringLookup.GetString(10504))
             substringResult = itemToTranslate.Substring(0, indexOfNewLine + 1)
 
             ' A single piece that alone exceeds the limit cannot be packed. The buffer is flushed
@@ -399,7 +399,7 @@ Partial Friend Class FileTranslator
         maxBufferLength += bufferLength
         ' Same packing as SplitBySentence but at a different delimiter. Lines that are too long on
         ' their own fall through to SplitByLength.
-        Dim indexOfNewLine As Integer = itemToTranslate.IndexOf(StringResources.StringLookup.SLMGMchPru(8952))
+        Dim indexOfNewLine As Integer = itemToTranslate.IndexOf(StringResources.StringLookup.GetString(8952))
         Dim substringResult As String = itemToTranslate.Substring(0, indexOfNewLine + 1)
 
         While indexOfNewLine <> -1
@@ -421,7 +421,7 @@ Partial Friend Class FileTranslator
                 End If
             End If
 
-            indexOfNewLine = itemToTranslate.IndexOf(StringResources.StringLookup.SLMGMchPru(8952))
+            indexOfNewLine = itemToTranslate.IndexOf(StringResources.StringLookup.GetString(8952))
             substringResult = itemToTranslate.Substring(0, indexOfNewLine + 1)
 
             If GetUtf8ByteCount(substringResult) > 800 - maxBufferLength Then
@@ -510,7 +510,7 @@ Partial Friend Class FileTranslator
     Private Function WrapChunk(ByVal itemToMake As String, ByVal index As Integer, ByVal subindex As Integer) As String
 
         Dim tag As String
-        tag = StringResources.StringLookup.SLMGMchPru(11480)
+        tag = StringResources.StringLookup.GetString(11480)
         ' Format arguments are {0} index, {1} subindex and {2} text, and the splitters' reserve
         ' counts the digits of the first two.
         tag = String.Format(tag, index, subindex, itemToMake)
@@ -527,7 +527,7 @@ Partial Friend Class FileTranslator
 
         Dim match As String
         ' indexTag fills {0} and indexNumber fills {1}, the reverse of the parameter order.
-        match = String.Format(StringResources.StringLookup.SLMGMchPru(11532), indexTag, indexNumber)
+        match = String.Format(StringResources.StringLookup.GetString(11532), indexTag, indexNumber)
         Return match
 
     End Function
@@ -544,7 +544,7 @@ Partial Friend Class FileTranslator
         ' walk at the next node by throwing.
         If (Not IsNothing(args)) Then
             If args.CancellationPending Then
-                Throw New TranslationCancelled(StringResources.StringLookup.SLMGMchPru(7500), False)
+                Throw New TranslationCancelled(StringResources.StringLookup.GetString(7500), False)
             End If
         End If
 
@@ -582,12 +582,12 @@ Partial Friend Class FileTranslator
                     ' In Resx files, text is translated only when it sits under the two named
                     ' ancestors and the grandparent has none of the three attributes. All other
                     ' Resx text is written as it is.
-                    If String.Compare(e.ParentNode.Name, StringResources.StringLookup.SLMGMchPru(8850)) = 0 AndAlso _
-                    String.Compare(e.ParentNode.ParentNode.Name, StringResources.StringLookup.SLMGMchPru(8864)) = 0 AndAlso _
-                    HasTranslatableAttribute(e.ParentNode.ParentNode, StringResources.StringLookup.SLMGMchPru(8876)) = False AndAlso _
-                    HasTranslatableAttribute(e.ParentNode.ParentNode, StringResources.StringLookup.SLMGMchPru(8896)) = False AndAlso _
-                        HasTranslatableAttribute(e.ParentNode.ParentNode, StringResources.StringLookup.SLMGMchPru(8908)) = False Then
-                        text = text.Replace(StringResources.StringLookup.SLMGMchPru(11568), String.Empty).Replace(Environment.NewLine, StringResources.StringLookup.SLMGMchPru(11582))
+                    If String.Compare(e.ParentNode.Name, StringResources.StringLookup.GetString(8850)) = 0 AndAlso _
+                    String.Compare(e.ParentNode.ParentNode.Name, StringResources.StringLookup.GetString(8864)) = 0 AndAlso _
+                    HasTranslatableAttribute(e.ParentNode.ParentNode, StringResources.StringLookup.GetString(8876)) = False AndAlso _
+                    HasTranslatableAttribute(e.ParentNode.ParentNode, StringResources.StringLookup.GetString(8896)) = False AndAlso _
+                        HasTranslatableAttribute(e.ParentNode.ParentNode, StringResources.StringLookup.GetString(8908)) = False Then
+                        text = text.Replace(StringResources.StringLookup.GetString(11568), String.Empty).Replace(Environment.NewLine, StringResources.StringLookup.GetString(11582))
                         TranslateSegment(text, output, reversedText, subIndex, miTranslations, iTranslated)
                     Else
                         output.Write(text)
@@ -596,9 +596,9 @@ Partial Friend Class FileTranslator
                     ' Text inside CDATA-type elements is written untranslated.
                     text = TrimAroundSpaceMarkers(text)
                     output.Write(text)
-                ElseIf (text.Contains(StringResources.StringLookup.SLMGMchPru(11612))) Then
+                ElseIf (text.Contains(StringResources.StringLookup.GetString(11612))) Then
                     output.Write(text)
-                ElseIf (text.Contains(StringResources.StringLookup.SLMGMchPru(8826)) And text.Contains(StringResources.StringLookup.SLMGMchPru(8834))) Then
+                ElseIf (text.Contains(StringResources.StringLookup.GetString(8826)) And text.Contains(StringResources.StringLookup.GetString(8834))) Then
                     ' Text holding both markers is handed to WriteMarkedSegments instead of being
                     ' translated whole.
                     WriteMarkedSegments(text, output, reversedText, subIndex, miTranslations, iTranslated)
@@ -618,8 +618,8 @@ Partial Friend Class FileTranslator
 
             Dim titleNode As HtmlAgilityPack.HtmlNode = Nothing
 
-            If String.Compare(e.Name, StringResources.StringLookup.SLMGMchPru(11622), True) = 0 Then
-                titleNode = e.SelectSingleNode(StringResources.StringLookup.SLMGMchPru(11634))
+            If String.Compare(e.Name, StringResources.StringLookup.GetString(11622), True) = 0 Then
+                titleNode = e.SelectSingleNode(StringResources.StringLookup.GetString(11634))
                 ' _isRunning changes only when an element of this name is met, and it follows
                 ' whether the selected child was missing.
                 If IsNothing(titleNode) Then _isRunning = True Else _isRunning = False
@@ -627,11 +627,11 @@ Partial Friend Class FileTranslator
 
             ' Once DisplayValue holds a string, later elements skip this block, so the token is
             ' added at most once while it stays in place.
-            If (output.ToString().Contains(StringResources.StringLookup.SLMGMchPru(10874)) AndAlso _
+            If (output.ToString().Contains(StringResources.StringLookup.GetString(10874)) AndAlso _
                IsNothing(_currentToken.DisplayValue)) Then
                 _currentToken = New Token()
-                _currentToken.Value = StringResources.StringLookup.SLMGMchPru(11646)
-                _currentToken.DisplayValue = StringResources.StringLookup.SLMGMchPru(11666)
+                _currentToken.Value = StringResources.StringLookup.GetString(11646)
+                _currentToken.DisplayValue = StringResources.StringLookup.GetString(11666)
 
                 ' Only the last assignments stand, so the token is added with state None and index
                 ' TagList.Count + 1.
@@ -651,9 +651,9 @@ Partial Friend Class FileTranslator
 
 
                 If (e.Attributes.Count > 0) Then
-                    WriteEncodedText(StringResources.StringLookup.SLMGMchPru(5188) & e.Name & StringResources.StringLookup.SLMGMchPru(8952), output)
+                    WriteEncodedText(StringResources.StringLookup.GetString(5188) & e.Name & StringResources.StringLookup.GetString(8952), output)
                 Else
-                    WriteEncodedText(StringResources.StringLookup.SLMGMchPru(5188) & e.Name, output)
+                    WriteEncodedText(StringResources.StringLookup.GetString(5188) & e.Name, output)
                 End If
 
                 If (_fileExtension = Globals.FileExtensions.Resx) Then
@@ -666,17 +666,17 @@ Partial Friend Class FileTranslator
 
                 ' The element named here gets neither a start-tag ending nor an end tag. After its
                 ' children a fixed string is written instead.
-                If (e.Name <> StringResources.StringLookup.SLMGMchPru(11780)) Then
+                If (e.Name <> StringResources.StringLookup.GetString(11780)) Then
                     ' The end-tag test below leaves out most of these same names, so changing one
                     ' list means checking the other.
-                    If (String.Compare(e.Name, StringResources.StringLookup.SLMGMchPru(11792), True) = 0 Or _
-                        String.Compare(e.Name, StringResources.StringLookup.SLMGMchPru(9044), True) = 0 Or _
-                        String.Compare(EncodeForCurrentCulture(e.Name), StringResources.StringLookup.SLMGMchPru(1516), True) = 0 Or _
-                        String.Compare(EncodeForCurrentCulture(e.Name), StringResources.StringLookup.SLMGMchPru(9120), True) = 0) Or _
-                      (String.Compare(e.Name, StringResources.StringLookup.SLMGMchPru(10646), True) = 0 AndAlso e.HasAttributes = False) Then
-                        output.Write(StringResources.StringLookup.SLMGMchPru(11800))
+                    If (String.Compare(e.Name, StringResources.StringLookup.GetString(11792), True) = 0 Or _
+                        String.Compare(e.Name, StringResources.StringLookup.GetString(9044), True) = 0 Or _
+                        String.Compare(EncodeForCurrentCulture(e.Name), StringResources.StringLookup.GetString(1516), True) = 0 Or _
+                        String.Compare(EncodeForCurrentCulture(e.Name), StringResources.StringLookup.GetString(9120), True) = 0) Or _
+                      (String.Compare(e.Name, StringResources.StringLookup.GetString(10646), True) = 0 AndAlso e.HasAttributes = False) Then
+                        output.Write(StringResources.StringLookup.GetString(11800))
                     Else
-                        output.Write(StringResources.StringLookup.SLMGMchPru(5194))
+                        output.Write(StringResources.StringLookup.GetString(5194))
                     End If
 
                     ' This runs only for URL translation, only for the element named above when it
@@ -684,13 +684,13 @@ Partial Friend Class FileTranslator
                     ' marker. Markup built from the name up to its last marker is then written
                     ' after the start tag.
                     If (_translationType = TranslationType.Url) AndAlso _
-                       (IsNothing(titleNode) And e.Name = StringResources.StringLookup.SLMGMchPru(11622)) AndAlso _
-                       _currentFileName.LastIndexOf(StringResources.StringLookup.SLMGMchPru(10796)) <> -1 Then
+                       (IsNothing(titleNode) And e.Name = StringResources.StringLookup.GetString(11622)) AndAlso _
+                       _currentFileName.LastIndexOf(StringResources.StringLookup.GetString(10796)) <> -1 Then
                         'That is the file is being translated using the url translation
 
-                        Dim href As String = StringResources.StringLookup.SLMGMchPru(11808) & _
-                                 _currentFileName.Substring(0, _currentFileName.LastIndexOf(StringResources.StringLookup.SLMGMchPru(10796))) & _
-                                 StringResources.StringLookup.SLMGMchPru(11836)
+                        Dim href As String = StringResources.StringLookup.GetString(11808) & _
+                                 _currentFileName.Substring(0, _currentFileName.LastIndexOf(StringResources.StringLookup.GetString(10796))) & _
+                                 StringResources.StringLookup.GetString(11836)
                         output.Write(href)
                     End If
 
@@ -701,7 +701,7 @@ Partial Friend Class FileTranslator
                         ' after the first tag end in OuterHtml is the first character of
                         ' Environment.NewLine or LF, a line break is written. Exceptions are
                         ' swallowed so layout checks never stop the output.
-                        Dim i As Integer = e.OuterHtml.IndexOf(StringResources.StringLookup.SLMGMchPru(5194))
+                        Dim i As Integer = e.OuterHtml.IndexOf(StringResources.StringLookup.GetString(5194))
                         If ((i <> -1) And e.OuterHtml.Length > i + 1) Then
                             If (Asc(e.OuterHtml(i + 1)) = Asc(Environment.NewLine)) Or _
                                 (Asc(e.OuterHtml(i + 1)) = &HA) Then 'Unix xml files have A as carriage return
@@ -721,17 +721,17 @@ Partial Friend Class FileTranslator
                 Next
 
                 'For formating reasons we need to add a newline after the end of an element too.
-                If e.Name = StringResources.StringLookup.SLMGMchPru(11780) Then
-                    output.Write(StringResources.StringLookup.SLMGMchPru(11844))
+                If e.Name = StringResources.StringLookup.GetString(11780) Then
+                    output.Write(StringResources.StringLookup.GetString(11844))
                 Else
                     ' An end tag is written for elements IsClosedElement does not report, and for
                     ' the named one when it has attributes, except for the three excluded names.
                     If ((HtmlAgilityPack.HtmlNode.IsClosedElement(e.Name) = False) Or _
-                        (String.Compare(e.Name, StringResources.StringLookup.SLMGMchPru(10646), True) = 0 AndAlso e.HasAttributes = True)) And _
-                    (String.Compare(e.Name, StringResources.StringLookup.SLMGMchPru(9044), True) <> 0) And _
-                    (String.Compare(EncodeForCurrentCulture(e.Name), StringResources.StringLookup.SLMGMchPru(1516), True) <> 0) And _
-                    (String.Compare(EncodeForCurrentCulture(e.Name), StringResources.StringLookup.SLMGMchPru(9120), True) <> 0) Then
-                        WriteEncodedText(StringResources.StringLookup.SLMGMchPru(5200) & e.Name & StringResources.StringLookup.SLMGMchPru(11854), output)
+                        (String.Compare(e.Name, StringResources.StringLookup.GetString(10646), True) = 0 AndAlso e.HasAttributes = True)) And _
+                    (String.Compare(e.Name, StringResources.StringLookup.GetString(9044), True) <> 0) And _
+                    (String.Compare(EncodeForCurrentCulture(e.Name), StringResources.StringLookup.GetString(1516), True) <> 0) And _
+                    (String.Compare(EncodeForCurrentCulture(e.Name), StringResources.StringLookup.GetString(9120), True) <> 0) Then
+                        WriteEncodedText(StringResources.StringLookup.GetString(5200) & e.Name & StringResources.StringLookup.GetString(11854), output)
                         ' Every end tag is followed by a line break, and the check below may add a
                         ' second one.
                         output.Write(Environment.NewLine)
@@ -741,7 +741,7 @@ Partial Friend Class FileTranslator
                         Try
                             ' LastIndexOf looks at the tag end nearest the close of OuterHtml. A
                             ' tab after it also counts here.
-                            Dim i As Integer = e.OuterHtml.LastIndexOf(StringResources.StringLookup.SLMGMchPru(5194))
+                            Dim i As Integer = e.OuterHtml.LastIndexOf(StringResources.StringLookup.GetString(5194))
 
                             If ((i <> -1) And e.OuterHtml.Length > i + 1) Then
                                 If (Asc(e.OuterHtml(i + 1)) = Asc(Environment.NewLine)) Or _

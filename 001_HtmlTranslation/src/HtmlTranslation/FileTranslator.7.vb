@@ -27,14 +27,14 @@ Namespace HtmlTranslation
                 Case HtmlNodeType.Element
                     If startNode.Attributes.Count > 0 Then
                         ' The extra lookup after the name is added only when attributes follow.
-                        WriteEncodedText(StringResources.StringLookup.SLMGMchPru(5188) & startNode.Name & StringResources.StringLookup.SLMGMchPru(8952), strWriter)
+                        WriteEncodedText(StringResources.StringLookup.GetString(5188) & startNode.Name & StringResources.StringLookup.GetString(8952), strWriter)
                     Else
-                        WriteEncodedText(StringResources.StringLookup.SLMGMchPru(5188) & startNode.Name, strWriter)
+                        WriteEncodedText(StringResources.StringLookup.GetString(5188) & startNode.Name, strWriter)
                     End If
 
                     WriteAttributes(startNode, strWriter)
 
-                    strWriter.Write(StringResources.StringLookup.SLMGMchPru(5194))
+                    strWriter.Write(StringResources.StringLookup.GetString(5194))
 
                     For Each st In startNode.ChildNodes
                         WriteHtmlNode(st, strWriter)
@@ -42,9 +42,9 @@ Namespace HtmlTranslation
 
                     ' Elements in HtmlAgilityPack's closed-element list get no end tag, except
                     ' this one named element when it carries attributes. Or evaluates both sides.
-                    If Not HtmlNode.IsClosedElement(startNode.Name) Or (startNode.Name = StringResources.StringLookup.SLMGMchPru(10646) AndAlso startNode.HasAttributes) Then
+                    If Not HtmlNode.IsClosedElement(startNode.Name) Or (startNode.Name = StringResources.StringLookup.GetString(10646) AndAlso startNode.HasAttributes) Then
 
-                        WriteEncodedText(StringResources.StringLookup.SLMGMchPru(5200) & startNode.Name & StringResources.StringLookup.SLMGMchPru(5194), strWriter)
+                        WriteEncodedText(StringResources.StringLookup.GetString(5200) & startNode.Name & StringResources.StringLookup.GetString(5194), strWriter)
                         strWriter.Write(Environment.NewLine)
 
                     End If
@@ -57,10 +57,10 @@ Namespace HtmlTranslation
 
             ' A pass advances only when TrimStart(" "c) removes the marker just found, so the loop
             ' relies on that marker consisting of spaces.
-            While strText.Contains(StringResources.StringLookup.SLMGMchPru(8952))
+            While strText.Contains(StringResources.StringLookup.GetString(8952))
 
-                Dim indexOfFirstSpace As Integer = strText.IndexOf(StringResources.StringLookup.SLMGMchPru(8952), StringComparison.Ordinal)
-                newStr += (strText.Substring(0, indexOfFirstSpace)) & StringResources.StringLookup.SLMGMchPru(8952)
+                Dim indexOfFirstSpace As Integer = strText.IndexOf(StringResources.StringLookup.GetString(8952), StringComparison.Ordinal)
+                newStr += (strText.Substring(0, indexOfFirstSpace)) & StringResources.StringLookup.GetString(8952)
 
                 strText = strText.Substring(indexOfFirstSpace)
                 strText = strText.TrimStart(New Char() {" "c})
@@ -78,14 +78,14 @@ Namespace HtmlTranslation
             Dim newStr As String = String.Empty
             ' Both alternatives become the common marker first, so the loop below handles a single
             ' kind; HasBoundaryAfter treats the same values as boundaries.
-            strText = strText.Replace(StringResources.StringLookup.SLMGMchPru(8208), StringResources.StringLookup.SLMGMchPru(8952))
-            strText = strText.Replace(StringResources.StringLookup.SLMGMchPru(8214), StringResources.StringLookup.SLMGMchPru(8952))
+            strText = strText.Replace(StringResources.StringLookup.GetString(8208), StringResources.StringLookup.GetString(8952))
+            strText = strText.Replace(StringResources.StringLookup.GetString(8214), StringResources.StringLookup.GetString(8952))
 
             strText = strText.Trim()
-            While strText.Contains(StringResources.StringLookup.SLMGMchPru(8952))
+            While strText.Contains(StringResources.StringLookup.GetString(8952))
 
-                Dim indexOfFirstSpace As Integer = strText.IndexOf(StringResources.StringLookup.SLMGMchPru(8952), StringComparison.Ordinal)
-                newStr += (strText.Substring(0, indexOfFirstSpace)).Trim() & StringResources.StringLookup.SLMGMchPru(8952)
+                Dim indexOfFirstSpace As Integer = strText.IndexOf(StringResources.StringLookup.GetString(8952), StringComparison.Ordinal)
+                newStr += (strText.Substring(0, indexOfFirstSpace)).Trim() & StringResources.StringLookup.GetString(8952)
 
                 strText = strText.Substring(indexOfFirstSpace)
                 strText = strText.TrimStart()
@@ -109,8 +109,8 @@ Namespace HtmlTranslation
 
             'Finding all the html code at start of text(example:"<book>Example text</book>" >> "<book>" is the html code at the start of text).
 
-            While HTMLString.Contains(StringResources.StringLookup.SLMGMchPru(8826)) AndAlso HTMLString.Contains((StringResources.StringLookup.SLMGMchPru(8834)))
-                plainText = HTMLString.Substring(0, HTMLString.IndexOf(StringResources.StringLookup.SLMGMchPru(8826), StringComparison.Ordinal))
+            While HTMLString.Contains(StringResources.StringLookup.GetString(8826)) AndAlso HTMLString.Contains((StringResources.StringLookup.GetString(8834)))
+                plainText = HTMLString.Substring(0, HTMLString.IndexOf(StringResources.StringLookup.GetString(8826), StringComparison.Ordinal))
 
                 If plainText.Trim.Length > 0 Then
                     'Defining the plain text so that we know wich is html code and wich is plain text
@@ -119,14 +119,14 @@ Namespace HtmlTranslation
                     ' The cut ends two characters after the start of the closing marker, so the
                     ' kept markup includes a two-character closing marker; the search runs from
                     ' the start of the remaining text.
-                    HTMLsubstring = HTMLString.Substring(0, HTMLString.IndexOf(StringResources.StringLookup.SLMGMchPru(8834), StringComparison.Ordinal) + 2) 'Defining the html code
-                    strWriter.Write(StringResources.StringLookup.SLMGMchPru(8952) & HTMLsubstring & StringResources.StringLookup.SLMGMchPru(8952)) 'Adding the html code to the final document so it won't be translated and deleted
+                    HTMLsubstring = HTMLString.Substring(0, HTMLString.IndexOf(StringResources.StringLookup.GetString(8834), StringComparison.Ordinal) + 2) 'Defining the html code
+                    strWriter.Write(StringResources.StringLookup.GetString(8952) & HTMLsubstring & StringResources.StringLookup.GetString(8952)) 'Adding the html code to the final document so it won't be translated and deleted
                     HTMLString = HTMLString.Substring(HTMLsubstring.Length) 'Removing the html code from the start of the text
                 Else
                     'In case there is no plain text before the html code
                     'Defining the html code
-                    HTMLsubstring = HTMLString.Substring(0, HTMLString.IndexOf(StringResources.StringLookup.SLMGMchPru(8834), StringComparison.Ordinal) + 2)
-                    strWriter.Write(StringResources.StringLookup.SLMGMchPru(8952) & HTMLsubstring & StringResources.StringLookup.SLMGMchPru(8952)) 'Adding the html code to the final document so it won't be translated and deleted
+                    HTMLsubstring = HTMLString.Substring(0, HTMLString.IndexOf(StringResources.StringLookup.GetString(8834), StringComparison.Ordinal) + 2)
+                    strWriter.Write(StringResources.StringLookup.GetString(8952) & HTMLsubstring & StringResources.StringLookup.GetString(8952)) 'Adding the html code to the final document so it won't be translated and deleted
                     HTMLString = HTMLString.Substring(HTMLsubstring.Length) 'Removing the html code from the start of the text
 
                 End If
@@ -152,13 +152,13 @@ Namespace HtmlTranslation
 
             textList = New ArrayList
 
-            delimPatern = StringResources.StringLookup.SLMGMchPru(11862)
+            delimPatern = StringResources.StringLookup.GetString(11862)
             ' If the pattern has capturing groups, Regex.Split returns the captured delimiters as
             ' entries too. Empty entries are dropped; whitespace-only entries are kept.
             Dim arr As String() = Regex.Split(strText_Modified, delimPatern)
 
             For i As Integer = 0 To arr.Length - 1
-                Dim sTemp As String = arr(i).Replace(Environment.NewLine, StringResources.StringLookup.SLMGMchPru(8952))
+                Dim sTemp As String = arr(i).Replace(Environment.NewLine, StringResources.StringLookup.GetString(8952))
 
                 If Not String.IsNullOrEmpty(sTemp) Then
                     textList.Add(sTemp)
@@ -177,15 +177,15 @@ Namespace HtmlTranslation
             ' These values are swapped out before the split and restored after it, so the
             ' delimiter pattern cannot split inside them; text that already held the substitutes
             ' is also converted on restore.
-            strText_modified = strText_modified.Replace(StringResources.StringLookup.SLMGMchPru(12050), StringResources.StringLookup.SLMGMchPru(5194)).Replace(StringResources.StringLookup.SLMGMchPru(12062), StringResources.StringLookup.SLMGMchPru(5188))
+            strText_modified = strText_modified.Replace(StringResources.StringLookup.GetString(12050), StringResources.StringLookup.GetString(5194)).Replace(StringResources.StringLookup.GetString(12062), StringResources.StringLookup.GetString(5188))
             ReturnList = New ArrayList
-            delimPatern = StringResources.StringLookup.SLMGMchPru(12074)
+            delimPatern = StringResources.StringLookup.GetString(12074)
             Dim arr As String() = Regex.Split(strText_modified, delimPatern)
 
             For i As Integer = 0 To arr.Length - 1
                 Dim sTemp As String = arr(i)
-                sTemp = sTemp.Replace(Environment.NewLine, StringResources.StringLookup.SLMGMchPru(8952))
-                sTemp = sTemp.Replace(StringResources.StringLookup.SLMGMchPru(5194), StringResources.StringLookup.SLMGMchPru(12050)).Replace(StringResources.StringLookup.SLMGMchPru(5188), StringResources.StringLookup.SLMGMchPru(12062))
+                sTemp = sTemp.Replace(Environment.NewLine, StringResources.StringLookup.GetString(8952))
+                sTemp = sTemp.Replace(StringResources.StringLookup.GetString(5194), StringResources.StringLookup.GetString(12050)).Replace(StringResources.StringLookup.GetString(5188), StringResources.StringLookup.GetString(12062))
 
                 If Not String.IsNullOrEmpty(sTemp) Then
                     ReturnList.Add(sTemp)
@@ -199,7 +199,7 @@ Namespace HtmlTranslation
 
             ' Empty input or an empty name returns False.
             If String.IsNullOrEmpty(str) Then Return False
-            str = str.Replace(Environment.NewLine, StringResources.StringLookup.SLMGMchPru(8952))
+            str = str.Replace(Environment.NewLine, StringResources.StringLookup.GetString(8952))
 
             If Not String.IsNullOrEmpty(ditaAttributeName) Then 'This is added to make the check real and make difference between tags that have content and tags that do not have content ( example: "<lq></lq>")
                 If str.Contains(ditaAttributeName) Then
@@ -211,7 +211,7 @@ Namespace HtmlTranslation
                         ' into the marker first, so a line break there counts as a boundary.
                         Dim c As Char = str(pos + ditaAttributeName.Length)
 
-                        If String.Compare(CStr(c), StringResources.StringLookup.SLMGMchPru(8952)) = 0 Or CStr(c) = StringResources.StringLookup.SLMGMchPru(8208) Or CStr(c) = StringResources.StringLookup.SLMGMchPru(8214) Or CStr(c) = StringResources.StringLookup.SLMGMchPru(2244) Or c = ControlChars.Tab Then
+                        If String.Compare(CStr(c), StringResources.StringLookup.GetString(8952)) = 0 Or CStr(c) = StringResources.StringLookup.GetString(8208) Or CStr(c) = StringResources.StringLookup.GetString(8214) Or CStr(c) = StringResources.StringLookup.GetString(2244) Or c = ControlChars.Tab Then
                             Return True
                         Else
                             Return False
@@ -232,8 +232,8 @@ Namespace HtmlTranslation
 
             Dim mc As Match
 
-            Dim pattern As String = StringResources.StringLookup.SLMGMchPru(12288)
-            Dim anotherPattern As String = StringResources.StringLookup.SLMGMchPru(12330)
+            Dim pattern As String = StringResources.StringLookup.GetString(12288)
+            Dim anotherPattern As String = StringResources.StringLookup.GetString(12330)
 
             ' The second pattern is tried first; the first applies only when it finds nothing.
             ' Only the first match is replaced, and strPlaceHolder keeps its incoming value when
@@ -258,8 +258,8 @@ Namespace HtmlTranslation
                 End If
 
                 str = str.Remove(mc.Index, mc.Value.Length)
-                str = str.Insert(mc.Index, StringResources.StringLookup.SLMGMchPru(12384) & retIndex & StringResources.StringLookup.SLMGMchPru(12394))
-                strPlaceHolder = StringResources.StringLookup.SLMGMchPru(12384) & retIndex & StringResources.StringLookup.SLMGMchPru(12394)
+                str = str.Insert(mc.Index, StringResources.StringLookup.GetString(12384) & retIndex & StringResources.StringLookup.GetString(12394))
+                strPlaceHolder = StringResources.StringLookup.GetString(12384) & retIndex & StringResources.StringLookup.GetString(12394)
             End If
 
             Return str
@@ -267,7 +267,7 @@ Namespace HtmlTranslation
 
         Private Function ReplaceAllTagsWithPlaceholders(ByVal str As String, ByRef strPlaceHolder As String) As String
 
-            Dim matchList As MatchCollection = Regex.Matches(str, StringResources.StringLookup.SLMGMchPru(12402))
+            Dim matchList As MatchCollection = Regex.Matches(str, StringResources.StringLookup.GetString(12402))
             Dim matchIndex As Integer = -1
             Dim retIndex As Integer
 
@@ -285,10 +285,10 @@ Namespace HtmlTranslation
 
                 If matchIndex <> -1 Then
                     str = str.Remove(matchIndex, m.Value.Length)
-                    str = str.Insert(matchIndex, StringResources.StringLookup.SLMGMchPru(12384) & retIndex & StringResources.StringLookup.SLMGMchPru(12394))
+                    str = str.Insert(matchIndex, StringResources.StringLookup.GetString(12384) & retIndex & StringResources.StringLookup.GetString(12394))
                     ' strPlaceHolder ends up holding the last placeholder written; earlier ones
                     ' appear only in the returned string.
-                    strPlaceHolder = StringResources.StringLookup.SLMGMchPru(12384) & retIndex & StringResources.StringLookup.SLMGMchPru(12394)
+                    strPlaceHolder = StringResources.StringLookup.GetString(12384) & retIndex & StringResources.StringLookup.GetString(12394)
                 End If
             Next
 
@@ -300,7 +300,7 @@ Namespace HtmlTranslation
         ''' </summary>
         Private Function MaskRepeatedMatches(ByVal str As String, ByRef lstPlaceHolders As List(Of String)) As String
 
-            Dim matchList As MatchCollection = Regex.Matches(str, StringResources.StringLookup.SLMGMchPru(12586))
+            Dim matchList As MatchCollection = Regex.Matches(str, StringResources.StringLookup.GetString(12586))
             Dim matchIndex As Integer = -1
             Dim lstAlreadyAdded As New List(Of String)
 
@@ -313,7 +313,7 @@ Namespace HtmlTranslation
                 ' wrapped once; replacing a repeated value again would wrap already wrapped text a
                 ' second time.
                 If Not lstAlreadyAdded.Contains(m.Value) Then
-                    str = str.Replace(m.Value, String.Format(StringResources.StringLookup.SLMGMchPru(3736), StringResources.StringLookup.SLMGMchPru(12608), m.Value, StringResources.StringLookup.SLMGMchPru(12664)))
+                    str = str.Replace(m.Value, String.Format(StringResources.StringLookup.GetString(3736), StringResources.StringLookup.GetString(12608), m.Value, StringResources.StringLookup.GetString(12664)))
                     lstAlreadyAdded.Add(m.Value)
                 End If
             Next

@@ -25,23 +25,23 @@ Partial Friend Class FileTranslator
         Dim count As Integer
         ' This clean-up of allText runs only when the output written so far already contains the
         ' 10874 string.
-        If strEditor.ToString.Contains(StringResources.StringLookup.SLMGMchPru(10874)) Then
-            If allText.Contains(StringResources.StringLookup.SLMGMchPru(12682)) Then
-                allText = allText.Replace(StringResources.StringLookup.SLMGMchPru(12682), "")
+        If strEditor.ToString.Contains(StringResources.StringLookup.GetString(10874)) Then
+            If allText.Contains(StringResources.StringLookup.GetString(12682)) Then
+                allText = allText.Replace(StringResources.StringLookup.GetString(12682), "")
             End If
-            If allText.Contains(StringResources.StringLookup.SLMGMchPru(12688)) Then
+            If allText.Contains(StringResources.StringLookup.GetString(12688)) Then
                 ' The 12688 string is swapped for 12706 before removing 11568 and swapped back
                 ' afterwards. This way the removal cannot touch occurrences inside 12688. The
                 ' branch at 46 does the same with 12786 and 12802.
-                allText = allText.Replace(StringResources.StringLookup.SLMGMchPru(12688), StringResources.StringLookup.SLMGMchPru(12706))
-                allText = allText.Replace(StringResources.StringLookup.SLMGMchPru(11568), "")
-                allText = allText.Replace(StringResources.StringLookup.SLMGMchPru(12706), StringResources.StringLookup.SLMGMchPru(12688))
-            ElseIf allText.Contains(StringResources.StringLookup.SLMGMchPru(12786)) Then
-                allText = allText.Replace(StringResources.StringLookup.SLMGMchPru(12786), StringResources.StringLookup.SLMGMchPru(12802))
-                allText = allText.Replace(StringResources.StringLookup.SLMGMchPru(11568), "")
-                allText = allText.Replace(StringResources.StringLookup.SLMGMchPru(12802), StringResources.StringLookup.SLMGMchPru(12786))
+                allText = allText.Replace(StringResources.StringLookup.GetString(12688), StringResources.StringLookup.GetString(12706))
+                allText = allText.Replace(StringResources.StringLookup.GetString(11568), "")
+                allText = allText.Replace(StringResources.StringLookup.GetString(12706), StringResources.StringLookup.GetString(12688))
+            ElseIf allText.Contains(StringResources.StringLookup.GetString(12786)) Then
+                allText = allText.Replace(StringResources.StringLookup.GetString(12786), StringResources.StringLookup.GetString(12802))
+                allText = allText.Replace(StringResources.StringLookup.GetString(11568), "")
+                allText = allText.Replace(StringResources.StringLookup.GetString(12802), StringResources.StringLookup.GetString(12786))
             Else
-                allText = allText.Replace(StringResources.StringLookup.SLMGMchPru(11568), "")
+                allText = allText.Replace(StringResources.StringLookup.GetString(11568), "")
             End If
         End If
 
@@ -51,7 +51,7 @@ Partial Friend Class FileTranslator
         _fileExtension = Globals.FileExtensions.Ascx OrElse
         _fileExtension = Globals.FileExtensions.Asp OrElse
         _fileExtension = Globals.FileExtensions.Aspx Then
-            If Regex.Replace(allText, StringResources.StringLookup.SLMGMchPru(12586), String.Empty).Trim = String.Empty Then
+            If Regex.Replace(allText, StringResources.StringLookup.GetString(12586), String.Empty).Trim = String.Empty Then
                 WriteWithLineEnding(strEditor, allText, False)
                 Exit Sub
             End If
@@ -92,7 +92,7 @@ Partial Friend Class FileTranslator
                         Dim thisLocation As Integer
                         ' These two terms are found anywhere in the text; every other term must
                         ' match as a whole word.
-                        If String.Compare(ProtectedTerms(todoIndex).ToString, StringResources.StringLookup.SLMGMchPru(7552)) = 0 Or String.Compare(ProtectedTerms(todoIndex).ToString, StringResources.StringLookup.SLMGMchPru(7546)) = 0 Then
+                        If String.Compare(ProtectedTerms(todoIndex).ToString, StringResources.StringLookup.GetString(7552)) = 0 Or String.Compare(ProtectedTerms(todoIndex).ToString, StringResources.StringLookup.GetString(7546)) = 0 Then
                             thisLocation = Editor.Find(ProtectedTerms(todoIndex).ToString, RichTextBoxFinds.None)
                         Else
                             thisLocation = Editor.Find(ProtectedTerms(todoIndex).ToString, RichTextBoxFinds.WholeWord)
@@ -101,7 +101,7 @@ Partial Friend Class FileTranslator
                         ' updated text. The loop ends once Find no longer finds the term.
                         Do While thisLocation > -1
                             Dim strToDoText = txt.Substring(thisLocation, ProtectedTerms(todoIndex).ToString.Length)
-                            strToDoText = HtmlAgilityPack.HtmlEntity.Entitize(strToDoText, False).Replace(StringResources.StringLookup.SLMGMchPru(5188), StringResources.StringLookup.SLMGMchPru(12062)).Replace(StringResources.StringLookup.SLMGMchPru(5194), StringResources.StringLookup.SLMGMchPru(12050))
+                            strToDoText = HtmlAgilityPack.HtmlEntity.Entitize(strToDoText, False).Replace(StringResources.StringLookup.GetString(5188), StringResources.StringLookup.GetString(12062)).Replace(StringResources.StringLookup.GetString(5194), StringResources.StringLookup.GetString(12050))
                             If Not PlaceholderValues.Contains(strToDoText) Then
                                 ' ArrayList.Add returns the index of the new item, and that index
                                 ' becomes the placeholder number.
@@ -114,12 +114,12 @@ Partial Friend Class FileTranslator
                             ' The term is replaced by prefix, index, suffix. For example, a term
                             ' stored at index 3 becomes the 12384 string, then "3", then the 12394
                             ' string.
-                            txt = txt.Insert(thisLocation, StringResources.StringLookup.SLMGMchPru(12384) & indexOfStringInStringArray & StringResources.StringLookup.SLMGMchPru(12394))
+                            txt = txt.Insert(thisLocation, StringResources.StringLookup.GetString(12384) & indexOfStringInStringArray & StringResources.StringLookup.GetString(12394))
                             placeholderAdded = True
 
                             'remove current text and go to the next one
                             Editor.Text = txt
-                            If String.Compare(ProtectedTerms(todoIndex).ToString, StringResources.StringLookup.SLMGMchPru(7552)) = 0 Or String.Compare(ProtectedTerms(todoIndex).ToString, StringResources.StringLookup.SLMGMchPru(7546)) = 0 Then
+                            If String.Compare(ProtectedTerms(todoIndex).ToString, StringResources.StringLookup.GetString(7552)) = 0 Or String.Compare(ProtectedTerms(todoIndex).ToString, StringResources.StringLookup.GetString(7546)) = 0 Then
                                 thisLocation = Editor.Find(ProtectedTerms(todoIndex).ToString, RichTextBoxFinds.None)
                             Else
                                 thisLocation = Editor.Find(ProtectedTerms(todoIndex).ToString, RichTextBoxFinds.WholeWord)
@@ -127,7 +127,7 @@ Partial Friend Class FileTranslator
 
                         Loop
                     Next
-                    txt = txt.Replace(StringResources.StringLookup.SLMGMchPru(5188), StringResources.StringLookup.SLMGMchPru(12062)).Replace(StringResources.StringLookup.SLMGMchPru(5194), StringResources.StringLookup.SLMGMchPru(12050))
+                    txt = txt.Replace(StringResources.StringLookup.GetString(5188), StringResources.StringLookup.GetString(12062)).Replace(StringResources.StringLookup.GetString(5194), StringResources.StringLookup.GetString(12050))
                     DeEntitizedText = txt
                 End If
                 ' A segment with any shielded term skips the memory lookup and is queued as it is.
@@ -137,7 +137,7 @@ Partial Friend Class FileTranslator
                     If Not textsToTranslate.Contains(DeEntitizedText) Then
                         ' A segment that is empty once the 12910 string is removed is not queued,
                         ' and nothing is written for it.
-                        If Not String.IsNullOrEmpty(DeEntitizedText.Replace(StringResources.StringLookup.SLMGMchPru(12910).ToString, String.Empty)) Then
+                        If Not String.IsNullOrEmpty(DeEntitizedText.Replace(StringResources.StringLookup.GetString(12910).ToString, String.Empty)) Then
                             textsToTranslate.Add(DeEntitizedText)
                             WriteNumberedPlaceholder(strEditor, textIndex, blnTranslate, WriteMode.PlaceholderStyle.TranslationFound)
                             textIndex = textIndex + 1
@@ -158,8 +158,8 @@ Partial Friend Class FileTranslator
             ' A line ending in the trimmed 1686 string that also has other content is treated as
             ' having a boundary.
             If Not blnTranslate AndAlso
-                Not String.IsNullOrEmpty(txt.Replace(StringResources.StringLookup.SLMGMchPru(1686).Trim, String.Empty).Trim) AndAlso
-                txt.EndsWith(StringResources.StringLookup.SLMGMchPru(1686).Trim) Then
+                Not String.IsNullOrEmpty(txt.Replace(StringResources.StringLookup.GetString(1686).Trim, String.Empty).Trim) AndAlso
+                txt.EndsWith(StringResources.StringLookup.GetString(1686).Trim) Then
                 blnTranslate = True
             End If
 
@@ -189,17 +189,17 @@ Partial Friend Class FileTranslator
                     Else
                         NOHTMLTags = plainTextReserved
                         ' Line breaks are replaced so each queued text stays a single entry.
-                        NOHTMLTags = NOHTMLTags.Replace(Environment.NewLine, StringResources.StringLookup.SLMGMchPru(11582))
+                        NOHTMLTags = NOHTMLTags.Replace(Environment.NewLine, StringResources.StringLookup.GetString(11582))
                         If blnTranslate Then
-                            If NOHTMLTags.EndsWith(StringResources.StringLookup.SLMGMchPru(1686).Trim) Then
+                            If NOHTMLTags.EndsWith(StringResources.StringLookup.GetString(1686).Trim) Then
                                 ' TrimEnd removes every trailing character found in the set, not
                                 ' just one copy of the string.
-                                NOHTMLTags = NOHTMLTags.TrimEnd(StringResources.StringLookup.SLMGMchPru(1686).Trim.ToCharArray)
+                                NOHTMLTags = NOHTMLTags.TrimEnd(StringResources.StringLookup.GetString(1686).Trim.ToCharArray)
                             End If
                         End If
                         If Not textsToTranslate.Contains(NOHTMLTags) Then
 
-                            If Not String.IsNullOrEmpty(NOHTMLTags.Replace(StringResources.StringLookup.SLMGMchPru(12910).ToString, String.Empty)) Then
+                            If Not String.IsNullOrEmpty(NOHTMLTags.Replace(StringResources.StringLookup.GetString(12910).ToString, String.Empty)) Then
                                 textsToTranslate.Add(NOHTMLTags)
                                 WriteNumberedPlaceholder(strEditor, textIndex, blnTranslate, WriteMode.PlaceholderStyle.TranslationFound)
                                 textIndex = textIndex + 1
@@ -222,7 +222,7 @@ Partial Friend Class FileTranslator
                 If Not translation_From_Db.LockTranslation AndAlso Not translation_From_Db.AddedOrModifiedByUser AndAlso TranslationMemoryRepository.IsOnOrAfter(LastUpdateCheck, translation_From_Db.NextUpdateDate) Then
                     If Not textsToTranslate.Contains(translation_From_Db.SourceText) Then
 
-                        If Not String.IsNullOrEmpty(translation_From_Db.SourceText.Replace(StringResources.StringLookup.SLMGMchPru(12910).ToString, String.Empty)) Then
+                        If Not String.IsNullOrEmpty(translation_From_Db.SourceText.Replace(StringResources.StringLookup.GetString(12910).ToString, String.Empty)) Then
                             textsToTranslate.Add(translation_From_Db.SourceText)
                             WriteNumberedPlaceholder(strEditor, textIndex, blnTranslate, WriteMode.PlaceholderStyle.TranslationFound)
                             textIndex = textIndex + 1
@@ -243,7 +243,7 @@ Partial Friend Class FileTranslator
                     If EncodeEntities Then
                         finalTxt = HtmlAgilityPack.HtmlEntity.Entitize(finalTxt, False)
                     Else
-                        finalTxt = finalTxt.Replace(StringResources.StringLookup.SLMGMchPru(12916), StringResources.StringLookup.SLMGMchPru(11568)).Replace(StringResources.StringLookup.SLMGMchPru(5194), StringResources.StringLookup.SLMGMchPru(12050)).Replace(StringResources.StringLookup.SLMGMchPru(5188), StringResources.StringLookup.SLMGMchPru(12062))
+                        finalTxt = finalTxt.Replace(StringResources.StringLookup.GetString(12916), StringResources.StringLookup.GetString(11568)).Replace(StringResources.StringLookup.GetString(5194), StringResources.StringLookup.GetString(12050)).Replace(StringResources.StringLookup.GetString(5188), StringResources.StringLookup.GetString(12062))
                     End If
                     WriteWithLineEnding(strEditor, finalTxt, blnTranslate)
                 End If
@@ -261,20 +261,20 @@ Partial Friend Class FileTranslator
                                 ByRef intNumberOfTranslationManual As Integer)
         Dim placeholderAdded As Boolean
         Dim wordCounter, wordIndex As Integer
-        If strEditor.ToString.Contains(StringResources.StringLookup.SLMGMchPru(10874)) Then
-            If allText.Contains(StringResources.StringLookup.SLMGMchPru(12682)) Then
-                allText = allText.Replace(StringResources.StringLookup.SLMGMchPru(12682), "")
+        If strEditor.ToString.Contains(StringResources.StringLookup.GetString(10874)) Then
+            If allText.Contains(StringResources.StringLookup.GetString(12682)) Then
+                allText = allText.Replace(StringResources.StringLookup.GetString(12682), "")
             End If
-            If allText.Contains(StringResources.StringLookup.SLMGMchPru(12688)) Then
-                allText = allText.Replace(StringResources.StringLookup.SLMGMchPru(12688), StringResources.StringLookup.SLMGMchPru(12706))
-                allText = allText.Replace(StringResources.StringLookup.SLMGMchPru(11568), "")
-                allText = allText.Replace(StringResources.StringLookup.SLMGMchPru(12706), StringResources.StringLookup.SLMGMchPru(12688))
-            ElseIf allText.Contains(StringResources.StringLookup.SLMGMchPru(12786)) Then
-                allText = allText.Replace(StringResources.StringLookup.SLMGMchPru(12786), StringResources.StringLookup.SLMGMchPru(12802))
-                allText = allText.Replace(StringResources.StringLookup.SLMGMchPru(11568), "")
-                allText = allText.Replace(StringResources.StringLookup.SLMGMchPru(12802), StringResources.StringLookup.SLMGMchPru(12786))
+            If allText.Contains(StringResources.StringLookup.GetString(12688)) Then
+                allText = allText.Replace(StringResources.StringLookup.GetString(12688), StringResources.StringLookup.GetString(12706))
+                allText = allText.Replace(StringResources.StringLookup.GetString(11568), "")
+                allText = allText.Replace(StringResources.StringLookup.GetString(12706), StringResources.StringLookup.GetString(12688))
+            ElseIf allText.Contains(StringResources.StringLookup.GetString(12786)) Then
+                allText = allText.Replace(StringResources.StringLookup.GetString(12786), StringResources.StringLookup.GetString(12802))
+                allText = allText.Replace(StringResources.StringLookup.GetString(11568), "")
+                allText = allText.Replace(StringResources.StringLookup.GetString(12802), StringResources.StringLookup.GetString(12786))
             Else
-                allText = allText.Replace(StringResources.StringLookup.SLMGMchPru(11568), "")
+                allText = allText.Replace(StringResources.StringLookup.GetString(11568), "")
             End If
         End If
 
@@ -282,7 +282,7 @@ Partial Friend Class FileTranslator
         _fileExtension = Globals.FileExtensions.Ascx OrElse
         _fileExtension = Globals.FileExtensions.Asp OrElse
         _fileExtension = Globals.FileExtensions.Aspx Then
-            If Regex.Replace(allText, StringResources.StringLookup.SLMGMchPru(12586), String.Empty).Trim = String.Empty Then
+            If Regex.Replace(allText, StringResources.StringLookup.GetString(12586), String.Empty).Trim = String.Empty Then
                 WriteWithLineEnding(strEditor, allText, False)
                 Exit Sub
             End If
@@ -316,7 +316,7 @@ Partial Friend Class FileTranslator
             currentLine = CStr(fileLines(lineIndex))
             txt = currentLine
             ' This replacement runs before word counting, so it affects the count.
-            txt = txt.Replace(StringResources.StringLookup.SLMGMchPru(8920), StringResources.StringLookup.SLMGMchPru(1686))
+            txt = txt.Replace(StringResources.StringLookup.GetString(8920), StringResources.StringLookup.GetString(1686))
             blnTranslate = HasBoundaryAfter(allText, currentLine)
             txt = NormalizeSegments(txt)
             Dim wordCount As Integer = Globals.WordCountForLimitation(txt)
@@ -326,19 +326,19 @@ Partial Friend Class FileTranslator
             ' already added, only 20 remain, so LimitReached is set.
             If Globals.WordsAddedForTranslation + wordCount > wordLimit Then
                 If wordLimit - Globals.WordsAddedForTranslation > 30 Then
-                    Dim words As String() = Regex.Split(txt, StringResources.StringLookup.SLMGMchPru(1712))
+                    Dim words As String() = Regex.Split(txt, StringResources.StringLookup.GetString(1712))
                     Dim partialText As String = String.Empty
                     ' Words equal to the 1686 string, or empty, are copied into partialText but do
                     ' not count toward the remaining allowance.
                     Do While wordCounter < wordLimit - Globals.WordsAddedForTranslation
-                        partialText = partialText & words(wordIndex) & StringResources.StringLookup.SLMGMchPru(8952)
-                        If words(wordIndex) <> StringResources.StringLookup.SLMGMchPru(1686) AndAlso Not String.IsNullOrEmpty(words(wordIndex)) Then
+                        partialText = partialText & words(wordIndex) & StringResources.StringLookup.GetString(8952)
+                        If words(wordIndex) <> StringResources.StringLookup.GetString(1686) AndAlso Not String.IsNullOrEmpty(words(wordIndex)) Then
                             wordCounter = wordCounter + 1
                         End If
                         wordIndex = wordIndex + 1
                     Loop
                     Do While wordIndex < words.Length
-                        remainingText = remainingText & StringResources.StringLookup.SLMGMchPru(8952) & words(wordIndex)
+                        remainingText = remainingText & StringResources.StringLookup.GetString(8952) & words(wordIndex)
                         wordIndex = wordIndex + 1
                     Loop
                     txt = partialText
@@ -362,14 +362,14 @@ Partial Friend Class FileTranslator
                     Editor.Text = txt
                     For todoIndex As Integer = 0 To ProtectedTerms.Length - 1
                         Dim thisLocation As Integer
-                        If String.Compare(ProtectedTerms(todoIndex).ToString, StringResources.StringLookup.SLMGMchPru(7552)) = 0 Or String.Compare(ProtectedTerms(todoIndex).ToString, StringResources.StringLookup.SLMGMchPru(7546)) = 0 Then
+                        If String.Compare(ProtectedTerms(todoIndex).ToString, StringResources.StringLookup.GetString(7552)) = 0 Or String.Compare(ProtectedTerms(todoIndex).ToString, StringResources.StringLookup.GetString(7546)) = 0 Then
                             thisLocation = Editor.Find(ProtectedTerms(todoIndex).ToString, RichTextBoxFinds.None)
                         Else
                             thisLocation = Editor.Find(ProtectedTerms(todoIndex).ToString, RichTextBoxFinds.WholeWord)
                         End If
                         Do While thisLocation > -1
                             Dim strToDoText = txt.Substring(thisLocation, ProtectedTerms(todoIndex).ToString.Length)
-                            strToDoText = HtmlAgilityPack.HtmlEntity.Entitize(strToDoText, False).Replace(StringResources.StringLookup.SLMGMchPru(5188), StringResources.StringLookup.SLMGMchPru(12062)).Replace(StringResources.StringLookup.SLMGMchPru(5194), StringResources.StringLookup.SLMGMchPru(12050))
+                            strToDoText = HtmlAgilityPack.HtmlEntity.Entitize(strToDoText, False).Replace(StringResources.StringLookup.GetString(5188), StringResources.StringLookup.GetString(12062)).Replace(StringResources.StringLookup.GetString(5194), StringResources.StringLookup.GetString(12050))
                             Dim indexOfStringInStringArray As Integer
                             If Not PlaceholderValues.Contains(strToDoText) Then
                                 indexOfStringInStringArray = PlaceholderValues.Add(strToDoText)
@@ -378,12 +378,12 @@ Partial Friend Class FileTranslator
                             End If
 
                             txt = txt.Remove(thisLocation, ProtectedTerms(todoIndex).ToString.Length)
-                            txt = txt.Insert(thisLocation, StringResources.StringLookup.SLMGMchPru(12384) & indexOfStringInStringArray & StringResources.StringLookup.SLMGMchPru(12394))
+                            txt = txt.Insert(thisLocation, StringResources.StringLookup.GetString(12384) & indexOfStringInStringArray & StringResources.StringLookup.GetString(12394))
                             placeholderAdded = True
 
                             'remove current text and go to the next one
                             Editor.Text = txt
-                            If String.Compare(ProtectedTerms(todoIndex).ToString, StringResources.StringLookup.SLMGMchPru(7552)) = 0 Or String.Compare(ProtectedTerms(todoIndex).ToString, StringResources.StringLookup.SLMGMchPru(7546)) = 0 Then
+                            If String.Compare(ProtectedTerms(todoIndex).ToString, StringResources.StringLookup.GetString(7552)) = 0 Or String.Compare(ProtectedTerms(todoIndex).ToString, StringResources.StringLookup.GetString(7546)) = 0 Then
                                 thisLocation = Editor.Find(ProtectedTerms(todoIndex).ToString, RichTextBoxFinds.None)
                             Else
                                 thisLocation = Editor.Find(ProtectedTerms(todoIndex).ToString, RichTextBoxFinds.WholeWord)
@@ -391,12 +391,12 @@ Partial Friend Class FileTranslator
 
                         Loop
                     Next
-                    txt = txt.Replace(StringResources.StringLookup.SLMGMchPru(5188), StringResources.StringLookup.SLMGMchPru(12062)).Replace(StringResources.StringLookup.SLMGMchPru(5194), StringResources.StringLookup.SLMGMchPru(12050))
+                    txt = txt.Replace(StringResources.StringLookup.GetString(5188), StringResources.StringLookup.GetString(12062)).Replace(StringResources.StringLookup.GetString(5194), StringResources.StringLookup.GetString(12050))
                     DeEntitizedText = txt
                 End If
                 If placeholderAdded Then
                     If Not textsToTranslate.Contains(DeEntitizedText) Then
-                        If Not String.IsNullOrEmpty(DeEntitizedText.Replace(StringResources.StringLookup.SLMGMchPru(12910).ToString, String.Empty)) Then
+                        If Not String.IsNullOrEmpty(DeEntitizedText.Replace(StringResources.StringLookup.GetString(12910).ToString, String.Empty)) Then
                             textsToTranslate.Add(DeEntitizedText)
                             ' Words are added to the total only when a text is newly queued; a
                             ' duplicate adds nothing.
@@ -416,8 +416,8 @@ Partial Friend Class FileTranslator
             End If
 
             If Not blnTranslate AndAlso
-                Not String.IsNullOrEmpty(txt.Replace(StringResources.StringLookup.SLMGMchPru(1686).Trim, String.Empty).Trim) AndAlso
-                txt.EndsWith(StringResources.StringLookup.SLMGMchPru(1686).Trim) Then
+                Not String.IsNullOrEmpty(txt.Replace(StringResources.StringLookup.GetString(1686).Trim, String.Empty).Trim) AndAlso
+                txt.EndsWith(StringResources.StringLookup.GetString(1686).Trim) Then
                 blnTranslate = True
             End If
 
@@ -444,15 +444,15 @@ Partial Friend Class FileTranslator
                         Continue For
                     Else
                         NOHTMLTags = plainTextReserved
-                        NOHTMLTags = NOHTMLTags.Replace(Environment.NewLine, StringResources.StringLookup.SLMGMchPru(11582))
+                        NOHTMLTags = NOHTMLTags.Replace(Environment.NewLine, StringResources.StringLookup.GetString(11582))
                         If blnTranslate Then
-                            If NOHTMLTags.EndsWith(StringResources.StringLookup.SLMGMchPru(1686).Trim) Then
-                                NOHTMLTags = NOHTMLTags.TrimEnd(StringResources.StringLookup.SLMGMchPru(1686).Trim.ToCharArray)
+                            If NOHTMLTags.EndsWith(StringResources.StringLookup.GetString(1686).Trim) Then
+                                NOHTMLTags = NOHTMLTags.TrimEnd(StringResources.StringLookup.GetString(1686).Trim.ToCharArray)
                             End If
                         End If
                         If Not textsToTranslate.Contains(NOHTMLTags) Then
 
-                            If Not String.IsNullOrEmpty(NOHTMLTags.Replace(StringResources.StringLookup.SLMGMchPru(12910).ToString, String.Empty)) Then
+                            If Not String.IsNullOrEmpty(NOHTMLTags.Replace(StringResources.StringLookup.GetString(12910).ToString, String.Empty)) Then
                                 textsToTranslate.Add(NOHTMLTags)
                                 Globals.WordsAddedForTranslation = Globals.WordsAddedForTranslation + wordCount
                                 WriteNumberedPlaceholder(strEditor, textIndex, blnTranslate, WriteMode.PlaceholderStyle.TranslationFound)
@@ -481,7 +481,7 @@ Partial Friend Class FileTranslator
                 If (Not translation_From_Db.LockTranslation AndAlso Not translation_From_Db.AddedOrModifiedByUser) And TranslationMemoryRepository.IsOnOrAfter(LastUpdateCheck, translation_From_Db.NextUpdateDate) Then
                     If Not textsToTranslate.Contains(translation_From_Db.SourceText) Then
 
-                        If Not String.IsNullOrEmpty(translation_From_Db.SourceText.Replace(StringResources.StringLookup.SLMGMchPru(12910).ToString, String.Empty)) Then
+                        If Not String.IsNullOrEmpty(translation_From_Db.SourceText.Replace(StringResources.StringLookup.GetString(12910).ToString, String.Empty)) Then
                             textsToTranslate.Add(translation_From_Db.SourceText)
                             WriteNumberedPlaceholder(strEditor, textIndex, blnTranslate, WriteMode.PlaceholderStyle.TranslationFound)
                             textIndex = textIndex + 1
@@ -499,7 +499,7 @@ Partial Friend Class FileTranslator
                     If EncodeEntities Then
                         finalTxt = HtmlAgilityPack.HtmlEntity.Entitize(finalTxt, False)
                     Else
-                        finalTxt = finalTxt.Replace(StringResources.StringLookup.SLMGMchPru(12916), StringResources.StringLookup.SLMGMchPru(11568)).Replace(StringResources.StringLookup.SLMGMchPru(5194), StringResources.StringLookup.SLMGMchPru(12050)).Replace(StringResources.StringLookup.SLMGMchPru(5188), StringResources.StringLookup.SLMGMchPru(12062))
+                        finalTxt = finalTxt.Replace(StringResources.StringLookup.GetString(12916), StringResources.StringLookup.GetString(11568)).Replace(StringResources.StringLookup.GetString(5194), StringResources.StringLookup.GetString(12050)).Replace(StringResources.StringLookup.GetString(5188), StringResources.StringLookup.GetString(12062))
                     End If
                     WriteWithLineEnding(strEditor, finalTxt, blnTranslate)
                 End If

@@ -23,8 +23,8 @@ Partial Friend Class FileTranslator
     Private Function CleanText(ByVal sHTML As String) As String
         ' The full token is replaced first and then its trimmed forms, so leftovers with less
         ' surrounding whitespace are still caught.
-        Dim returnedHTML As String = sHTML.Replace(StringResources.StringLookup.SLMGMchPru(1686), StringResources.StringLookup.SLMGMchPru(8952)).Replace(StringResources.StringLookup.SLMGMchPru(1686).TrimStart, StringResources.StringLookup.SLMGMchPru(8952)).Replace(StringResources.StringLookup.SLMGMchPru(1686).TrimEnd, StringResources.StringLookup.SLMGMchPru(8952)).Replace(StringResources.StringLookup.SLMGMchPru(1686).Trim, StringResources.StringLookup.SLMGMchPru(8952))
-        returnedHTML = returnedHTML.Replace(StringResources.StringLookup.SLMGMchPru(11582), Environment.NewLine).Replace(StringResources.StringLookup.SLMGMchPru(11582).TrimStart, Environment.NewLine).Replace(StringResources.StringLookup.SLMGMchPru(11582).TrimEnd, Environment.NewLine).Replace(StringResources.StringLookup.SLMGMchPru(11582).Trim, Environment.NewLine)
+        Dim returnedHTML As String = sHTML.Replace(StringResources.StringLookup.GetString(1686), StringResources.StringLookup.GetString(8952)).Replace(StringResources.StringLookup.GetString(1686).TrimStart, StringResources.StringLookup.GetString(8952)).Replace(StringResources.StringLookup.GetString(1686).TrimEnd, StringResources.StringLookup.GetString(8952)).Replace(StringResources.StringLookup.GetString(1686).Trim, StringResources.StringLookup.GetString(8952))
+        returnedHTML = returnedHTML.Replace(StringResources.StringLookup.GetString(11582), Environment.NewLine).Replace(StringResources.StringLookup.GetString(11582).TrimStart, Environment.NewLine).Replace(StringResources.StringLookup.GetString(11582).TrimEnd, Environment.NewLine).Replace(StringResources.StringLookup.GetString(11582).Trim, Environment.NewLine)
 
         returnedHTML = HtmlEntity.DeEntitize(returnedHTML).Trim()
         Return returnedHTML
@@ -46,7 +46,7 @@ Partial Friend Class FileTranslator
             ' An anchor whose attribute holds either of these values has only its attributes
             ' translated, and its inner text is not. Any other anchor goes through inner-text
             ' handling.
-            If (HasAttributeValue(node, StringResources.StringLookup.SLMGMchPru(8896), StringResources.StringLookup.SLMGMchPru(9012)) OrElse HasAttributeValue(node, StringResources.StringLookup.SLMGMchPru(8896), StringResources.StringLookup.SLMGMchPru(9028))) Then
+            If (HasAttributeValue(node, StringResources.StringLookup.GetString(8896), StringResources.StringLookup.GetString(9012)) OrElse HasAttributeValue(node, StringResources.StringLookup.GetString(8896), StringResources.StringLookup.GetString(9028))) Then
 
                 allAttributesToReplace.Add("roleconfirm")
                 TranslateAttributes(node, originalHTML, allAttributesToReplace, translationMemory, memoryId, [resultCollection], globalMemoryId)
@@ -58,7 +58,7 @@ Partial Friend Class FileTranslator
             End If
 
         ElseIf String.Compare(strNodeName, "span", True) = 0 Then
-            If (HasAttributeValue(node, "href", StringResources.StringLookup.SLMGMchPru(9056)) OrElse HasAttributeValue(node, "href", StringResources.StringLookup.SLMGMchPru(9094))) Then
+            If (HasAttributeValue(node, "href", StringResources.StringLookup.GetString(9056)) OrElse HasAttributeValue(node, "href", StringResources.StringLookup.GetString(9094))) Then
 
                 allAttributesToReplace.Add("datatitle")
                 TranslateAttributes(node, originalHTML, allAttributesToReplace, translationMemory, memoryId, [resultCollection], globalMemoryId)
@@ -77,50 +77,50 @@ Partial Friend Class FileTranslator
             TranslateAttributes(node, originalHTML, allAttributesToReplace, translationMemory, memoryId, [resultCollection], globalMemoryId)
 
 
-        ElseIf String.Compare(strNodeName, StringResources.StringLookup.SLMGMchPru(9140), True, System.Globalization.CultureInfo.InvariantCulture) = 0 OrElse String.Compare(strNodeName, StringResources.StringLookup.SLMGMchPru(9196), True, System.Globalization.CultureInfo.InvariantCulture) = 0 OrElse String.Compare(strNodeName, StringResources.StringLookup.SLMGMchPru(9236), True, System.Globalization.CultureInfo.InvariantCulture) = 0 _
-                    OrElse String.Compare(strNodeName, StringResources.StringLookup.SLMGMchPru(9300), True, System.Globalization.CultureInfo.InvariantCulture) = 0 OrElse String.Compare(strNodeName, StringResources.StringLookup.SLMGMchPru(9344), True, System.Globalization.CultureInfo.InvariantCulture) = 0 Then
+        ElseIf String.Compare(strNodeName, StringResources.StringLookup.GetString(9140), True, System.Globalization.CultureInfo.InvariantCulture) = 0 OrElse String.Compare(strNodeName, StringResources.StringLookup.GetString(9196), True, System.Globalization.CultureInfo.InvariantCulture) = 0 OrElse String.Compare(strNodeName, StringResources.StringLookup.GetString(9236), True, System.Globalization.CultureInfo.InvariantCulture) = 0 _
+                    OrElse String.Compare(strNodeName, StringResources.StringLookup.GetString(9300), True, System.Globalization.CultureInfo.InvariantCulture) = 0 OrElse String.Compare(strNodeName, StringResources.StringLookup.GetString(9344), True, System.Globalization.CultureInfo.InvariantCulture) = 0 Then
 
-            allAttributesToReplace.Add(StringResources.StringLookup.SLMGMchPru(9386))
-            allAttributesToReplace.Add(StringResources.StringLookup.SLMGMchPru(9414))
-
-            TranslateAttributes(node, originalHTML, allAttributesToReplace, translationMemory, memoryId, [resultCollection], globalMemoryId)
-
-        ElseIf String.Compare(strNodeName, StringResources.StringLookup.SLMGMchPru(9426), True, System.Globalization.CultureInfo.InvariantCulture) = 0 OrElse String.Compare(strNodeName, StringResources.StringLookup.SLMGMchPru(9458), True, System.Globalization.CultureInfo.InvariantCulture) = 0 OrElse String.Compare(strNodeName, StringResources.StringLookup.SLMGMchPru(9482), True, System.Globalization.CultureInfo.InvariantCulture) = 0 _
-                    OrElse String.Compare(strNodeName, StringResources.StringLookup.SLMGMchPru(9510), True, System.Globalization.CultureInfo.InvariantCulture) = 0 OrElse String.Compare(strNodeName, StringResources.StringLookup.SLMGMchPru(9532), True, System.Globalization.CultureInfo.InvariantCulture) = 0 OrElse String.Compare(strNodeName, StringResources.StringLookup.SLMGMchPru(9560), True, System.Globalization.CultureInfo.InvariantCulture) = 0 _
-                    OrElse String.Compare(strNodeName, StringResources.StringLookup.SLMGMchPru(9586), True, System.Globalization.CultureInfo.InvariantCulture) = 0 OrElse String.Compare(strNodeName, StringResources.StringLookup.SLMGMchPru(9612), True, System.Globalization.CultureInfo.InvariantCulture) = 0 OrElse String.Compare(strNodeName, StringResources.StringLookup.SLMGMchPru(9640), True, System.Globalization.CultureInfo.InvariantCulture) = 0 Then
-
-            allAttributesToReplace.Add(StringResources.StringLookup.SLMGMchPru(9414))
+            allAttributesToReplace.Add(StringResources.StringLookup.GetString(9386))
+            allAttributesToReplace.Add(StringResources.StringLookup.GetString(9414))
 
             TranslateAttributes(node, originalHTML, allAttributesToReplace, translationMemory, memoryId, [resultCollection], globalMemoryId)
 
-        ElseIf String.Compare(strNodeName, StringResources.StringLookup.SLMGMchPru(9670), True, System.Globalization.CultureInfo.InvariantCulture) = 0 OrElse String.Compare(strNodeName, StringResources.StringLookup.SLMGMchPru(9708), True, System.Globalization.CultureInfo.InvariantCulture) = 0 OrElse String.Compare(strNodeName, StringResources.StringLookup.SLMGMchPru(9742), True, System.Globalization.CultureInfo.InvariantCulture) = 0 Then
+        ElseIf String.Compare(strNodeName, StringResources.StringLookup.GetString(9426), True, System.Globalization.CultureInfo.InvariantCulture) = 0 OrElse String.Compare(strNodeName, StringResources.StringLookup.GetString(9458), True, System.Globalization.CultureInfo.InvariantCulture) = 0 OrElse String.Compare(strNodeName, StringResources.StringLookup.GetString(9482), True, System.Globalization.CultureInfo.InvariantCulture) = 0 _
+                    OrElse String.Compare(strNodeName, StringResources.StringLookup.GetString(9510), True, System.Globalization.CultureInfo.InvariantCulture) = 0 OrElse String.Compare(strNodeName, StringResources.StringLookup.GetString(9532), True, System.Globalization.CultureInfo.InvariantCulture) = 0 OrElse String.Compare(strNodeName, StringResources.StringLookup.GetString(9560), True, System.Globalization.CultureInfo.InvariantCulture) = 0 _
+                    OrElse String.Compare(strNodeName, StringResources.StringLookup.GetString(9586), True, System.Globalization.CultureInfo.InvariantCulture) = 0 OrElse String.Compare(strNodeName, StringResources.StringLookup.GetString(9612), True, System.Globalization.CultureInfo.InvariantCulture) = 0 OrElse String.Compare(strNodeName, StringResources.StringLookup.GetString(9640), True, System.Globalization.CultureInfo.InvariantCulture) = 0 Then
 
-            allAttributesToReplace.Add(StringResources.StringLookup.SLMGMchPru(9782))
-            allAttributesToReplace.Add(StringResources.StringLookup.SLMGMchPru(9806))
-
-            TranslateAttributes(node, originalHTML, allAttributesToReplace, translationMemory, memoryId, [resultCollection], globalMemoryId)
-
-        ElseIf String.Compare(strNodeName, StringResources.StringLookup.SLMGMchPru(9830), True, System.Globalization.CultureInfo.InvariantCulture) = 0 OrElse String.Compare(strNodeName, StringResources.StringLookup.SLMGMchPru(9872), True, System.Globalization.CultureInfo.InvariantCulture) = 0 Then
-
-            allAttributesToReplace.Add(StringResources.StringLookup.SLMGMchPru(9782))
-            allAttributesToReplace.Add(StringResources.StringLookup.SLMGMchPru(9806))
-            allAttributesToReplace.Add(StringResources.StringLookup.SLMGMchPru(9414))
+            allAttributesToReplace.Add(StringResources.StringLookup.GetString(9414))
 
             TranslateAttributes(node, originalHTML, allAttributesToReplace, translationMemory, memoryId, [resultCollection], globalMemoryId)
 
-        ElseIf String.Compare(strNodeName, StringResources.StringLookup.SLMGMchPru(9910), True, System.Globalization.CultureInfo.InvariantCulture) = 0 Then
+        ElseIf String.Compare(strNodeName, StringResources.StringLookup.GetString(9670), True, System.Globalization.CultureInfo.InvariantCulture) = 0 OrElse String.Compare(strNodeName, StringResources.StringLookup.GetString(9708), True, System.Globalization.CultureInfo.InvariantCulture) = 0 OrElse String.Compare(strNodeName, StringResources.StringLookup.GetString(9742), True, System.Globalization.CultureInfo.InvariantCulture) = 0 Then
 
-            allAttributesToReplace.Add(StringResources.StringLookup.SLMGMchPru(9956))
-            allAttributesToReplace.Add(StringResources.StringLookup.SLMGMchPru(9980))
-            allAttributesToReplace.Add(StringResources.StringLookup.SLMGMchPru(10000))
-            allAttributesToReplace.Add(StringResources.StringLookup.SLMGMchPru(10024))
-            allAttributesToReplace.Add(StringResources.StringLookup.SLMGMchPru(10048))
+            allAttributesToReplace.Add(StringResources.StringLookup.GetString(9782))
+            allAttributesToReplace.Add(StringResources.StringLookup.GetString(9806))
 
             TranslateAttributes(node, originalHTML, allAttributesToReplace, translationMemory, memoryId, [resultCollection], globalMemoryId)
 
-        ElseIf String.Compare(strNodeName, StringResources.StringLookup.SLMGMchPru(10072), True, System.Globalization.CultureInfo.InvariantCulture) = 0 OrElse String.Compare(strNodeName, StringResources.StringLookup.SLMGMchPru(10094), True, System.Globalization.CultureInfo.InvariantCulture) = 0 Then
+        ElseIf String.Compare(strNodeName, StringResources.StringLookup.GetString(9830), True, System.Globalization.CultureInfo.InvariantCulture) = 0 OrElse String.Compare(strNodeName, StringResources.StringLookup.GetString(9872), True, System.Globalization.CultureInfo.InvariantCulture) = 0 Then
 
-            allAttributesToReplace.Add(StringResources.StringLookup.SLMGMchPru(10128))
+            allAttributesToReplace.Add(StringResources.StringLookup.GetString(9782))
+            allAttributesToReplace.Add(StringResources.StringLookup.GetString(9806))
+            allAttributesToReplace.Add(StringResources.StringLookup.GetString(9414))
+
+            TranslateAttributes(node, originalHTML, allAttributesToReplace, translationMemory, memoryId, [resultCollection], globalMemoryId)
+
+        ElseIf String.Compare(strNodeName, StringResources.StringLookup.GetString(9910), True, System.Globalization.CultureInfo.InvariantCulture) = 0 Then
+
+            allAttributesToReplace.Add(StringResources.StringLookup.GetString(9956))
+            allAttributesToReplace.Add(StringResources.StringLookup.GetString(9980))
+            allAttributesToReplace.Add(StringResources.StringLookup.GetString(10000))
+            allAttributesToReplace.Add(StringResources.StringLookup.GetString(10024))
+            allAttributesToReplace.Add(StringResources.StringLookup.GetString(10048))
+
+            TranslateAttributes(node, originalHTML, allAttributesToReplace, translationMemory, memoryId, [resultCollection], globalMemoryId)
+
+        ElseIf String.Compare(strNodeName, StringResources.StringLookup.GetString(10072), True, System.Globalization.CultureInfo.InvariantCulture) = 0 OrElse String.Compare(strNodeName, StringResources.StringLookup.GetString(10094), True, System.Globalization.CultureInfo.InvariantCulture) = 0 Then
+
+            allAttributesToReplace.Add(StringResources.StringLookup.GetString(10128))
 
             TranslateAttributes(node, originalHTML, allAttributesToReplace, translationMemory, memoryId, [resultCollection], globalMemoryId)
 
@@ -181,8 +181,8 @@ Partial Friend Class FileTranslator
 
         ' These two names are always added to whatever the caller asked for. The Contains checks
         ' stop them being listed twice.
-        If allAttributesToReplace.Contains(StringResources.StringLookup.SLMGMchPru(8966)) = False Then allAttributesToReplace.Add(StringResources.StringLookup.SLMGMchPru(8966))
-        If allAttributesToReplace.Contains(StringResources.StringLookup.SLMGMchPru(8980)) = False Then allAttributesToReplace.Add(StringResources.StringLookup.SLMGMchPru(8980))
+        If allAttributesToReplace.Contains(StringResources.StringLookup.GetString(8966)) = False Then allAttributesToReplace.Add(StringResources.StringLookup.GetString(8966))
+        If allAttributesToReplace.Contains(StringResources.StringLookup.GetString(8980)) = False Then allAttributesToReplace.Add(StringResources.StringLookup.GetString(8980))
 
         Dim attr As HtmlAttribute
         Dim i As Integer
@@ -247,13 +247,13 @@ Partial Friend Class FileTranslator
             ' A ValueStartIndex of 0 gives no source position to look back from, so the first
             ' format is used.
             If .ValueStartIndex = 0 Then
-                Return String.Format(StringResources.StringLookup.SLMGMchPru(12942), .Name, .Value)
+                Return String.Format(StringResources.StringLookup.GetString(12942), .Name, .Value)
             Else
                 prev = .OwnerDocument.Text(.ValueStartIndex - 1)
-                If CStr(prev) = StringResources.StringLookup.SLMGMchPru(12966) OrElse CStr(prev) = StringResources.StringLookup.SLMGMchPru(12972) Then
-                    Return String.Format(StringResources.StringLookup.SLMGMchPru(12978), .Name, prev, .Value)
+                If CStr(prev) = StringResources.StringLookup.GetString(12966) OrElse CStr(prev) = StringResources.StringLookup.GetString(12972) Then
+                    Return String.Format(StringResources.StringLookup.GetString(12978), .Name, prev, .Value)
                 Else
-                    Return String.Format(StringResources.StringLookup.SLMGMchPru(13010), .Name, .Value)
+                    Return String.Format(StringResources.StringLookup.GetString(13010), .Name, .Value)
                 End If
             End If
         End With
@@ -269,13 +269,13 @@ Partial Friend Class FileTranslator
 
         With attr
             If .ValueStartIndex = 0 Then
-                Return String.Format(StringResources.StringLookup.SLMGMchPru(12942), .Name, value)
+                Return String.Format(StringResources.StringLookup.GetString(12942), .Name, value)
             Else
                 prev = .OwnerDocument.Text(.ValueStartIndex - 1)
-                If CStr(prev) = StringResources.StringLookup.SLMGMchPru(12966) OrElse CStr(prev) = StringResources.StringLookup.SLMGMchPru(12972) Then
-                    Return String.Format(StringResources.StringLookup.SLMGMchPru(12978), .Name, prev, value)
+                If CStr(prev) = StringResources.StringLookup.GetString(12966) OrElse CStr(prev) = StringResources.StringLookup.GetString(12972) Then
+                    Return String.Format(StringResources.StringLookup.GetString(12978), .Name, prev, value)
                 Else
-                    Return String.Format(StringResources.StringLookup.SLMGMchPru(13010), .Name, value)
+                    Return String.Format(StringResources.StringLookup.GetString(13010), .Name, value)
                 End If
             End If
         End With

@@ -15,10 +15,6 @@ Namespace StringResources
             Throw HiddenString(offset)
         End Function
 
-        Public Shared Function SLMGMchPru(ByVal offset As Integer) As String
-            Throw HiddenString(offset)
-        End Function
-
         Friend Shared Function HiddenString(ByVal key As Object) As NotSupportedException
             Return New NotSupportedException(String.Format("Hidden string {0} is not decoded.", key))
         End Function

@@ -355,7 +355,7 @@ Friend Class TranslationMemoryRepository
             Using ParentDBCommand As Data.Common.DbCommand = ParentDBProviderFactory.CreateCommand()
                 With ParentDBCommand
                     .CommandType = Data.CommandType.StoredProcedure
-                    .CommandText = StringResources.StringLookup.SLMGMchPru(6504)
+                    .CommandText = StringResources.StringLookup.GetString(6504)
                     .Connection = ParentDBConnection
 
                     Dim DBParameterSourceLanguageId As Data.Common.DbParameter
@@ -617,12 +617,12 @@ Friend Class TranslationMemoryRepository
             Using ParentDBCommand As Data.Common.DbCommand = ParentDBProviderFactory.CreateCommand()
                 With ParentDBCommand
                     .CommandType = Data.CommandType.StoredProcedure
-                    .CommandText = StringResources.StringLookup.SLMGMchPru(6956)
+                    .CommandText = StringResources.StringLookup.GetString(6956)
                     .Connection = ParentDBConnection
 
                     Dim DBParameterId As Data.Common.DbParameter
                     DBParameterId = ParentDBProviderFactory.CreateParameter()
-                    DBParameterId.ParameterName = StringResources.StringLookup.SLMGMchPru(7004)
+                    DBParameterId.ParameterName = StringResources.StringLookup.GetString(7004)
                     DBParameterId.DbType = System.Data.DbType.Int64
                     DBParameterId.Value = Id
                     .Parameters.Add(DBParameterId)
@@ -643,7 +643,7 @@ Friend Class TranslationMemoryRepository
             Using ParentDBCommand As Data.Common.DbCommand = ParentDBProviderFactory.CreateCommand()
                 With ParentDBCommand
                     .CommandType = Data.CommandType.Text
-                    .CommandText = String.Format(StringResources.StringLookup.SLMGMchPru(7028), EscapedSourceText)
+                    .CommandText = String.Format(StringResources.StringLookup.GetString(7028), EscapedSourceText)
                     .Connection = ParentDBConnection
 
                     Dim DataTableTranslationMemories As New DataTable
@@ -657,7 +657,7 @@ Friend Class TranslationMemoryRepository
                         Exit Sub
                     End If
 
-                    .CommandText = String.Format(StringResources.StringLookup.SLMGMchPru(7196), EscapedSourceText)
+                    .CommandText = String.Format(StringResources.StringLookup.GetString(7196), EscapedSourceText)
                     ParentDBConnection.Open()
                     .ExecuteNonQuery()
                     ParentDBConnection.Close()

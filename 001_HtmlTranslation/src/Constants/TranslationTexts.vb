@@ -1,4 +1,4 @@
-Namespace ItTmArg
+Namespace TranslationTexts
 
     ''' <summary>
     ''' Texts written into translated pages.
