@@ -14,7 +14,7 @@ Friend Class StartupApplication
         Finally
         End Try
 
-        Global.TranslatorApp.AppServices.Application.Run(e)
+        Call New StartupApplication().Run(e)
     End Sub
 
     Private Sub Application_Startup(ByVal sender As Object, ByVal e As Microsoft.VisualBasic.ApplicationServices.StartupEventArgs) Handles MyBase.Startup
@@ -231,7 +231,7 @@ Friend Class StartupApplication
 
     <Global.System.Diagnostics.DebuggerStepThroughAttribute()> _
     Protected Overrides Sub OnCreateMainForm()
-        Me.MainForm = Global.TranslatorApp.AppServices.Forms.MainForm
+        Me.MainForm = Global.My.MyProject.Forms.MainForm
     End Sub
 End Class
 End Namespace
