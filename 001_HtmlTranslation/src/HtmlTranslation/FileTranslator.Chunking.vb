@@ -525,10 +525,8 @@ Partial Friend Class FileTranslator
     ''' <param name="indexTag"></param>
     Private Function WrapWithTag(ByVal indexNumber As String, ByVal indexTag As String) As String
 
-        Dim match As String
         ' indexTag fills {0} and indexNumber fills {1}, the reverse of the parameter order.
-        match = String.Format(StringResources.StringLookup.GetString(11532), indexTag, indexNumber)
-        Return match
+        Return String.Format(StringResources.StringLookup.GetString(11532), indexTag, indexNumber)
 
     End Function
 

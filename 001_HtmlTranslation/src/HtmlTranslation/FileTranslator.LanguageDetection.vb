@@ -218,7 +218,6 @@ Partial Friend Class FileTranslator
     End Sub
 
     Private Shared Function GetElementPrefix(ByVal m_node As HtmlNode) As String
-        Dim AttributeValue As String = String.Empty
         Dim AttributeAvailable As New List(Of String)
         Dim LocalName As String = EncodeForCurrentCulture(m_node.Name)
         AttributeAvailable.Add("title")
@@ -260,8 +259,7 @@ Partial Friend Class FileTranslator
             AttributeAvailable.Add(StringLookup.GetString(10128))
         End If
 
-        AttributeValue = FormatAttributes(m_node, AttributeAvailable)
-        Return AttributeValue
+        Return FormatAttributes(m_node, AttributeAvailable)
     End Function
 
     Private Shared Function FormatAttributes(ByVal m_node As HtmlNode, ByVal AttributeAvailable As List(Of String)) As String

@@ -339,10 +339,9 @@ Namespace HtmlTranslation
                     ' once.
                     For i As Integer = 0 To hd.ParseErrors.Count - 1
 
-                        If CType(hd.ParseErrors(i), HtmlParseError).Code = HtmlParseErrorCode.CharsetMismatch Then
+                        If hd.ParseErrors(i).Code = HtmlParseErrorCode.CharsetMismatch Then
                             Globals.WriteLog("Tag" & " " &
-                                     CType(hd.ParseErrors(i),
-                                           HtmlParseError).Reason & " " & "not closed")
+                                     hd.ParseErrors(i).Reason & " " & "not closed")
                             hd.Load(fileName)
                             Exit For
                         End If
@@ -355,10 +354,9 @@ Namespace HtmlTranslation
 
                     For i As Integer = 0 To hd.ParseErrors.Count - 1
 
-                        If CType(hd.ParseErrors(i), HtmlParseError).Code = HtmlParseErrorCode.CharsetMismatch Then
+                        If hd.ParseErrors(i).Code = HtmlParseErrorCode.CharsetMismatch Then
                             Globals.WriteLog("Tag" & " " &
-                                     CType(hd.ParseErrors(i),
-                                           HtmlParseError).Reason & " " & "not closed")
+                                     hd.ParseErrors(i).Reason & " " & "not closed")
                             hd.Load(strFileName)
                             Exit For
                         End If
@@ -586,10 +584,10 @@ Namespace HtmlTranslation
                 ' ArrayList.Contains and IndexOf compare string values, so identical blocks share
                 ' one placeholder number. Add returns the new position, e.g. the third distinct
                 ' block gets 2.
-                If Not PlaceholderValues.Contains(CObj(cntSub)) Then
-                    myPhpIndex = PlaceholderValues.Add(CObj(cntSub))
+                If Not PlaceholderValues.Contains(cntSub) Then
+                    myPhpIndex = PlaceholderValues.Add(cntSub)
                 Else
-                    myPhpIndex = PlaceholderValues.IndexOf(CObj(cntSub))
+                    myPhpIndex = PlaceholderValues.IndexOf(cntSub)
                 End If
 
                 ' IndexOf finds the first copy of the text. Identical copies share one number, so
