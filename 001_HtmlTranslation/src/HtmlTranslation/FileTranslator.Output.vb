@@ -235,7 +235,7 @@ Partial Class FileTranslator
                                         ByVal outputFileName As String, ByVal enc As Encoding, _
                             ByVal translationMemory As List(Of TranslationMemoryInfo), Optional ByVal backWorker As BackgroundWorker = Nothing)
 
-        Dim Contents As String = ReplaceTagsWithAplph(templateFile, Packages)
+        Dim Contents As String = ReplaceUnitMarkers(templateFile, Packages)
         Contents = ReplacePlaceholders(Contents, translationMemory)
 
         ' This escaping must run before the CHM keywords step, which replaces every escaped `<"`
@@ -341,7 +341,7 @@ Partial Class FileTranslator
     ''' before ";" is replaced, so those semicolons also become the token. The replacements run on a
     ''' copy, and fileText is never changed.
     ''' </summary>
-    Private Function ReplaceTagsWithAplph(ByRef fileText As String, ByVal packages As ArrayList) As String
+    Private Function ReplaceUnitMarkers(ByRef fileText As String, ByVal packages As ArrayList) As String
         Dim contentWorker As String = DirectCast(fileText.Clone, String)
 
         Dim i As Integer

@@ -450,7 +450,7 @@ Partial Friend Class FileTranslator
     ''' <summary>
     ''' Case-insensitive name lookup. Nothing or any unlisted name returns 0.
     ''' </summary>
-    Private Shared Function GetLanguageId(ByVal pstrInput As String) As Integer
+    Private Shared Function GetTagId(ByVal pstrInput As String) As Integer
         If String.Compare(pstrInput, "base", True) = 0 Then
 
             Return 23

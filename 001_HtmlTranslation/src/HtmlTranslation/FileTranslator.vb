@@ -43,7 +43,7 @@ Partial Friend Class FileTranslator : Implements IDisposable
         _relativeUrlReplacements = New ArrayList
         filesList = New List(Of FileToTranslate)
 
-        _codePage = GetLanguageIdFromCode(_targetLanguage.Name)
+        _codePage = GetAnsiCodePage(_targetLanguage.Name)
     End Sub
 
     ''' <summary>
@@ -139,7 +139,7 @@ Partial Friend Class FileTranslator : Implements IDisposable
 
     Private LastUpdateCheck As Date
 
-    Private _isBusy As Boolean
+    Private _isDisposed As Boolean
 
     Private _randomSource As Random
 
@@ -324,7 +324,7 @@ Partial Friend Class FileTranslator : Implements IDisposable
     ''' Returns the ANSI code page of the language with this English name, for example 1252 for
     ''' French and 1251 for Russian, or 0 when no culture has that name.
     ''' </summary>
-    Private Shared Function GetLanguageIdFromCode(ByVal languageName As String) As Integer
+    Private Shared Function GetAnsiCodePage(ByVal languageName As String) As Integer
         For Each culture As Globalization.CultureInfo In Globalization.CultureInfo.GetCultures(Globalization.CultureTypes.NeutralCultures)
             If String.Compare(culture.EnglishName, languageName, True) = 0 Then Return culture.TextInfo.ANSICodePage
         Next

@@ -214,14 +214,14 @@ Partial Class FileTranslator
     ''' Dispose method.
     ''' </summary>
     Protected Overridable Overloads Sub Dispose(isDisposing As Boolean)
-        ' After the first call _isBusy is True, so any repeated call skips disposing Editor.
-        If Not Me._isBusy Then
+        ' After the first call _isDisposed is True, so any repeated call skips disposing Editor.
+        If Not Me._isDisposed Then
             If isDisposing AndAlso Editor IsNot Nothing Then
                 Editor.Dispose()
                 Editor = Nothing
             End If
         End If
-        Me._isBusy = True
+        Me._isDisposed = True
     End Sub
 
     ''' <summary>
