@@ -15,11 +15,11 @@ Partial Friend Class FileTranslator
     ''' If the specified value is mapped to another Token
     ''' then it replace it in the text and add a new instance just for it
     ''' </summary>
-    ''' <param name="e">Event arguments of which text will be replaced with a token number</param>
-    ''' <param name="o">Stream that is used for writing HTML</param>
-    ''' <param name="p">List of phrases that need translation</param>
+    ''' <param name="attr">Attribute of which text will be replaced with a token number</param>
+    ''' <param name="output">Stream that is used for writing HTML</param>
+    ''' <param name="textsToTranslate">List of phrases that need translation</param>
     ''' <remarks></remarks>
-    Private Sub TranslateAttribute(ByVal e As HtmlAttribute, ByRef o As StringWriter, ByRef p As ArrayList, ByRef x As Integer, ByRef y As List(Of TranslationMemoryInfo), ByRef ag As Integer)
+    Private Sub TranslateAttribute(ByVal attr As HtmlAttribute, ByRef output As StringWriter, ByRef textsToTranslate As ArrayList, ByRef textIndex As Integer, ByRef translationMemories As List(Of TranslationMemoryInfo), ByRef intNumberOfTranslationManual As Integer)
         'if the file is a PHP, .aspx, .ascx or .asp file
         If IsPhpExtension(_fileExtension) OrElse _
         _fileExtension = Globals.FileExtensions.Ascx OrElse _
@@ -27,21 +27,21 @@ Partial Friend Class FileTranslator
         _fileExtension = Globals.FileExtensions.Aspx Then
             ' In script page file types, a value that is empty once this pattern is removed is
             ' written back unchanged and never queued.
-            If Regex.Replace(e.Value, StringLookup.GetString(12586), String.Empty).Trim() = String.Empty Then
-                WriteAttributeValue(e, e.Value, o)
+            If Regex.Replace(attr.Value, StringLookup.GetString(12586), String.Empty).Trim() = String.Empty Then
+                WriteAttributeValue(attr, attr.Value, output)
                 Return
             End If
         End If
-        Dim temp2 As String = String.Empty 'used to set value of token to this variable for mapping of tokens
-        Dim value As String = e.Value.Trim()
+        Dim attributeStart As String = String.Empty 'used to set value of token to this variable for mapping of tokens
+        Dim value As String = attr.Value.Trim()
         Dim Target As String = String.Empty
         Dim Source As String = String.Empty
 
-        Dim bb As Boolean
-        Dim dd As Integer
-        Dim ee As Integer
-        Dim ff As Integer
-        Dim b As TranslationMemoryInfo = Nothing
+        Dim placeholderAdded As Boolean
+        Dim foundIndex As Integer
+        Dim placeholderIndex As Integer
+        Dim sourceIndex As Integer
+        Dim storedTranslation As TranslationMemoryInfo = Nothing
 
         Dim TempTokenValue As String = value
         TempTokenValue = TempTokenValue.Replace(StringLookup.GetString(8920), StringLookup.GetString(1686))
@@ -49,13 +49,13 @@ Partial Friend Class FileTranslator
 
         'if the value has to be tokenize and the value has not been tokenize before (if the value exists in the token list)
         If TempTokenValue.Contains(StringLookup.GetString(8826)) AndAlso TempTokenValue.Contains(StringLookup.GetString(8834)) Then
-            temp2 &= e.Name & StringLookup.GetString(13030)
+            attributeStart &= attr.Name & StringLookup.GetString(13030)
             'write the transalated char to the file
-            o.Write(temp2)
-            temp2 = String.Empty
-            WriteMarkedSegments(TempTokenValue, o, p, x, y, ag)
-            o.Write(StringLookup.GetString(12966))
-            o.Write(StringLookup.GetString(8952))
+            output.Write(attributeStart)
+            attributeStart = String.Empty
+            WriteMarkedSegments(TempTokenValue, output, textsToTranslate, textIndex, translationMemories, intNumberOfTranslationManual)
+            output.Write(StringLookup.GetString(12966))
+            output.Write(StringLookup.GetString(8952))
             Return
         End If
 
@@ -72,31 +72,31 @@ Partial Friend Class FileTranslator
                     ' These two terms are searched without the whole-word flag. Every other term
                     ' has to match as a whole word.
                     If String.Compare(ProtectedTerms(i).ToString(), StringLookup.GetString(7552)) = 0 Or String.Compare(ProtectedTerms(i).ToString(), StringLookup.GetString(7546)) = 0 Then
-                        dd = Editor.Find(ProtectedTerms(i).ToString(), RichTextBoxFinds.None)  'to allow to find & symbol.
+                        foundIndex = Editor.Find(ProtectedTerms(i).ToString(), RichTextBoxFinds.None)  'to allow to find & symbol.
                     Else
-                        dd = Editor.Find(ProtectedTerms(i).ToString(), RichTextBoxFinds.WholeWord)
+                        foundIndex = Editor.Find(ProtectedTerms(i).ToString(), RichTextBoxFinds.WholeWord)
                     End If
                     ' The editor text is reset after each replacement and searched again from the
                     ' start, so every occurrence gets replaced. The loop ends only because the
                     ' placeholder text does not itself match the term.
-                    Do While dd > -1
-                        Dim sb As String = TempTokenValue.Substring(dd, ProtectedTerms(i).ToString().Length)
-                        sb = HtmlEntity.Entitize(sb, False).Replace(StringLookup.GetString(5188), StringLookup.GetString(12062)).Replace(StringLookup.GetString(5194), StringLookup.GetString(12050))
-                        If Not PlaceholderValues.Contains(sb) Then
+                    Do While foundIndex > -1
+                        Dim termText As String = TempTokenValue.Substring(foundIndex, ProtectedTerms(i).ToString().Length)
+                        termText = HtmlEntity.Entitize(termText, False).Replace(StringLookup.GetString(5188), StringLookup.GetString(12062)).Replace(StringLookup.GetString(5194), StringLookup.GetString(12050))
+                        If Not PlaceholderValues.Contains(termText) Then
                             ' ArrayList.Add returns the index of the new element, and that index
                             ' becomes the placeholder number.
-                            ee = PlaceholderValues.Add(sb)
+                            placeholderIndex = PlaceholderValues.Add(termText)
                         Else
-                            ee = PlaceholderValues.IndexOf(sb)
+                            placeholderIndex = PlaceholderValues.IndexOf(termText)
                         End If
-                        TempTokenValue = TempTokenValue.Remove(dd, ProtectedTerms(i).ToString().Length)
-                        TempTokenValue = TempTokenValue.Insert(dd, StringLookup.GetString(12384) & ee & StringLookup.GetString(12394))
-                        bb = True
+                        TempTokenValue = TempTokenValue.Remove(foundIndex, ProtectedTerms(i).ToString().Length)
+                        TempTokenValue = TempTokenValue.Insert(foundIndex, StringLookup.GetString(12384) & placeholderIndex & StringLookup.GetString(12394))
+                        placeholderAdded = True
                         Editor.Text = TempTokenValue
                         If String.Compare(ProtectedTerms(i).ToString(), StringLookup.GetString(7552)) = 0 Or String.Compare(ProtectedTerms(i).ToString(), StringLookup.GetString(7546)) = 0 Then
-                            dd = Editor.Find(ProtectedTerms(i).ToString(), RichTextBoxFinds.None)
+                            foundIndex = Editor.Find(ProtectedTerms(i).ToString(), RichTextBoxFinds.None)
                         Else
-                            dd = Editor.Find(ProtectedTerms(i).ToString(), RichTextBoxFinds.WholeWord)
+                            foundIndex = Editor.Find(ProtectedTerms(i).ToString(), RichTextBoxFinds.WholeWord)
                         End If
                     Loop
                 Next
@@ -105,61 +105,62 @@ Partial Friend Class FileTranslator
             End If
             ' Text with protected terms is queued in its tokenized form, and the translation
             ' memory is not looked up for it.
-            If bb Then
+            If placeholderAdded Then
                 ' A phrase already queued reuses its existing number, so one translation fills
                 ' every attribute that holds it.
-                If Not p.Contains(Source) Then
+                If Not textsToTranslate.Contains(Source) Then
                     If Not String.IsNullOrEmpty(Source.Replace(StringLookup.GetString(12910).ToString(), String.Empty)) Then
-                        WriteAttributeByMode(e, x, o, PlaceholderStyle.Token)
-                        ' x goes up with every p.Add, so the number written for a phrase stays
-                        ' equal to its position in p for as long as x and p.Count start out equal.
-                        x += 1
-                        p.Add(Source)
+                        WriteAttributeByMode(attr, textIndex, output, PlaceholderStyle.Token)
+                        ' textIndex goes up with every textsToTranslate.Add, so the number written
+                        ' for a phrase stays equal to its position in textsToTranslate for as long
+                        ' as textIndex and textsToTranslate.Count start out equal.
+                        textIndex += 1
+                        textsToTranslate.Add(Source)
                     End If
                 Else
-                    dd = p.IndexOf(Source)
-                    WriteAttributeByMode(e, dd, o, PlaceholderStyle.Token)
+                    foundIndex = textsToTranslate.IndexOf(Source)
+                    WriteAttributeByMode(attr, foundIndex, output, PlaceholderStyle.Token)
                 End If
                 Return
             End If
         End If
         Dim valueNew = CleanText(TempTokenValue)
         If valueNew = String.Empty Then
-            WriteAttributeValue(e, TempTokenValue, o)
+            WriteAttributeValue(attr, TempTokenValue, output)
             Return
         End If
 
         ' A result whose SourceText is Nothing means there is no stored translation for this
         ' language pair.
-        b = TranslationMemoryRepository.FindTranslation(_sourceLanguage.Id, _targetLanguage.Id, valueNew)
+        storedTranslation = TranslationMemoryRepository.FindTranslation(_sourceLanguage.Id, _targetLanguage.Id, valueNew)
 
-        If IsNothing(b.SourceText) Then
+        If IsNothing(storedTranslation.SourceText) Then
             Dim Extracted As String = String.Empty
             Dim RemovedHtmlTags = ReplaceFirstTagWithPlaceholder(TempTokenValue, Extracted)
             ' If the value is nothing but one tag, it is written back unchanged.
             If Not String.IsNullOrEmpty(Extracted) AndAlso RemovedHtmlTags.Replace(Extracted, String.Empty) = String.Empty Then
-                WriteAttributeValue(e, TempTokenValue, o)
+                WriteAttributeValue(attr, TempTokenValue, output)
                 Return
             End If
             Extracted = String.Empty
             Dim RemovedTagsBetweenPuncs = ReplaceAllTagsWithPlaceholders(RemovedHtmlTags, Extracted)
             If Not String.IsNullOrEmpty(Extracted) AndAlso RemovedTagsBetweenPuncs.Replace(Extracted, String.Empty) = String.Empty Then
-                WriteAttributeValue(e, RemovedHtmlTags, o)
+                WriteAttributeValue(attr, RemovedHtmlTags, output)
                 Return
             Else
                 RemovedHtmlTags = RemovedTagsBetweenPuncs
                 ' The newline replacement comes before the Contains check, so the key that is
                 ' queued and the key that is looked up have the same form.
                 RemovedHtmlTags = RemovedHtmlTags.Replace(System.Environment.NewLine, StringLookup.GetString(11582))
-                If Not p.Contains(RemovedHtmlTags) Then
+                If Not textsToTranslate.Contains(RemovedHtmlTags) Then
                     If Not String.IsNullOrEmpty(RemovedHtmlTags.Replace(StringLookup.GetString(12910).ToString(), String.Empty)) Then
-                        WriteAttributeByMode(e, x, o, PlaceholderStyle.Token)
-                        x += 1
-                        p.Add(RemovedHtmlTags)
+                        WriteAttributeByMode(attr, textIndex, output, PlaceholderStyle.Token)
+                        textIndex += 1
+                        textsToTranslate.Add(RemovedHtmlTags)
                     End If
                 Else
-                    dd = p.IndexOf(RemovedHtmlTags)
-                    WriteAttributeByMode(e, dd, o, PlaceholderStyle.Token)
+                    foundIndex = textsToTranslate.IndexOf(RemovedHtmlTags)
+                    WriteAttributeByMode(attr, foundIndex, output, PlaceholderStyle.Token)
                 End If
             End If
             Return
@@ -173,26 +174,26 @@ Partial Friend Class FileTranslator
             ' or changed by a user, and the check date is on or after its next update date.
             ' Otherwise it is reused. Because the non-short-circuit And is used, IsOnOrAfter is
             ' always evaluated.
-            If Not (b.LockTranslation) AndAlso Not (b.AddedOrModifiedByUser) And TranslationMemoryRepository.IsOnOrAfter(LastUpdateCheck, b.NextUpdateDate) Then
+            If Not (storedTranslation.LockTranslation) AndAlso Not (storedTranslation.AddedOrModifiedByUser) And TranslationMemoryRepository.IsOnOrAfter(LastUpdateCheck, storedTranslation.NextUpdateDate) Then
                 'otherwise if the source text is not in the list of phrases that need translation 
-                If Not p.Contains(b.SourceText) Then
+                If Not textsToTranslate.Contains(storedTranslation.SourceText) Then
                     'if the source translation is not empty after being stripped of &nbsp; and whitespaces/spaces
-                    If Not String.IsNullOrEmpty(b.SourceText.Replace(StringLookup.GetString(12910).ToString(), String.Empty)) Then
-                        WriteAttributeByMode(e, x, o, PlaceholderStyle.Token)
-                        x += 1
-                        p.Add(b.SourceText)
+                    If Not String.IsNullOrEmpty(storedTranslation.SourceText.Replace(StringLookup.GetString(12910).ToString(), String.Empty)) Then
+                        WriteAttributeByMode(attr, textIndex, output, PlaceholderStyle.Token)
+                        textIndex += 1
+                        textsToTranslate.Add(storedTranslation.SourceText)
                     End If
                 Else
-                    ff = p.IndexOf(b.SourceText)
-                    WriteAttributeByMode(e, ff, o, PlaceholderStyle.Token)
+                    sourceIndex = textsToTranslate.IndexOf(storedTranslation.SourceText)
+                    WriteAttributeByMode(attr, sourceIndex, output, PlaceholderStyle.Token)
                 End If
-                TranslationMemoryRepository.DeleteTranslation(b.Id)
+                TranslationMemoryRepository.DeleteTranslation(storedTranslation.Id)
             Else
-                Dim tempValue As String = b.TargetText
+                Dim tempValue As String = storedTranslation.TargetText
                 ' The stored target text is converted back before it is written into the
                 ' attribute.
                 tempValue = tempValue.Replace(StringLookup.GetString(12916), StringLookup.GetString(11568)).Replace(StringLookup.GetString(5194), StringLookup.GetString(12050)).Replace(StringLookup.GetString(5188), StringLookup.GetString(12062))
-                WriteAttributeValue(e, tempValue, o)
+                WriteAttributeValue(attr, tempValue, output)
             End If
         End If
 
