@@ -36,7 +36,7 @@ Partial Friend Class FileTranslator
     ''' matching branch wins, and any tag not listed falls through to inner-text handling. The
     ''' counters are ByRef so each call advances them for the caller.
     ''' </summary>
-    Private Sub ProcessNode(ByVal node As HtmlNode, ByRef originalHTML As StringWriter, ByRef translationMemory As ArrayList, ByRef memoryId As Integer, ByRef [resultCollection] As List(Of TranslationMemoryInfo), ByRef globalMemoryId As Integer)
+    Private Sub ProcessNode(ByVal node As HtmlNode, ByRef output As StringWriter, ByRef textsToTranslate As ArrayList, ByRef textIndex As Integer, ByRef translationMemories As List(Of TranslationMemoryInfo), ByRef intNumberOfTranslationManual As Integer)
 
         Dim strNodeName As String = EncodeForCurrentCulture(node.Name)
         ' A fresh list is built on every call because TranslateAttributes adds to it.
@@ -49,11 +49,11 @@ Partial Friend Class FileTranslator
             If (HasAttributeValue(node, StringResources.StringLookup.GetString(8896), StringResources.StringLookup.GetString(9012)) OrElse HasAttributeValue(node, StringResources.StringLookup.GetString(8896), StringResources.StringLookup.GetString(9028))) Then
 
                 allAttributesToReplace.Add("roleconfirm")
-                TranslateAttributes(node, originalHTML, allAttributesToReplace, translationMemory, memoryId, [resultCollection], globalMemoryId)
+                TranslateAttributes(node, output, allAttributesToReplace, textsToTranslate, textIndex, translationMemories, intNumberOfTranslationManual)
 
             Else
 
-                AnalyzeNode(node, originalHTML, translationMemory, memoryId, [resultCollection], globalMemoryId)
+                AnalyzeNode(node, output, textsToTranslate, textIndex, translationMemories, intNumberOfTranslationManual)
 
             End If
 
@@ -61,11 +61,11 @@ Partial Friend Class FileTranslator
             If (HasAttributeValue(node, "href", StringResources.StringLookup.GetString(9056)) OrElse HasAttributeValue(node, "href", StringResources.StringLookup.GetString(9094))) Then
 
                 allAttributesToReplace.Add("datatitle")
-                TranslateAttributes(node, originalHTML, allAttributesToReplace, translationMemory, memoryId, [resultCollection], globalMemoryId)
+                TranslateAttributes(node, output, allAttributesToReplace, textsToTranslate, textIndex, translationMemories, intNumberOfTranslationManual)
 
             Else
 
-                AnalyzeNode(node, originalHTML, translationMemory, memoryId, [resultCollection], globalMemoryId)
+                AnalyzeNode(node, output, textsToTranslate, textIndex, translationMemories, intNumberOfTranslationManual)
 
             End If
 
@@ -74,7 +74,7 @@ Partial Friend Class FileTranslator
 
             allAttributesToReplace.Add("title")
 
-            TranslateAttributes(node, originalHTML, allAttributesToReplace, translationMemory, memoryId, [resultCollection], globalMemoryId)
+            TranslateAttributes(node, output, allAttributesToReplace, textsToTranslate, textIndex, translationMemories, intNumberOfTranslationManual)
 
 
         ElseIf String.Compare(strNodeName, StringResources.StringLookup.GetString(9140), True, System.Globalization.CultureInfo.InvariantCulture) = 0 OrElse String.Compare(strNodeName, StringResources.StringLookup.GetString(9196), True, System.Globalization.CultureInfo.InvariantCulture) = 0 OrElse String.Compare(strNodeName, StringResources.StringLookup.GetString(9236), True, System.Globalization.CultureInfo.InvariantCulture) = 0 _
@@ -83,7 +83,7 @@ Partial Friend Class FileTranslator
             allAttributesToReplace.Add(StringResources.StringLookup.GetString(9386))
             allAttributesToReplace.Add(StringResources.StringLookup.GetString(9414))
 
-            TranslateAttributes(node, originalHTML, allAttributesToReplace, translationMemory, memoryId, [resultCollection], globalMemoryId)
+            TranslateAttributes(node, output, allAttributesToReplace, textsToTranslate, textIndex, translationMemories, intNumberOfTranslationManual)
 
         ElseIf String.Compare(strNodeName, StringResources.StringLookup.GetString(9426), True, System.Globalization.CultureInfo.InvariantCulture) = 0 OrElse String.Compare(strNodeName, StringResources.StringLookup.GetString(9458), True, System.Globalization.CultureInfo.InvariantCulture) = 0 OrElse String.Compare(strNodeName, StringResources.StringLookup.GetString(9482), True, System.Globalization.CultureInfo.InvariantCulture) = 0 _
                     OrElse String.Compare(strNodeName, StringResources.StringLookup.GetString(9510), True, System.Globalization.CultureInfo.InvariantCulture) = 0 OrElse String.Compare(strNodeName, StringResources.StringLookup.GetString(9532), True, System.Globalization.CultureInfo.InvariantCulture) = 0 OrElse String.Compare(strNodeName, StringResources.StringLookup.GetString(9560), True, System.Globalization.CultureInfo.InvariantCulture) = 0 _
@@ -91,14 +91,14 @@ Partial Friend Class FileTranslator
 
             allAttributesToReplace.Add(StringResources.StringLookup.GetString(9414))
 
-            TranslateAttributes(node, originalHTML, allAttributesToReplace, translationMemory, memoryId, [resultCollection], globalMemoryId)
+            TranslateAttributes(node, output, allAttributesToReplace, textsToTranslate, textIndex, translationMemories, intNumberOfTranslationManual)
 
         ElseIf String.Compare(strNodeName, StringResources.StringLookup.GetString(9670), True, System.Globalization.CultureInfo.InvariantCulture) = 0 OrElse String.Compare(strNodeName, StringResources.StringLookup.GetString(9708), True, System.Globalization.CultureInfo.InvariantCulture) = 0 OrElse String.Compare(strNodeName, StringResources.StringLookup.GetString(9742), True, System.Globalization.CultureInfo.InvariantCulture) = 0 Then
 
             allAttributesToReplace.Add(StringResources.StringLookup.GetString(9782))
             allAttributesToReplace.Add(StringResources.StringLookup.GetString(9806))
 
-            TranslateAttributes(node, originalHTML, allAttributesToReplace, translationMemory, memoryId, [resultCollection], globalMemoryId)
+            TranslateAttributes(node, output, allAttributesToReplace, textsToTranslate, textIndex, translationMemories, intNumberOfTranslationManual)
 
         ElseIf String.Compare(strNodeName, StringResources.StringLookup.GetString(9830), True, System.Globalization.CultureInfo.InvariantCulture) = 0 OrElse String.Compare(strNodeName, StringResources.StringLookup.GetString(9872), True, System.Globalization.CultureInfo.InvariantCulture) = 0 Then
 
@@ -106,7 +106,7 @@ Partial Friend Class FileTranslator
             allAttributesToReplace.Add(StringResources.StringLookup.GetString(9806))
             allAttributesToReplace.Add(StringResources.StringLookup.GetString(9414))
 
-            TranslateAttributes(node, originalHTML, allAttributesToReplace, translationMemory, memoryId, [resultCollection], globalMemoryId)
+            TranslateAttributes(node, output, allAttributesToReplace, textsToTranslate, textIndex, translationMemories, intNumberOfTranslationManual)
 
         ElseIf String.Compare(strNodeName, StringResources.StringLookup.GetString(9910), True, System.Globalization.CultureInfo.InvariantCulture) = 0 Then
 
@@ -116,17 +116,17 @@ Partial Friend Class FileTranslator
             allAttributesToReplace.Add(StringResources.StringLookup.GetString(10024))
             allAttributesToReplace.Add(StringResources.StringLookup.GetString(10048))
 
-            TranslateAttributes(node, originalHTML, allAttributesToReplace, translationMemory, memoryId, [resultCollection], globalMemoryId)
+            TranslateAttributes(node, output, allAttributesToReplace, textsToTranslate, textIndex, translationMemories, intNumberOfTranslationManual)
 
         ElseIf String.Compare(strNodeName, StringResources.StringLookup.GetString(10072), True, System.Globalization.CultureInfo.InvariantCulture) = 0 OrElse String.Compare(strNodeName, StringResources.StringLookup.GetString(10094), True, System.Globalization.CultureInfo.InvariantCulture) = 0 Then
 
             allAttributesToReplace.Add(StringResources.StringLookup.GetString(10128))
 
-            TranslateAttributes(node, originalHTML, allAttributesToReplace, translationMemory, memoryId, [resultCollection], globalMemoryId)
+            TranslateAttributes(node, output, allAttributesToReplace, textsToTranslate, textIndex, translationMemories, intNumberOfTranslationManual)
 
         Else
 
-            AnalyzeNode(node, originalHTML, translationMemory, memoryId, [resultCollection], globalMemoryId)
+            AnalyzeNode(node, output, textsToTranslate, textIndex, translationMemories, intNumberOfTranslationManual)
 
         End If
 
@@ -175,7 +175,7 @@ Partial Friend Class FileTranslator
     ''' Writes every attribute of the node exactly once, either through translation or unchanged.
     ''' Attributes outside the list are copied across, after URL rewriting where that applies.
     ''' </summary>
-    Private Sub TranslateAttributes(ByVal node As HtmlNode, ByRef originalHTML As StringWriter, ByVal allAttributesToReplace As List(Of String), ByRef translationMemory As ArrayList, ByRef memoryId As Integer, ByRef [resultCollection] As List(Of TranslationMemoryInfo), ByRef globalMemoryId As Integer)
+    Private Sub TranslateAttributes(ByVal node As HtmlNode, ByRef output As StringWriter, ByVal allAttributesToReplace As List(Of String), ByRef textsToTranslate As ArrayList, ByRef textIndex As Integer, ByRef translationMemories As List(Of TranslationMemoryInfo), ByRef intNumberOfTranslationManual As Integer)
 
         Dim flag As Boolean
 
@@ -196,7 +196,7 @@ Partial Friend Class FileTranslator
                 ' An attribute with an empty value is never sent for translation and is written
                 ' out unchanged.
                 If String.Compare(attr.Name, allAttributesToReplace(i), True, System.Globalization.CultureInfo.CurrentCulture) = 0 AndAlso String.IsNullOrEmpty(attr.Value) = False Then
-                    WriteAttribute(attr, originalHTML, translationMemory, memoryId, [resultCollection], globalMemoryId)
+                    WriteAttribute(attr, output, textsToTranslate, textIndex, translationMemories, intNumberOfTranslationManual)
                     flag = True
                     Exit For
                 End If
@@ -225,9 +225,9 @@ Partial Friend Class FileTranslator
                             End If
                         Next
                     End If
-                    originalHTML.Write(GetAttributeAsString(attr))
+                    output.Write(GetAttributeAsString(attr))
                 Else
-                    originalHTML.Write(GetAttributeAsString(attr))
+                    output.Write(GetAttributeAsString(attr))
                 End If
 
             End If
@@ -282,13 +282,13 @@ Partial Friend Class FileTranslator
 
     End Function
 
-    Private Sub WriteAttribute(ByVal attr As HtmlAttribute, ByRef originalHTML As StringWriter, ByRef translationMemory As ArrayList, ByRef memoryId As Integer, ByRef [resultCollection] As List(Of TranslationMemoryInfo), ByRef globalMemoryId As Integer)
+    Private Sub WriteAttribute(ByVal attr As HtmlAttribute, ByRef output As StringWriter, ByRef textsToTranslate As ArrayList, ByRef textIndex As Integer, ByRef translationMemories As List(Of TranslationMemoryInfo), ByRef intNumberOfTranslationManual As Integer)
         ' Full translation needs both a registered version and an allowed language pair. If either
         ' check fails, the word-limited path is used.
         If Globals.IsRegisteredVersion() AndAlso Globals.CanTranslateForLanguages(_sourceLanguage, _targetLanguage) Then
-            TranslateAttribute(attr, originalHTML, translationMemory, memoryId, [resultCollection], globalMemoryId)
+            TranslateAttribute(attr, output, textsToTranslate, textIndex, translationMemories, intNumberOfTranslationManual)
         Else
-            TranslateAttributeWithWordLimit(attr, originalHTML, translationMemory, memoryId, [resultCollection], globalMemoryId)
+            TranslateAttributeWithWordLimit(attr, output, textsToTranslate, textIndex, translationMemories, intNumberOfTranslationManual)
         End If
     End Sub
 

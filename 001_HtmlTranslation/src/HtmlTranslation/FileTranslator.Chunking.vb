@@ -533,20 +533,20 @@ Partial Friend Class FileTranslator
     ''' <summary>
     ''' Writes a node and its children to the output, queuing their text for translation.
     ''' </summary>
-    Private Sub WriteNode(ByVal e As HtmlAgilityPack.HtmlNode, ByRef output As StringWriter, _
-                    ByRef reversedText As ArrayList, ByRef subIndex As Integer, _
-                    ByRef miTranslations As List(Of TranslationMemoryInfo), ByRef iTranslated As Integer, _
-                    Optional ByVal args As System.ComponentModel.BackgroundWorker = Nothing)
+    Private Sub WriteNode(ByVal node As HtmlAgilityPack.HtmlNode, ByRef output As StringWriter, _
+                    ByRef textsToTranslate As ArrayList, ByRef textIndex As Integer, _
+                    ByRef translationMemories As List(Of TranslationMemoryInfo), ByRef intNumberOfTranslationManual As Integer, _
+                    Optional ByVal worker As System.ComponentModel.BackgroundWorker = Nothing)
 
         ' Checked on every call, including each recursive child, so a cancel request stops the
         ' walk at the next node by throwing.
-        If (Not IsNothing(args)) Then
-            If args.CancellationPending Then
+        If (Not IsNothing(worker)) Then
+            If worker.CancellationPending Then
                 Throw New TranslationCancelled(StringResources.StringLookup.GetString(7500), False)
             End If
         End If
 
-        If e.NodeType = HtmlAgilityPack.HtmlNodeType.Comment Then
+        If node.NodeType = HtmlAgilityPack.HtmlNodeType.Comment Then
             ' Once LimitReached is set, nodes of files that are not Resx, Xml or CHM are left out
             ' of the output entirely. And and AndAlso share precedence and group left to right, so
             ' the three file tests are combined before LimitReached is tested.
@@ -558,9 +558,9 @@ Partial Friend Class FileTranslator
             End If
 
             ' CHM translation drops comments from the output.
-            If (Globals.ChmTranslation = False) Then output.Write(e.InnerHtml)
+            If (Globals.ChmTranslation = False) Then output.Write(node.InnerHtml)
 
-        ElseIf (e.NodeType = HtmlAgilityPack.HtmlNodeType.Text) Then
+        ElseIf (node.NodeType = HtmlAgilityPack.HtmlNodeType.Text) Then
 
             If (_fileExtension <> Globals.FileExtensions.Resx) And _
                (_fileExtension <> Globals.FileExtensions.Xml) And _
@@ -569,7 +569,7 @@ Partial Friend Class FileTranslator
                 Return
             End If
 
-            Dim text As String = CType(e, HtmlAgilityPack.HtmlTextNode).Text
+            Dim text As String = CType(node, HtmlAgilityPack.HtmlTextNode).Text
 
             If (HtmlAgilityPack.HtmlNode.IsOverlappedClosingElement(text)) Then Exit Sub
 
@@ -580,17 +580,17 @@ Partial Friend Class FileTranslator
                     ' In Resx files, text is translated only when it sits under the two named
                     ' ancestors and the grandparent has none of the three attributes. All other
                     ' Resx text is written as it is.
-                    If String.Compare(e.ParentNode.Name, StringResources.StringLookup.GetString(8850)) = 0 AndAlso _
-                    String.Compare(e.ParentNode.ParentNode.Name, StringResources.StringLookup.GetString(8864)) = 0 AndAlso _
-                    HasTranslatableAttribute(e.ParentNode.ParentNode, StringResources.StringLookup.GetString(8876)) = False AndAlso _
-                    HasTranslatableAttribute(e.ParentNode.ParentNode, StringResources.StringLookup.GetString(8896)) = False AndAlso _
-                        HasTranslatableAttribute(e.ParentNode.ParentNode, StringResources.StringLookup.GetString(8908)) = False Then
+                    If String.Compare(node.ParentNode.Name, StringResources.StringLookup.GetString(8850)) = 0 AndAlso _
+                    String.Compare(node.ParentNode.ParentNode.Name, StringResources.StringLookup.GetString(8864)) = 0 AndAlso _
+                    HasTranslatableAttribute(node.ParentNode.ParentNode, StringResources.StringLookup.GetString(8876)) = False AndAlso _
+                    HasTranslatableAttribute(node.ParentNode.ParentNode, StringResources.StringLookup.GetString(8896)) = False AndAlso _
+                        HasTranslatableAttribute(node.ParentNode.ParentNode, StringResources.StringLookup.GetString(8908)) = False Then
                         text = text.Replace(StringResources.StringLookup.GetString(11568), String.Empty).Replace(Environment.NewLine, StringResources.StringLookup.GetString(11582))
-                        TranslateSegment(text, output, reversedText, subIndex, miTranslations, iTranslated)
+                        TranslateSegment(text, output, textsToTranslate, textIndex, translationMemories, intNumberOfTranslationManual)
                     Else
                         output.Write(text)
                     End If
-                ElseIf (HtmlAgilityPack.HtmlNode.IsCDataElement(e.ParentNode.Name)) Then
+                ElseIf (HtmlAgilityPack.HtmlNode.IsCDataElement(node.ParentNode.Name)) Then
                     ' Text inside CDATA-type elements is written untranslated.
                     text = TrimAroundSpaceMarkers(text)
                     output.Write(text)
@@ -599,14 +599,14 @@ Partial Friend Class FileTranslator
                 ElseIf (text.Contains(StringResources.StringLookup.GetString(8826)) And text.Contains(StringResources.StringLookup.GetString(8834))) Then
                     ' Text holding both markers is handed to WriteMarkedSegments instead of being
                     ' translated whole.
-                    WriteMarkedSegments(text, output, reversedText, subIndex, miTranslations, iTranslated)
+                    WriteMarkedSegments(text, output, textsToTranslate, textIndex, translationMemories, intNumberOfTranslationManual)
                 ElseIf (String.IsNullOrEmpty(text) = False) Then
-                    TranslateSegment(text, output, reversedText, subIndex, miTranslations, iTranslated)
+                    TranslateSegment(text, output, textsToTranslate, textIndex, translationMemories, intNumberOfTranslationManual)
                 End If
 
             End If
 
-        ElseIf (e.NodeType = HtmlAgilityPack.HtmlNodeType.Element) Then
+        ElseIf (node.NodeType = HtmlAgilityPack.HtmlNodeType.Element) Then
             If (_fileExtension <> Globals.FileExtensions.Resx) And _
                (_fileExtension <> Globals.FileExtensions.Xml) And _
                (Globals.ChmTranslation = False) AndAlso _
@@ -616,8 +616,8 @@ Partial Friend Class FileTranslator
 
             Dim titleNode As HtmlAgilityPack.HtmlNode = Nothing
 
-            If String.Compare(e.Name, StringResources.StringLookup.GetString(11622), True) = 0 Then
-                titleNode = e.SelectSingleNode(StringResources.StringLookup.GetString(11634))
+            If String.Compare(node.Name, StringResources.StringLookup.GetString(11622), True) = 0 Then
+                titleNode = node.SelectSingleNode(StringResources.StringLookup.GetString(11634))
                 ' _isRunning changes only when an element of this name is met, and it follows
                 ' whether the selected child was missing.
                 If IsNothing(titleNode) Then _isRunning = True Else _isRunning = False
@@ -645,33 +645,33 @@ Partial Friend Class FileTranslator
 
             ' Tags that match a token are written whole through WriteHtmlNode instead of being
             ' rebuilt here.
-            If IsTokenTag(e.Name) = False Then
+            If IsTokenTag(node.Name) = False Then
 
 
-                If (e.Attributes.Count > 0) Then
-                    WriteEncodedText(StringResources.StringLookup.GetString(5188) & e.Name & StringResources.StringLookup.GetString(8952), output)
+                If (node.Attributes.Count > 0) Then
+                    WriteEncodedText(StringResources.StringLookup.GetString(5188) & node.Name & StringResources.StringLookup.GetString(8952), output)
                 Else
-                    WriteEncodedText(StringResources.StringLookup.GetString(5188) & e.Name, output)
+                    WriteEncodedText(StringResources.StringLookup.GetString(5188) & node.Name, output)
                 End If
 
                 If (_fileExtension = Globals.FileExtensions.Resx) Then
                     ' Resx attributes are copied as they are. Other files go through ProcessNode,
                     ' which also gets the translation queue and counters.
-                    WriteAttributes(e, output)
+                    WriteAttributes(node, output)
                 Else
-                    ProcessNode(e, output, reversedText, subIndex, miTranslations, iTranslated)
+                    ProcessNode(node, output, textsToTranslate, textIndex, translationMemories, intNumberOfTranslationManual)
                 End If
 
                 ' The element named here gets neither a start-tag ending nor an end tag. After its
                 ' children a fixed string is written instead.
-                If (e.Name <> StringResources.StringLookup.GetString(11780)) Then
+                If (node.Name <> StringResources.StringLookup.GetString(11780)) Then
                     ' The end-tag test below leaves out most of these same names, so changing one
                     ' list means checking the other.
-                    If (String.Compare(e.Name, StringResources.StringLookup.GetString(11792), True) = 0 Or _
-                        String.Compare(e.Name, StringResources.StringLookup.GetString(9044), True) = 0 Or _
-                        String.Compare(EncodeForCurrentCulture(e.Name), StringResources.StringLookup.GetString(1516), True) = 0 Or _
-                        String.Compare(EncodeForCurrentCulture(e.Name), StringResources.StringLookup.GetString(9120), True) = 0) Or _
-                      (String.Compare(e.Name, StringResources.StringLookup.GetString(10646), True) = 0 AndAlso e.HasAttributes = False) Then
+                    If (String.Compare(node.Name, StringResources.StringLookup.GetString(11792), True) = 0 Or _
+                        String.Compare(node.Name, StringResources.StringLookup.GetString(9044), True) = 0 Or _
+                        String.Compare(EncodeForCurrentCulture(node.Name), StringResources.StringLookup.GetString(1516), True) = 0 Or _
+                        String.Compare(EncodeForCurrentCulture(node.Name), StringResources.StringLookup.GetString(9120), True) = 0) Or _
+                      (String.Compare(node.Name, StringResources.StringLookup.GetString(10646), True) = 0 AndAlso node.HasAttributes = False) Then
                         output.Write(StringResources.StringLookup.GetString(11800))
                     Else
                         output.Write(StringResources.StringLookup.GetString(5194))
@@ -682,7 +682,7 @@ Partial Friend Class FileTranslator
                     ' marker. Markup built from the name up to its last marker is then written
                     ' after the start tag.
                     If (_translationType = TranslationType.Url) AndAlso _
-                       (IsNothing(titleNode) And e.Name = StringResources.StringLookup.GetString(11622)) AndAlso _
+                       (IsNothing(titleNode) And node.Name = StringResources.StringLookup.GetString(11622)) AndAlso _
                        _currentFileName.LastIndexOf(StringResources.StringLookup.GetString(10796)) <> -1 Then
                         'That is the file is being translated using the url translation
 
@@ -699,10 +699,10 @@ Partial Friend Class FileTranslator
                         ' after the first tag end in OuterHtml is the first character of
                         ' Environment.NewLine or LF, a line break is written. Exceptions are
                         ' swallowed so layout checks never stop the output.
-                        Dim i As Integer = e.OuterHtml.IndexOf(StringResources.StringLookup.GetString(5194))
-                        If ((i <> -1) And e.OuterHtml.Length > i + 1) Then
-                            If (Asc(e.OuterHtml(i + 1)) = Asc(Environment.NewLine)) Or _
-                                (Asc(e.OuterHtml(i + 1)) = &HA) Then 'Unix xml files have A as carriage return
+                        Dim i As Integer = node.OuterHtml.IndexOf(StringResources.StringLookup.GetString(5194))
+                        If ((i <> -1) And node.OuterHtml.Length > i + 1) Then
+                            If (Asc(node.OuterHtml(i + 1)) = Asc(Environment.NewLine)) Or _
+                                (Asc(node.OuterHtml(i + 1)) = &HA) Then 'Unix xml files have A as carriage return
                                 output.Write(Environment.NewLine)
                             End If
                         End If
@@ -714,22 +714,22 @@ Partial Friend Class FileTranslator
 
                 ' Children share the same output, queue and counters ByRef, and the same worker
                 ' for cancellation.
-                For Each childNode As HtmlAgilityPack.HtmlNode In e.ChildNodes
-                    WriteNode(childNode, output, reversedText, subIndex, miTranslations, iTranslated, args)
+                For Each childNode As HtmlAgilityPack.HtmlNode In node.ChildNodes
+                    WriteNode(childNode, output, textsToTranslate, textIndex, translationMemories, intNumberOfTranslationManual, worker)
                 Next
 
                 'For formating reasons we need to add a newline after the end of an element too.
-                If e.Name = StringResources.StringLookup.GetString(11780) Then
+                If node.Name = StringResources.StringLookup.GetString(11780) Then
                     output.Write(StringResources.StringLookup.GetString(11844))
                 Else
                     ' An end tag is written for elements IsClosedElement does not report, and for
                     ' the named one when it has attributes, except for the three excluded names.
-                    If ((HtmlAgilityPack.HtmlNode.IsClosedElement(e.Name) = False) Or _
-                        (String.Compare(e.Name, StringResources.StringLookup.GetString(10646), True) = 0 AndAlso e.HasAttributes = True)) And _
-                    (String.Compare(e.Name, StringResources.StringLookup.GetString(9044), True) <> 0) And _
-                    (String.Compare(EncodeForCurrentCulture(e.Name), StringResources.StringLookup.GetString(1516), True) <> 0) And _
-                    (String.Compare(EncodeForCurrentCulture(e.Name), StringResources.StringLookup.GetString(9120), True) <> 0) Then
-                        WriteEncodedText(StringResources.StringLookup.GetString(5200) & e.Name & StringResources.StringLookup.GetString(11854), output)
+                    If ((HtmlAgilityPack.HtmlNode.IsClosedElement(node.Name) = False) Or _
+                        (String.Compare(node.Name, StringResources.StringLookup.GetString(10646), True) = 0 AndAlso node.HasAttributes = True)) And _
+                    (String.Compare(node.Name, StringResources.StringLookup.GetString(9044), True) <> 0) And _
+                    (String.Compare(EncodeForCurrentCulture(node.Name), StringResources.StringLookup.GetString(1516), True) <> 0) And _
+                    (String.Compare(EncodeForCurrentCulture(node.Name), StringResources.StringLookup.GetString(9120), True) <> 0) Then
+                        WriteEncodedText(StringResources.StringLookup.GetString(5200) & node.Name & StringResources.StringLookup.GetString(11854), output)
                         ' Every end tag is followed by a line break, and the check below may add a
                         ' second one.
                         output.Write(Environment.NewLine)
@@ -739,13 +739,13 @@ Partial Friend Class FileTranslator
                         Try
                             ' LastIndexOf looks at the tag end nearest the close of OuterHtml. A
                             ' tab after it also counts here.
-                            Dim i As Integer = e.OuterHtml.LastIndexOf(StringResources.StringLookup.GetString(5194))
+                            Dim i As Integer = node.OuterHtml.LastIndexOf(StringResources.StringLookup.GetString(5194))
 
-                            If ((i <> -1) And e.OuterHtml.Length > i + 1) Then
-                                If (Asc(e.OuterHtml(i + 1)) = Asc(Environment.NewLine)) Or _
-                                    (Asc(e.OuterHtml(i + 1)) = &HA) Or _
-                                    (Asc(e.OuterHtml(i + 1)) = &H9) Or _
-                                    (e.OuterHtml(i + 1) = Chr(13)) Then 'Unix xml files have A as carriage return
+                            If ((i <> -1) And node.OuterHtml.Length > i + 1) Then
+                                If (Asc(node.OuterHtml(i + 1)) = Asc(Environment.NewLine)) Or _
+                                    (Asc(node.OuterHtml(i + 1)) = &HA) Or _
+                                    (Asc(node.OuterHtml(i + 1)) = &H9) Or _
+                                    (node.OuterHtml(i + 1) = Chr(13)) Then 'Unix xml files have A as carriage return
 
                                     output.Write(Environment.NewLine)
                                 End If
@@ -757,7 +757,7 @@ Partial Friend Class FileTranslator
                     End If
                 End If
             Else
-                WriteHtmlNode(e, output)
+                WriteHtmlNode(node, output)
             End If
 
         End If

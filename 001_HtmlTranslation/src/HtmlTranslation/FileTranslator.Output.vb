@@ -16,7 +16,7 @@ Partial Class FileTranslator
     ''' sets every meta content value to the target language code, and any code containing "zh" is
     ''' written as plain "zh".
     ''' </summary>
-    Private Sub AnalyzeNode(ByVal CurrentNode As HtmlAgilityPack.HtmlNode, ByRef sw As IO.StringWriter, ByRef nodes As ArrayList, ByRef position As Integer, ByRef translationMemory As List(Of TranslationMemoryInfo), ByRef memoryIndex As Integer)
+    Private Sub AnalyzeNode(ByVal CurrentNode As HtmlAgilityPack.HtmlNode, ByRef sw As IO.StringWriter, ByRef textsToTranslate As ArrayList, ByRef textIndex As Integer, ByRef translationMemories As List(Of TranslationMemoryInfo), ByRef intNumberOfTranslationManual As Integer)
         If sw.ToString.Contains("Page_Language_between_head_tags") AndAlso CurrentNode.HasAttributes AndAlso CurrentNode.Name.ToLower.Equals("meta") Then
             Dim att As HtmlAgilityPack.HtmlAttribute
             For Each att In CurrentNode.Attributes.ToList()
@@ -60,7 +60,7 @@ Partial Class FileTranslator
                 ElseIf String.Compare(CurrentNode.Name, "a", True, Globalization.CultureInfo.InvariantCulture) = 0 AndAlso String.Compare(EncodeForCurrentCulture(att.Name), TranslationTexts.Resources.ALT_ATT, True, Globalization.CultureInfo.InvariantCulture) = 0 Then
                     attTrans = FormatAttributeWithValue(att, TranslationTexts.Resources.PRODUCT_KEYWORDS)
                 ElseIf String.Compare(EncodeForCurrentCulture(att.Name), TranslationTexts.Resources.ALT_ATT, True, Globalization.CultureInfo.InvariantCulture) = 0 AndAlso (att.Value <> "") Then
-                    WriteAttribute(att, sw, nodes, position, translationMemory, memoryIndex)
+                    WriteAttribute(att, sw, textsToTranslate, textIndex, translationMemories, intNumberOfTranslationManual)
                 ElseIf _translationType = TranslationType.Url Then
                     If _isRunning Then
                         Dim i As Integer

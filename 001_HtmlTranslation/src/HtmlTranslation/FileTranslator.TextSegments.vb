@@ -101,7 +101,7 @@ Namespace HtmlTranslation
         ''' The lists and counters are ByRef and handed on to TranslateSegment, so ordering numbers
         ''' carry across calls.
         ''' </summary>
-        Private Sub WriteMarkedSegments(ByVal HTMLString As String, ByRef strWriter As StringWriter, ByRef text_List As ArrayList, ByRef ditamap_textOrder As Integer, ByRef list_of_tmKeys As List(Of TranslationMemoryInfo), ByRef textOrder As Integer)
+        Private Sub WriteMarkedSegments(ByVal HTMLString As String, ByRef strWriter As StringWriter, ByRef textsToTranslate As ArrayList, ByRef textIndex As Integer, ByRef translationMemories As List(Of TranslationMemoryInfo), ByRef intNumberOfTranslationManual As Integer)
             Dim HTMLsubstring As String
             ' The loop below runs only while both the opening and closing marker are present;
             ' markup is written out wrapped in the marker and never sent for translation.
@@ -114,7 +114,7 @@ Namespace HtmlTranslation
 
                 If plainText.Trim.Length > 0 Then
                     'Defining the plain text so that we know wich is html code and wich is plain text
-                    TranslateSegment(plainText, strWriter, text_List, ditamap_textOrder, list_of_tmKeys, textOrder) 'Adding the plain text to the list for translation
+                    TranslateSegment(plainText, strWriter, textsToTranslate, textIndex, translationMemories, intNumberOfTranslationManual) 'Adding the plain text to the list for translation
                     HTMLString = HTMLString.Substring(plainText.Length)
                     ' The cut ends two characters after the start of the closing marker, so the
                     ' kept markup includes a two-character closing marker; the search runs from
@@ -140,7 +140,7 @@ Namespace HtmlTranslation
                 'So the process will be the same as the while route:
                 'Add the plain text to the list so that do not delete it
                 'Add the html code to the final document so it won't be translated
-                TranslateSegment(HTMLString, strWriter, text_List, ditamap_textOrder, list_of_tmKeys, textOrder)
+                TranslateSegment(HTMLString, strWriter, textsToTranslate, textIndex, translationMemories, intNumberOfTranslationManual)
             End If
 
         End Sub
@@ -324,15 +324,15 @@ Namespace HtmlTranslation
             Return str
         End Function
 
-        Private Sub TranslateSegment(ByVal segmentText As String, ByRef strWriter As StringWriter, ByRef text_List As ArrayList, ByRef ditamap_textOrder As Integer, ByRef list_of_tmKeys As List(Of TranslationMemoryInfo), ByRef textOrder As Integer)
+        Private Sub TranslateSegment(ByVal segmentText As String, ByRef strWriter As StringWriter, ByRef textsToTranslate As ArrayList, ByRef textIndex As Integer, ByRef translationMemories As List(Of TranslationMemoryInfo), ByRef intNumberOfTranslationManual As Integer)
             ' AndAlso means the language pair is checked only for a registered version; every
             ' other case goes through TranslateSegmentsWithLimit.
             If Globals.IsRegisteredVersion() AndAlso Globals.CanTranslateForLanguages(_sourceLanguage, _targetLanguage) Then
-                TranslateSegments(segmentText, strWriter, text_List, ditamap_textOrder, list_of_tmKeys, textOrder)
+                TranslateSegments(segmentText, strWriter, textsToTranslate, textIndex, translationMemories, intNumberOfTranslationManual)
                 Return
             End If
 
-            TranslateSegmentsWithLimit(segmentText, strWriter, text_List, ditamap_textOrder, list_of_tmKeys, textOrder)
+            TranslateSegmentsWithLimit(segmentText, strWriter, textsToTranslate, textIndex, translationMemories, intNumberOfTranslationManual)
         End Sub
 
 #End Region
