@@ -306,10 +306,10 @@ Partial Friend Class FileTranslator
     ''' Only SourceBold and SourceItalic produce output. Any other style writes an empty string, so
     ''' nothing is added. Both cases pass wordSegment as the third format argument.
     ''' </summary>
-    Private Shared Sub WriteAttributeByMode(ByVal htmlNodeAttribute As HtmlAttribute, ByVal tagId As Integer, ByVal writer As StringWriter, ByVal direction As WriteMode.PlaceholderStyle)
+    Private Shared Sub WriteAttributeByMode(ByVal htmlNodeAttribute As HtmlAttribute, ByVal tagId As Integer, ByVal writer As StringWriter, ByVal style As WriteMode.PlaceholderStyle)
         Dim segmentValue As String = String.Empty
 
-        Select Case direction
+        Select Case style
             Case WriteMode.PlaceholderStyle.SourceBold
                 segmentValue = FormatAttributeWithValue(htmlNodeAttribute, String.Format(htmlTags, wordSegment, tagId, wordSegment))
             Case WriteMode.PlaceholderStyle.SourceItalic

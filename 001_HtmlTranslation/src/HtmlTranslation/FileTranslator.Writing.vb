@@ -48,7 +48,7 @@ Partial Friend Class FileTranslator
 #End Region
 
     Private Sub WriteNumberedPlaceholder(ByRef siteWriter As StringWriter, ByVal index As Integer _
-        , ByVal isMemberVariable As Boolean, ByVal encapsulationType As WriteMode.PlaceholderStyle)
+        , ByVal addEnterToLine As Boolean, ByVal encapsulationType As WriteMode.PlaceholderStyle)
         Dim textToWrite As String = index.ToString()
 
         Select Case encapsulationType
@@ -60,7 +60,7 @@ Partial Friend Class FileTranslator
                 textToWrite = StringLookup.GetString(14298) + CType(index, String) + StringLookup.GetString(13920)
         End Select
 
-        If isMemberVariable Then
+        If addEnterToLine Then
             ' XML, RESX and CHM output take one line terminator and every other format takes
             ' another. WriteWithLineEnding makes the same choice, so keep the two in step.
             If (_fileExtension = Globals.FileExtensions.Xml) Or (_fileExtension = Globals.FileExtensions.Resx) Or Globals.ChmTranslation Then
@@ -73,15 +73,15 @@ Partial Friend Class FileTranslator
         End If
     End Sub
 
-    Private Sub WriteWithLineEnding(ByRef siteWriter As StringWriter, ByVal memberVariable As String, Optional ByVal addEnterToLine As Boolean = False)
+    Private Sub WriteWithLineEnding(ByRef siteWriter As StringWriter, ByVal text As String, Optional ByVal addEnterToLine As Boolean = False)
         If addEnterToLine Then
             If (_fileExtension = Globals.FileExtensions.Xml) Or (_fileExtension = Globals.FileExtensions.Resx) Or Globals.ChmTranslation Then
-                siteWriter.Write(memberVariable + StringLookup.GetString(8952))
+                siteWriter.Write(text + StringLookup.GetString(8952))
             Else
-                siteWriter.Write(memberVariable + StringLookup.GetString(8920))
+                siteWriter.Write(text + StringLookup.GetString(8920))
             End If
         Else
-            siteWriter.Write(memberVariable)
+            siteWriter.Write(text)
         End If
     End Sub
 
@@ -227,26 +227,26 @@ Partial Friend Class FileTranslator
             fileExtension = Globals.FileExtensions.Phtml
     End Function
 
-    Private Shared Function ReplaceMarkupTokens(ByVal catchPhrase As String, ByVal window As String) As String
-        ' The tokens are replaced one after another with the same window string, so a later token
-        ' can match text that an earlier replacement produced.
-        Return catchPhrase.Replace(StringLookup.GetString(10796), window) _
-            .Replace(StringLookup.GetString(3856), window) _
-            .Replace(StringLookup.GetString(12972), window) _
-            .Replace(StringLookup.GetString(2492), window) _
-            .Replace(StringLookup.GetString(13990), window) _
-            .Replace(StringLookup.GetString(7668), window) _
-            .Replace(StringLookup.GetString(5188), window) _
-            .Replace(StringLookup.GetString(5194), window) _
-            .Replace(StringLookup.GetString(12966), window) _
-            .Replace(StringLookup.GetString(13996), window) _
-            .Replace(StringLookup.GetString(14002), window) _
-            .Replace(StringLookup.GetString(14008), window) _
-            .Replace(StringLookup.GetString(14014), window) _
-            .Replace(StringLookup.GetString(14020), window) _
-            .Replace(StringLookup.GetString(14026), window) _
-            .Replace(StringLookup.GetString(14032), window) _
-            .Replace(StringLookup.GetString(10504), window)
+    Private Shared Function ReplaceMarkupTokens(ByVal catchPhrase As String, ByVal replacement As String) As String
+        ' The tokens are replaced one after another with the same replacement string, so a later
+        ' token can match text that an earlier replacement produced.
+        Return catchPhrase.Replace(StringLookup.GetString(10796), replacement) _
+            .Replace(StringLookup.GetString(3856), replacement) _
+            .Replace(StringLookup.GetString(12972), replacement) _
+            .Replace(StringLookup.GetString(2492), replacement) _
+            .Replace(StringLookup.GetString(13990), replacement) _
+            .Replace(StringLookup.GetString(7668), replacement) _
+            .Replace(StringLookup.GetString(5188), replacement) _
+            .Replace(StringLookup.GetString(5194), replacement) _
+            .Replace(StringLookup.GetString(12966), replacement) _
+            .Replace(StringLookup.GetString(13996), replacement) _
+            .Replace(StringLookup.GetString(14002), replacement) _
+            .Replace(StringLookup.GetString(14008), replacement) _
+            .Replace(StringLookup.GetString(14014), replacement) _
+            .Replace(StringLookup.GetString(14020), replacement) _
+            .Replace(StringLookup.GetString(14026), replacement) _
+            .Replace(StringLookup.GetString(14032), replacement) _
+            .Replace(StringLookup.GetString(10504), replacement)
     End Function
 
 #End Region

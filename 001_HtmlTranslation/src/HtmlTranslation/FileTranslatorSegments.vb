@@ -58,13 +58,13 @@ Partial Class FileTranslator
         Dim nMultipleLanguagesDetected As Integer
 
         Dim translatedArr As New List(Of String)
-        Dim strReplacedText As String
-        Dim test As String
+        Dim firstMarker As String
+        Dim secondMarker As String
 
         ' These two marker strings are sent to the service in place of the two tokens and are
         ' swapped back to the tokens after translation.
-        strReplacedText = String.Format(TranslationMarkers.MarkerFormat, TranslationMarkers.MarkerStart, TranslationMarkers.FirstTokenName, TranslationMarkers.MarkerEnd)
-        test = String.Format(TranslationMarkers.MarkerFormat, TranslationMarkers.MarkerStart, TranslationMarkers.SecondTokenName, TranslationMarkers.MarkerEnd)
+        firstMarker = String.Format(TranslationMarkers.MarkerFormat, TranslationMarkers.MarkerStart, TranslationMarkers.FirstTokenName, TranslationMarkers.MarkerEnd)
+        secondMarker = String.Format(TranslationMarkers.MarkerFormat, TranslationMarkers.MarkerStart, TranslationMarkers.SecondTokenName, TranslationMarkers.MarkerEnd)
 
         ' This exits before arr is touched and returns an empty list, not Nothing, with
         ' languageDetectionError set, so callers get no elements rather than one per input.
@@ -83,8 +83,8 @@ Partial Class FileTranslator
             ' The caller's list is changed in place. The full token is replaced before its trimmed
             ' forms, so when it carries surrounding spaces they are consumed with it instead of
             ' being left in the text.
-            arr(i) = arr(i).Replace(TranslationMarkers.FirstToken, strReplacedText).Replace(TranslationMarkers.FirstToken.TrimEnd(), strReplacedText).Replace(TranslationMarkers.FirstToken.TrimStart(), strReplacedText).Replace(TranslationMarkers.FirstToken.Trim(), strReplacedText)
-            arr(i) = arr(i).Replace(TranslationMarkers.SecondToken, test).Replace(TranslationMarkers.SecondToken.TrimEnd(), test).Replace(TranslationMarkers.SecondToken.TrimStart(), test).Replace(TranslationMarkers.SecondToken.Trim(), test)
+            arr(i) = arr(i).Replace(TranslationMarkers.FirstToken, firstMarker).Replace(TranslationMarkers.FirstToken.TrimEnd(), firstMarker).Replace(TranslationMarkers.FirstToken.TrimStart(), firstMarker).Replace(TranslationMarkers.FirstToken.Trim(), firstMarker)
+            arr(i) = arr(i).Replace(TranslationMarkers.SecondToken, secondMarker).Replace(TranslationMarkers.SecondToken.TrimEnd(), secondMarker).Replace(TranslationMarkers.SecondToken.TrimStart(), secondMarker).Replace(TranslationMarkers.SecondToken.Trim(), secondMarker)
 
             ' Whatever MaskRepeatedMatches puts into originalArr is turned back into plain text by
             ' the restore loop after translation.
@@ -192,12 +192,12 @@ Partial Class FileTranslator
                 translatedArr(i) = translatedArr(i).Replace(String.Format("{0}{1}{2}", TranslationMarkers.MarkerStart, originalArr(j), TranslationMarkers.MarkerEnd), originalArr(j))
             Next
 
-            translatedArr(i) = translatedArr(i).Replace(strReplacedText, TranslationMarkers.FirstToken)
+            translatedArr(i) = translatedArr(i).Replace(firstMarker, TranslationMarkers.FirstToken)
             translatedArr(i) = translatedArr(i).Replace(String.Format(TranslationMarkers.MarkerFormatVariantA, TranslationMarkers.MarkerStart, TranslationMarkers.FirstTokenName, TranslationMarkers.MarkerEnd), TranslationMarkers.FirstToken)
             translatedArr(i) = translatedArr(i).Replace(String.Format(TranslationMarkers.MarkerFormatVariantB, TranslationMarkers.MarkerStart, TranslationMarkers.FirstTokenName, TranslationMarkers.MarkerEnd), TranslationMarkers.FirstToken)
             translatedArr(i) = translatedArr(i).Replace(String.Format("{0}{1}{2}", TranslationMarkers.MarkerStart, TranslationMarkers.FirstTokenName, TranslationMarkers.MarkerEnd), TranslationMarkers.FirstToken)
 
-            translatedArr(i) = translatedArr(i).Replace(test, TranslationMarkers.SecondToken)
+            translatedArr(i) = translatedArr(i).Replace(secondMarker, TranslationMarkers.SecondToken)
             translatedArr(i) = translatedArr(i).Replace(String.Format(TranslationMarkers.MarkerFormatVariantA, TranslationMarkers.MarkerStart, TranslationMarkers.SecondTokenName, TranslationMarkers.MarkerEnd), TranslationMarkers.SecondToken)
             translatedArr(i) = translatedArr(i).Replace(String.Format(TranslationMarkers.MarkerFormatVariantB, TranslationMarkers.MarkerStart, TranslationMarkers.SecondTokenName, TranslationMarkers.MarkerEnd), TranslationMarkers.SecondToken)
             translatedArr(i) = translatedArr(i).Replace(String.Format("{0}{1}{2}", TranslationMarkers.MarkerStart, TranslationMarkers.SecondTokenName, TranslationMarkers.MarkerEnd), TranslationMarkers.SecondToken)
