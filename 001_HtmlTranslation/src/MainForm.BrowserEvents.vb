@@ -238,11 +238,11 @@ Partial Public Class MainForm
         isValid = ValidateLanguagePair(fromLanguage, toLanguage, text)
     End Sub
 
-    Private Sub LoadUrl(ByVal languageName As String) Handles DocumentTranslator.FileSaved
+    Private Sub SelectDetectedLanguage(ByVal languageName As String) Handles DocumentTranslator.FileSaved
         SelectLanguageByName(languageName)
     End Sub
 
-    Private Sub ResolveTranslation(ByVal filePath As String, ByRef action As TranslationModels.ExistingFileAction, ByVal kind As TranslationType) Handles DocumentTranslator.StatusChanged
+    Private Sub AskExistingFileAction(ByVal filePath As String, ByRef action As TranslationModels.ExistingFileAction, ByVal kind As TranslationType) Handles DocumentTranslator.StatusChanged
         action = ShowFileTranslationDialog(filePath, kind)
     End Sub
 
@@ -250,7 +250,7 @@ Partial Public Class MainForm
         SetProgressVisibility(stage, ProgressBarStyle.Marquee, True)
     End Sub
 
-    Private Sub UpdateProgressIndex(ByRef value As Integer, ByVal stage As Progress.ProgressStage) Handles DocumentTranslator.WordsCounted
+    Private Sub ReadProgressMaximum(ByRef value As Integer, ByVal stage As Progress.ProgressStage) Handles DocumentTranslator.WordsCounted
         GetProgressMaximum(value, stage)
     End Sub
 

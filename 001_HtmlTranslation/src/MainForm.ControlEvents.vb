@@ -31,7 +31,7 @@ Partial Public Class MainForm
     ''' <param name="e">Event sender</param>
     ''' <param name="o">Event data</param>
     ''' <remarks></remarks>
-    Private Sub OnRefreshClicked(ByVal e As System.Object, ByVal o As System.EventArgs) Handles cmnuSelectAll.Click
+    Private Sub OnSelectAllClicked(ByVal e As System.Object, ByVal o As System.EventArgs) Handles cmnuSelectAll.Click
 
         SelectAllItems()
 
@@ -44,7 +44,7 @@ Partial Public Class MainForm
     ''' <param name="e">Event sender</param>
     ''' <param name="o">Event data</param>
     ''' <remarks></remarks>
-    Private Sub OnSaveClicked(ByVal e As System.Object, ByVal o As System.EventArgs) Handles cmnuUnselectAll.Click
+    Private Sub OnUnselectAllClicked(ByVal e As System.Object, ByVal o As System.EventArgs) Handles cmnuUnselectAll.Click
 
         ClearSelection()
 
@@ -57,7 +57,7 @@ Partial Public Class MainForm
     ''' <param name="e">Event sender</param>
     ''' <param name="o">Event data</param>
     ''' <remarks></remarks>
-    Private Sub OnStartClicked(ByVal e As System.Object, ByVal o As System.EventArgs) Handles cmnuCheck.Click
+    Private Sub OnCheckClicked(ByVal e As System.Object, ByVal o As System.EventArgs) Handles cmnuCheck.Click
 
         CheckSelectedItems()
 
@@ -70,7 +70,7 @@ Partial Public Class MainForm
     ''' <param name="e">Event sender</param>
     ''' <param name="o">Event data</param>
     ''' <remarks></remarks>
-    Private Sub OnStopClicked(ByVal e As System.Object, ByVal o As System.EventArgs) Handles cmnuUncheck.Click
+    Private Sub OnUncheckClicked(ByVal e As System.Object, ByVal o As System.EventArgs) Handles cmnuUncheck.Click
 
         UncheckSelectedItems()
 
@@ -83,7 +83,7 @@ Partial Public Class MainForm
     ''' <param name="e">Event sender</param>
     ''' <param name="o">Event data</param>
     ''' <remarks></remarks>
-    Private Sub OnClearClicked(ByVal e As System.Object, ByVal o As System.EventArgs) Handles cmnuRemove.Click
+    Private Sub OnRemoveClicked(ByVal e As System.Object, ByVal o As System.EventArgs) Handles cmnuRemove.Click
 
         RemoveSelectedItems()
 
@@ -96,7 +96,7 @@ Partial Public Class MainForm
     ''' <param name="e">Event sender</param>
     ''' <param name="o">Event data</param>
     ''' <remarks></remarks>
-    Private Sub OnReloadClicked(ByVal e As System.Object, ByVal o As System.EventArgs) Handles cmnuRemoveAll.Click
+    Private Sub OnRemoveAllClicked(ByVal e As System.Object, ByVal o As System.EventArgs) Handles cmnuRemoveAll.Click
 
         ClearAllItems()
 
@@ -109,7 +109,7 @@ Partial Public Class MainForm
     ''' <param name="e">Event sender</param>
     ''' <param name="o">Event data</param>
     ''' <remarks></remarks>
-    Private Sub OnSelectedItemOpened(ByVal e As System.Object, ByVal o As System.EventArgs) Handles cmnuRetranslate.Click
+    Private Sub OnRetranslateClicked(ByVal e As System.Object, ByVal o As System.EventArgs) Handles cmnuRetranslate.Click
 
         ' Uses the first selected item. The menu must only be used with a selection, since
         ' SelectedItems(0) throws when nothing is selected.
@@ -125,7 +125,7 @@ Partial Public Class MainForm
     ''' <param name="e">Event sender</param>
     ''' <param name="o">Event data</param>
     ''' <remarks></remarks>
-    Private Sub OnOpenFolderClicked(ByVal e As System.Object, ByVal o As System.EventArgs) Handles tbarFileToTranslate.Click
+    Private Sub OnAddFilesClicked(ByVal e As System.Object, ByVal o As System.EventArgs) Handles tbarFileToTranslate.Click
 
         PromptForSourceFiles()
 
@@ -325,7 +325,7 @@ Partial Public Class MainForm
     ''' <param name="e">Event sender</param>
     ''' <param name="o">Event data</param>
     ''' <remarks></remarks>
-    Private Sub OnSettingsRequested(ByVal e As System.Object, ByVal o As System.EventArgs) Handles tbarTranslationMemory.Click
+    Private Sub OnTranslationMemoryClicked(ByVal e As System.Object, ByVal o As System.EventArgs) Handles tbarTranslationMemory.Click
 
         DisplayTranslationMemoryForm()
 
@@ -361,7 +361,7 @@ Partial Public Class MainForm
     ''' <param name="e">Event sender</param>
     ''' <param name="o">Event data</param>
     ''' <remarks></remarks>
-    Private Sub OnSkipClicked(ByVal e As System.Object, ByVal o As System.EventArgs) Handles tbarSettings.Click
+    Private Sub OnSettingsClicked(ByVal e As System.Object, ByVal o As System.EventArgs) Handles tbarSettings.Click
 
         DisplaySettingsForm()
 
@@ -397,7 +397,7 @@ Partial Public Class MainForm
     ''' <param name="e">Event sender</param>
     ''' <param name="o">Event data</param>
     ''' <remarks></remarks>
-    Private Sub OnTranslateWithoutSaveClicked(ByVal e As System.Object, ByVal o As System.EventArgs) Handles tbarStop.Click
+    Private Sub OnStopClicked(ByVal e As System.Object, ByVal o As System.EventArgs) Handles tbarStop.Click
         ' Behaves like the translate button, except files are handled with False. The URL branch
         ' is identical to the translate button's.
         If tbctrlSiteTranslator.SelectedIndex = 0 Then
@@ -415,7 +415,7 @@ Partial Public Class MainForm
 
     End Sub
 
-    Private Sub OnCancelClicked(ByVal e As System.Object, ByVal o As System.EventArgs)
+    Private Sub OnSaveSummaryClicked(ByVal e As System.Object, ByVal o As System.EventArgs)
 
         BuildSummaryReport()
 
@@ -427,7 +427,7 @@ Partial Public Class MainForm
     ''' <param name="e">Event sender</param>
     ''' <param name="o">Event data</param>
     ''' <remarks></remarks>
-    Private Sub OnPauseClicked(ByVal e As System.Object, ByVal o As System.EventArgs) Handles tbarHelp.Click
+    Private Sub OnHelpTopicsClicked(ByVal e As System.Object, ByVal o As System.EventArgs) Handles tbarHelp.Click
 
         ShowHelpTopics()
 
@@ -494,7 +494,7 @@ Partial Public Class MainForm
 
     End Sub
 
-    Private Sub OnRetryClicked(ByVal e As System.Object, ByVal o As System.EventArgs) Handles btnClearList.Click
+    Private Sub OnClearListClicked(ByVal e As System.Object, ByVal o As System.EventArgs) Handles btnClearList.Click
 
         ClearAllItems()
 
@@ -717,7 +717,7 @@ Partial Public Class MainForm
         UpdateSelectedFilesCount()
     End Sub
 
-    Private Sub OnConversionMouseDown(ByVal e As System.Object, ByVal o As System.Windows.Forms.MouseEventArgs) Handles lvwConversion.MouseClick
+    Private Sub OnConversionMouseClick(ByVal e As System.Object, ByVal o As System.Windows.Forms.MouseEventArgs) Handles lvwConversion.MouseClick
         If o.Button = Windows.Forms.MouseButtons.Left Then
 
             Dim p_ht_Hit As Windows.Forms.ListViewHitTestInfo
@@ -935,7 +935,7 @@ Partial Public Class MainForm
         End Try
     End Sub
 
-    Private Sub OnPageInitialized(ByVal e As System.Object, ByVal o As System.EventArgs) Handles cbxUrl.TextChanged
+    Private Sub OnUrlTextChanged(ByVal e As System.Object, ByVal o As System.EventArgs) Handles cbxUrl.TextChanged
         UpdateGoRefreshButtons()
         UpdateUrlButtonsEnabled()
 

@@ -411,7 +411,7 @@ Partial Public Class MainForm
     ''' </summary>
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
-    Private Sub HandleLayoutChanged(ByVal sender As Object, ByVal e As EventArgs) Handles tbctrlSiteTranslator.SelectedIndexChanged
+    Private Sub HandleTabChanged(ByVal sender As Object, ByVal e As EventArgs) Handles tbctrlSiteTranslator.SelectedIndexChanged
         SetCurrentTab()
     End Sub
 
@@ -490,7 +490,7 @@ Partial Public Class MainForm
     ''' </summary>
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
-    Private Sub HandleAddFilesButtonClick(ByVal sender As Object, ByVal e As EventArgs) Handles mnuAddFilesToTranslate.Click
+    Private Sub HandleAddFilesToTranslateClick(ByVal sender As Object, ByVal e As EventArgs) Handles mnuAddFilesToTranslate.Click
         PromptForSourceFiles()
     End Sub
 
@@ -499,7 +499,7 @@ Partial Public Class MainForm
     ''' </summary>
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
-    Private Sub HandleClearListButtonClick(ByVal sender As Object, ByVal e As EventArgs) _
+    Private Sub HandleAddFolderToTranslateClick(ByVal sender As Object, ByVal e As EventArgs) _
         Handles mnuAddFolderToTranslate.Click
         BrowseSourceFolder()
     End Sub
@@ -536,7 +536,7 @@ Partial Public Class MainForm
     ''' </summary>
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
-    Private Sub HandleSaveClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuOpenSourceFile.Click
+    Private Sub HandleOpenSourceFileClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuOpenSourceFile.Click
         OpenSourceFile()
     End Sub
 
@@ -545,7 +545,7 @@ Partial Public Class MainForm
     ''' </summary>
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
-    Private Sub HandleStopClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuOpenTranslatedFile.Click
+    Private Sub HandleOpenTranslatedFileClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuOpenTranslatedFile.Click
         OpenTranslatedFile()
     End Sub
 
@@ -554,7 +554,7 @@ Partial Public Class MainForm
     ''' </summary>
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
-    Private Sub HandleSwapLanguagesClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuOpenSourceFolder.Click
+    Private Sub HandleOpenSourceFolderClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuOpenSourceFolder.Click
         OpenSelectedItemFolder()
     End Sub
 
@@ -563,7 +563,7 @@ Partial Public Class MainForm
     ''' </summary>
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
-    Private Sub HandleBrowseSourceClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuOpenDestinationFolder.Click
+    Private Sub HandleOpenDestinationFolderClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuOpenDestinationFolder.Click
         OpenDestinationFolder()
     End Sub
 
@@ -572,7 +572,7 @@ Partial Public Class MainForm
     ''' </summary>
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
-    Private Sub HandleBrowseDestinationClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuCopyTranslatedFileTo.Click
+    Private Sub HandleCopyTranslatedFileClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuCopyTranslatedFileTo.Click
         CopySelectedFile()
     End Sub
 
@@ -585,7 +585,7 @@ Partial Public Class MainForm
     ''' </summary>
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
-    Private Sub HandleOptionsClick(ByVal sender As Object, ByVal e As EventArgs) Handles mnuNewProfile.Click
+    Private Sub HandleNewProfileClick(ByVal sender As Object, ByVal e As EventArgs) Handles mnuNewProfile.Click
         NewProfile()
     End Sub
 
@@ -594,7 +594,7 @@ Partial Public Class MainForm
     ''' </summary>
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
-    Private Sub HandleProfileClick(ByVal sender As Object, ByVal e As EventArgs) Handles mnuOpenProfile.Click
+    Private Sub HandleOpenProfileClick(ByVal sender As Object, ByVal e As EventArgs) Handles mnuOpenProfile.Click
         BrowseAndOpenProfile()
     End Sub
 
@@ -603,7 +603,7 @@ Partial Public Class MainForm
     ''' </summary>
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
-    Private Sub HandleExportClick(ByVal sender As Object, ByVal e As EventArgs) Handles mnuSaveProfile.Click
+    Private Sub HandleSaveProfileClick(ByVal sender As Object, ByVal e As EventArgs) Handles mnuSaveProfile.Click
         SaveProfile()
     End Sub
 
@@ -612,7 +612,7 @@ Partial Public Class MainForm
     ''' </summary>
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
-    Private Sub HandleImportClick(ByVal sender As Object, ByVal e As EventArgs) Handles mnuSaveProfileAs.Click
+    Private Sub HandleSaveProfileAsClick(ByVal sender As Object, ByVal e As EventArgs) Handles mnuSaveProfileAs.Click
         SaveAs()
     End Sub
 
@@ -649,7 +649,7 @@ Partial Public Class MainForm
     ''' </summary>
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
-    Private Sub HandleCopyClick(ByVal sender As Object, ByVal e As EventArgs) Handles mnuSaveSummary.Click
+    Private Sub HandleSaveSummaryClick(ByVal sender As Object, ByVal e As EventArgs) Handles mnuSaveSummary.Click
         BuildSummaryReport()
     End Sub
 
@@ -714,7 +714,7 @@ Partial Public Class MainForm
     ''' </summary>
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
-    Private Sub HandleClearStatusClick(ByVal sender As Object, ByVal e As EventArgs) Handles mnuSelectAll.Click
+    Private Sub HandleSelectAllClick(ByVal sender As Object, ByVal e As EventArgs) Handles mnuSelectAll.Click
         SelectAllItems()
     End Sub
 
@@ -732,7 +732,7 @@ Partial Public Class MainForm
     ''' </summary>
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
-    Private Sub HandleAddProfileClick(ByVal sender As Object, ByVal e As EventArgs) Handles mnuRemove.Click
+    Private Sub HandleRemoveClick(ByVal sender As Object, ByVal e As EventArgs) Handles mnuRemove.Click
 
         RemoveSelectedItems()
     End Sub
@@ -742,7 +742,7 @@ Partial Public Class MainForm
     ''' </summary>
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
-    Private Sub HandleSettingsClick(ByVal sender As Object, ByVal e As EventArgs) Handles mnuRemoveAll.Click
+    Private Sub HandleRemoveAllClick(ByVal sender As Object, ByVal e As EventArgs) Handles mnuRemoveAll.Click
         ClearAllItems()
     End Sub
 
@@ -751,7 +751,7 @@ Partial Public Class MainForm
     ''' </summary>
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
-    Private Sub HandleReportClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuClearStatus.Click
+    Private Sub HandleClearStatusClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuClearStatus.Click
         ResetAllItems()
     End Sub
 
@@ -765,7 +765,7 @@ Partial Public Class MainForm
     ''' </summary>
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
-    Private Sub HandleUpdateClick(ByVal sender As Object, ByVal e As EventArgs) Handles mnuView.Click
+    Private Sub HandleStatusBarClick(ByVal sender As Object, ByVal e As EventArgs) Handles mnuView.Click
         ' mnuView is the Status Bar item of the Tools menu, so each click on it toggles the
         ' status bar.
         ShowOrHideStatusBar()
@@ -781,7 +781,7 @@ Partial Public Class MainForm
     ''' </summary>
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
-    Private Sub HandleShowSummaryClick(ByVal sender As Object, ByVal e As EventArgs) Handles mnuUpdateSupportedLanguages.Click
+    Private Sub HandleUpdateLanguagesClick(ByVal sender As Object, ByVal e As EventArgs) Handles mnuUpdateSupportedLanguages.Click
         UpdateDB(False)
     End Sub
 
@@ -790,7 +790,7 @@ Partial Public Class MainForm
     ''' </summary>
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
-    Private Sub HandleHelpClick(ByVal sender As Object, ByVal e As EventArgs) Handles mnuGeneralSetting.Click
+    Private Sub HandleSettingsClick(ByVal sender As Object, ByVal e As EventArgs) Handles mnuGeneralSetting.Click
         DisplaySettingsForm()
     End Sub
 
@@ -929,7 +929,7 @@ Partial Public Class MainForm
     ''' </summary>
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
-    Private Sub HandleClosingRequest(ByVal sender As Object, ByVal e As CancelEventArgs) Handles cmnuForListView.Opening
+    Private Sub HandleContextMenuOpening(ByVal sender As Object, ByVal e As CancelEventArgs) Handles cmnuForListView.Opening
         'Update the state of the shortcut menu items.
         UpdateMenuState()
     End Sub
@@ -958,7 +958,7 @@ Partial Public Class MainForm
     ''' </summary>
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
-    Private Sub HandleSaveMenuClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmnuOpenOriginalFile.Click
+    Private Sub HandleOpenOriginalFileMenuClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmnuOpenOriginalFile.Click
         OpenSourceFile()
     End Sub
 
@@ -967,7 +967,7 @@ Partial Public Class MainForm
     ''' </summary>
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
-    Private Sub HandleStopMenuClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmnuOpenTranslatedFile.Click
+    Private Sub HandleOpenTranslatedFileMenuClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmnuOpenTranslatedFile.Click
         OpenTranslatedFile()
     End Sub
 
@@ -976,7 +976,7 @@ Partial Public Class MainForm
     ''' </summary>
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
-    Private Sub HandleSwapMenuClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmnuOpenSourceFolder.Click
+    Private Sub HandleOpenSourceFolderMenuClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmnuOpenSourceFolder.Click
         OpenSelectedItemFolder()
     End Sub
 
@@ -985,7 +985,7 @@ Partial Public Class MainForm
     ''' </summary>
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
-    Private Sub HandleBrowseSourceMenuClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmnuOpenDestinationFolder.Click
+    Private Sub HandleOpenDestinationFolderMenuClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmnuOpenDestinationFolder.Click
         OpenDestinationFolder()
     End Sub
 
@@ -994,7 +994,7 @@ Partial Public Class MainForm
     ''' </summary>
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
-    Private Sub HandleBrowseDestinationMenuClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmnuCopyTranslatedFileTo.Click
+    Private Sub HandleCopyTranslatedFileMenuClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmnuCopyTranslatedFileTo.Click
         CopySelectedFile()
     End Sub
 
