@@ -284,10 +284,10 @@ Partial Public Class MainForm
 
         Dim languageChanged As Boolean
 
-        ' The change is measured against the previous real target before _detectedLanguage is
+        ' The change is measured against the previous real target before _lastValidToLanguage is
         ' overwritten below. With no previous target, any choice counts as a change.
-        If Not IsNothing(_detectedLanguage) Then
-            If targetLanguageSelected.Id <> _detectedLanguage.Id Then
+        If Not IsNothing(_lastValidToLanguage) Then
+            If targetLanguageSelected.Id <> _lastValidToLanguage.Id Then
                 languageChanged = True
             Else
                 languageChanged = False
@@ -297,14 +297,14 @@ Partial Public Class MainForm
         End If
 
         If targetLanguageSelected.Id >= 1 Then
-            _detectedLanguage = targetLanguageSelected
+            _lastValidToLanguage = targetLanguageSelected
         End If
 
         If (targetLanguageSelected.Id <= 0) Then
 
             ' A placeholder target is replaced by the last real target, the same way as the source
             ' combo.
-            cbxToLanguage.SelectedItem = _detectedLanguage
+            cbxToLanguage.SelectedItem = _lastValidToLanguage
         Else
             OnToLanguageChanged()
 
@@ -525,39 +525,39 @@ Partial Public Class MainForm
             Dim HeaderClicked As ColumnHeader = lvwConversion.Columns(o.Column)
             Dim sortDirection As SortOrder
 
-            ' _isBusy holds whether the current sort column is ascending. A first click on any
+            ' _sortAscending holds whether the current sort column is ascending. A first click on any
             ' column sorts ascending, and another click on the same column flips the direction.
-            If _conversionColumn Is Nothing Then
+            If _sortColumn Is Nothing Then
                 sortDirection = SortOrder.Ascending
-                _isBusy = True
+                _sortAscending = True
             Else
-                If HeaderClicked.Equals(_conversionColumn) Then
-                    If _isBusy Then
+                If HeaderClicked.Equals(_sortColumn) Then
+                    If _sortAscending Then
 
                         sortDirection = SortOrder.Descending
-                        _isBusy = False
+                        _sortAscending = False
                     Else
                         sortDirection = SortOrder.Ascending
-                        _isBusy = True
+                        _sortAscending = True
                     End If
                 Else
                     sortDirection = SortOrder.Ascending
-                    _isBusy = True
+                    _sortAscending = True
                 End If
 
                 'if column clicked clear icon from previous one
-                If _pendingCount <> 0 Then
+                If _sortColumnIndex <> 0 Then
 
                     Dim lvcol As ImageHandler.LVCOLUMN
-                    lvcol = ImageHandler.RemoveSortIcon(_pendingCount)
+                    lvcol = ImageHandler.RemoveSortIcon(_sortColumnIndex)
 
                     ' LVM_SETCOLUMN (4122, LVM_FIRST + 26) is sent straight to the native list
                     ' view to change the header image, which the ListView class does not expose.
-                    NativeInterop.DiskSpaceChecker.SendMessage(lvwConversion.Handle.ToInt32(), LVM_SETCOLUMN, _pendingCount, lvcol)
+                    NativeInterop.DiskSpaceChecker.SendMessage(lvwConversion.Handle.ToInt32(), LVM_SETCOLUMN, _sortColumnIndex, lvcol)
                 End If
             End If
 
-            _conversionColumn = HeaderClicked
+            _sortColumn = HeaderClicked
 
             If sortDirection = System.Windows.Forms.SortOrder.Ascending Then
 
@@ -592,10 +592,10 @@ Partial Public Class MainForm
 
             ' The previous sort column's alignment is reset to Left when a different column takes
             ' over.
-            If o.Column <> _pendingCount AndAlso _pendingCount <> 0 Then
-                lvwConversion.Columns(_pendingCount).TextAlign = Windows.Forms.HorizontalAlignment.Left
+            If o.Column <> _sortColumnIndex AndAlso _sortColumnIndex <> 0 Then
+                lvwConversion.Columns(_sortColumnIndex).TextAlign = Windows.Forms.HorizontalAlignment.Left
             End If
-            _pendingCount = o.Column
+            _sortColumnIndex = o.Column
         End If
 
     End Sub

@@ -13,7 +13,7 @@ Partial Public Class MainForm
 
 #Region " Declarations "
 
-    Private __IsSRTTranslating As Boolean
+    Private _isSingleItemTranslation As Boolean
 #End Region
 
 #Region " Methods "
@@ -25,7 +25,7 @@ Partial Public Class MainForm
     Private Sub HandleTranslateClick(ByVal IsBtnClick As Boolean)
 
         Me._cancelRequested = False
-        Me.__IsSRTTranslating = False
+        Me._isSingleItemTranslation = False
         If IsBtnClick Then _filePurchasePending = True
 
         If IsBtnClick Then
@@ -108,7 +108,7 @@ Partial Public Class MainForm
         Me._cancelRequested = False
         ' This flag makes PickNewFileToTranslate take only the selected row instead of scanning
         ' the checked items.
-        Me.__IsSRTTranslating = True
+        Me._isSingleItemTranslation = True
 
         'Check if translation process is currently on going.
         If Not IsNothing(TranslationBgWorker) AndAlso _
@@ -225,7 +225,7 @@ Partial Public Class MainForm
 
         ' In single-item mode the selected row overrides CurrentIndex. A failed check ends the run
         ' by resetting the operation.
-        If (Me.__IsSRTTranslating) Then
+        If (Me._isSingleItemTranslation) Then
             Dim obj_Item As TranslationListViewItem
             If Not IsNothing(Me.lvwConversion.SelectedItems) Then
                 CurrentIndex = Me.lvwConversion.SelectedItems(0).Index

@@ -23,22 +23,22 @@ Partial Public Class MainForm
     ''' </summary>
     ''' <param name="sFolderName"></param>
     Private Shared Function FolderAllowsAccess(ByVal sFolderName As String) As Boolean
-        Dim bHasAcces As Boolean = True
-        Dim bAccRules As System.Security.AccessControl.AuthorizationRuleCollection
-        Dim dSec As System.Security.AccessControl.DirectorySecurity
-        Dim oFARule As System.Security.AccessControl.FileSystemAccessRule
+        Dim blnHasAccess As Boolean = True
+        Dim objAccessRules As System.Security.AccessControl.AuthorizationRuleCollection
+        Dim objDirectorySecurity As System.Security.AccessControl.DirectorySecurity
+        Dim objAccessRule As System.Security.AccessControl.FileSystemAccessRule
 
-        dSec = System.IO.Directory.GetAccessControl(sFolderName, System.Security.AccessControl.AccessControlSections.Access)
-        bAccRules = dSec.GetAccessRules(True, True, GetType(System.Security.Principal.NTAccount))
+        objDirectorySecurity = System.IO.Directory.GetAccessControl(sFolderName, System.Security.AccessControl.AccessControlSections.Access)
+        objAccessRules = objDirectorySecurity.GetAccessRules(True, True, GetType(System.Security.Principal.NTAccount))
 
-        For Each oFARule In bAccRules
-            If oFARule.AccessControlType.ToString.ToLower.Trim = "deny" Then
-                bHasAcces = False
+        For Each objAccessRule In objAccessRules
+            If objAccessRule.AccessControlType.ToString.ToLower.Trim = "deny" Then
+                blnHasAccess = False
                 Exit For
             End If
         Next
 
-        Return bHasAcces
+        Return blnHasAccess
 
     End Function
 
@@ -86,15 +86,15 @@ Partial Public Class MainForm
 
     Private Sub OpenExclusionDialog(ByVal tokenType As TokenType)
         If tokenType = TokenType.Word Then
-            Dim _addToken_form As New TokenEditor.TokenEditDialog(TokenType.Word)
+            Dim tokenDialog As New TokenEditor.TokenEditDialog(TokenType.Word)
 
-            _addToken_form.ShowDialog()
+            tokenDialog.ShowDialog()
             If (Not Globals.activeProfile.Equals(Me._savedProfile)) Then
                 Me.SetSaveProfileEnabled(True)
             End If
         ElseIf tokenType = TokenType.Tag Then
-            Dim _addToken_form As New TokenEditor.TokenEditDialog(TokenType.Tag)
-            _addToken_form.ShowDialog()
+            Dim tokenDialog As New TokenEditor.TokenEditDialog(TokenType.Tag)
+            tokenDialog.ShowDialog()
             If Not Globals.activeProfile.Equals(Me._savedProfile) Then
                 Me.SetSaveProfileEnabled(True)
             End If
@@ -278,24 +278,24 @@ Partial Public Class MainForm
         End If
     End Function
 
-    Private Sub RefreshComboItem(ByVal tscb As ToolStripComboBox, ByVal l As Languages.LanguageInfo)
-        Dim langListInComboBox_var As Languages.LanguageInfo = Nothing
-        For itemCount As Integer = 0 To tscb.Items.Count - 1
-            langListInComboBox_var = tscb.Items.Item(itemCount)
+    Private Sub RefreshComboItem(ByVal languageCombo As ToolStripComboBox, ByVal updatedLanguage As Languages.LanguageInfo)
+        Dim comboLanguage As Languages.LanguageInfo = Nothing
+        For itemCount As Integer = 0 To languageCombo.Items.Count - 1
+            comboLanguage = languageCombo.Items.Item(itemCount)
 
-            If langListInComboBox_var.Id = l.Id Then
-                Dim wasSelectedItem_var As Boolean = False
+            If comboLanguage.Id = updatedLanguage.Id Then
+                Dim wasSelected As Boolean = False
 
-                If tscb.SelectedIndex = itemCount Then
-                    wasSelectedItem_var = True
+                If languageCombo.SelectedIndex = itemCount Then
+                    wasSelected = True
                 End If
-                tscb.Items.Remove(langListInComboBox_var)
-                langListInComboBox_var.Name = l.Name
-                langListInComboBox_var.IsPurchased = l.IsPurchased
-                langListInComboBox_var.IsExpired = l.IsExpired
-                tscb.Items.Insert(itemCount, langListInComboBox_var)
-                If wasSelectedItem_var Then
-                    tscb.SelectedIndex = itemCount
+                languageCombo.Items.Remove(comboLanguage)
+                comboLanguage.Name = updatedLanguage.Name
+                comboLanguage.IsPurchased = updatedLanguage.IsPurchased
+                comboLanguage.IsExpired = updatedLanguage.IsExpired
+                languageCombo.Items.Insert(itemCount, comboLanguage)
+                If wasSelected Then
+                    languageCombo.SelectedIndex = itemCount
                 End If
                 Exit For
 

@@ -166,10 +166,10 @@ Partial Public Class MainForm
 
         'MessageBox asking you save profile before closing.
         If Not Globals.activeProfile Is Nothing AndAlso Not String.IsNullOrEmpty(Globals.activeProfile.Name) AndAlso mnuSaveProfile.Enabled Then
-            Dim Yesnocancle As DialogResult = _
+            Dim saveAnswer As DialogResult = _
             DisplayMessage(String.Format(AppResources.Strings2.Message199(), StringResources.StringLookup.GetString(2244)), AppResources.Strings2.Message201(), MessageBoxButtons.YesNoCancel, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
 
-            Select Case Yesnocancle
+            Select Case saveAnswer
                 Case DialogResult.Yes
                     Try
                         SavedProfile()
@@ -437,8 +437,8 @@ Partial Public Class MainForm
         If Me.InvokeRequired = True Then
             ' The call is moved to the UI thread and this call returns, so the combo box is only
             ' changed by the thread that owns it.
-            Dim _notifyForPreviousFromLanguage As FromLanguageHandler = AddressOf SelectFromLanguage
-            Invoke(_notifyForPreviousFromLanguage, New Object() {LanguageToSelect})
+            Dim selectOnUiThread As FromLanguageHandler = AddressOf SelectFromLanguage
+            Invoke(selectOnUiThread, New Object() {LanguageToSelect})
             Exit Sub
         End If
         Dim FromLanguageInfo As Languages.LanguageInfo
@@ -476,9 +476,9 @@ Partial Public Class MainForm
 
         If Me.InvokeRequired = True Then
 
-            Dim _notifyForPreviousToLanguage As SetToLanguageHandler = AddressOf SelectToLanguage
+            Dim selectOnUiThread As SetToLanguageHandler = AddressOf SelectToLanguage
 
-            Invoke(_notifyForPreviousToLanguage, New Object() {LanguageToSelect})
+            Invoke(selectOnUiThread, New Object() {LanguageToSelect})
 
             Exit Sub
 
@@ -547,15 +547,15 @@ Partial Public Class MainForm
 
     Private Sub SelectFromLanguageById(ByVal LanguageID As Integer)
 
-        Dim ToLanguageInfo As Languages.LanguageInfo
+        Dim FromLanguageInfo As Languages.LanguageInfo
 
         Dim i As Integer
 
         For i = 0 To cbxFromLanguage.Items.Count - 1 Step 1
 
-            ToLanguageInfo = CType(cbxFromLanguage.Items(i), Languages.LanguageInfo)
+            FromLanguageInfo = CType(cbxFromLanguage.Items(i), Languages.LanguageInfo)
 
-            If ToLanguageInfo.Id = LanguageID Then
+            If FromLanguageInfo.Id = LanguageID Then
 
                 cbxFromLanguage.SelectedIndex = i
 

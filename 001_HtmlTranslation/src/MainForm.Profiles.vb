@@ -301,23 +301,23 @@ Partial Public Class MainForm
         End Try
     End Sub
 
-    Private Sub ApplyProfile(ByVal e As Profile)
-        Text = _appliedTitleSuffix & AppText.ImageResources.TitleSeparator() & Path.GetFileNameWithoutExtension(e.Name)
+    Private Sub ApplyProfile(ByVal profileToApply As Profile)
+        Text = _appliedTitleSuffix & AppText.ImageResources.TitleSeparator() & Path.GetFileNameWithoutExtension(profileToApply.Name)
         ' The destination folder is set before PopulateFileList, which strips it from each
         ' destination path.
-        Globals.objGeneralSettings.DestinationFolder = e.DestinationFolderPath
+        Globals.objGeneralSettings.DestinationFolder = profileToApply.DestinationFolderPath
         statusStripLblDestinationFolder.Text = Globals.objGeneralSettings.DestinationFolder
-        SelectFromLanguageById(e.SourceLanguageInfo.Id)
+        SelectFromLanguageById(profileToApply.SourceLanguageInfo.Id)
         ' The languages are selected before PopulateFileList, which reads
         ' cbxToLanguage.SelectedItem for every row.
-        SelectToLanguageById(e.TargetLanguageInfo.Id)
+        SelectToLanguageById(profileToApply.TargetLanguageInfo.Id)
 
         ' Set to active profile values
         Globals.activeProfile.Clear()
-        Globals.activeProfile.WordList = e.WordList
-        Globals.activeProfile.TagList = e.TagList
-        Globals.activeProfile.ProfileFileSettings = e.ProfileFileSettings
-        Globals.activeProfile.Name = e.Name
+        Globals.activeProfile.WordList = profileToApply.WordList
+        Globals.activeProfile.TagList = profileToApply.TagList
+        Globals.activeProfile.ProfileFileSettings = profileToApply.ProfileFileSettings
+        Globals.activeProfile.Name = profileToApply.Name
         ' The snapshot is taken after the new values are copied in.
         _savedProfile = Globals.activeProfile.Clone
 
@@ -326,7 +326,7 @@ Partial Public Class MainForm
         tbctrlSiteTranslator.SelectedIndex = 0
         tbctrlSiteTranslator.ResumeLayout()
 
-        PopulateFileList(e.ProfileFileInfoList, e.Name)
+        PopulateFileList(profileToApply.ProfileFileInfoList, profileToApply.Name)
         SetSaveProfileEnabled(False)
     End Sub
 
@@ -508,23 +508,23 @@ Partial Public Class MainForm
         End If
     End Sub
 
-    Private Sub SetColumnIcon(ByVal p As Integer)
+    Private Sub SetColumnIcon(ByVal imageIndex As Integer)
         Dim lvc As New LVCOLUMN
-        Dim ss As IntPtr, ss1 As IntPtr
-        ss = NativeInterop.DiskSpaceChecker.SendMessage(lvwConversion.Handle, LVM_GETHEADER, 0, 0)
+        Dim headerHandle As IntPtr, result As IntPtr
+        headerHandle = NativeInterop.DiskSpaceChecker.SendMessage(lvwConversion.Handle, LVM_GETHEADER, 0, 0)
         ' The header gets the file icon list, so the index passed in refers to an image in
         ' _fileIconList.
-        ss1 = NativeInterop.DiskSpaceChecker.SendMessage(ss, HDM_SETIMAGELIST, 0, _fileIconList.Handle.ToInt32)
-        lvc.mask = 17
+        result = NativeInterop.DiskSpaceChecker.SendMessage(headerHandle, HDM_SETIMAGELIST, 0, _fileIconList.Handle.ToInt32)
+        lvc.mask = LVCF_FMT Or LVCF_IMAGE
         lvc.fmt = LVCFMT_IMAGE
-        lvc.iImage = p
+        lvc.iImage = imageIndex
         lvc.cchTextMax = 0
         lvc.cx = 0
         lvc.iOrder = 0
         ' Column 0 is the target.
         lvc.iSubItem = 0
         lvc.pszText = CType(0, IntPtr)
-        ss1 = SendMessage(lvwConversion.Handle, LVM_SETCOLUMN, 0, lvc)
+        result = SendMessage(lvwConversion.Handle, LVM_SETCOLUMN, 0, lvc)
     End Sub
 #End Region
 

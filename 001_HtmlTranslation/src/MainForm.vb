@@ -130,7 +130,7 @@ Partial Public Class MainForm
 
     Private _cancelRequested As Boolean
 
-    Private PublicIsWaitFormVisible As Boolean
+    Private _isWaitFormVisible As Boolean
 
 
     Private _isFirstRun As Boolean
@@ -161,12 +161,12 @@ Partial Public Class MainForm
 
     Private _addedLanguagesForm As DisplayAddedLanguagesForm
     Private _appliedTitleSuffix As String
-    Private _conversionColumn As ColumnHeader
-    Private _pendingCount As Integer
-    Private _isBusy As Boolean
+    Private _sortColumn As ColumnHeader
+    Private _sortColumnIndex As Integer
+    Private _sortAscending As Boolean
     Private _currentLanguage As Languages.LanguageInfo
     Private _lastValidFromLanguage As Languages.LanguageInfo
-    Private _detectedLanguage As Languages.LanguageInfo
+    Private _lastValidToLanguage As Languages.LanguageInfo
     Private _previousSourceLanguage As Languages.LanguageInfo
     Private _previousTargetLanguage As Languages.LanguageInfo
     Private _selectedLanguage As Languages.LanguageInfo
