@@ -38,30 +38,30 @@ Partial Public Class MainForm
         End If
         ' A trailing backslash makes Path.GetDirectoryName return the folder itself. "C:\out\"
         ' gives "C:\out", while "C:\out" gives "C:\".
-        Dim tPath As String = objGeneralSettings.DestinationFolder
-        If Not tPath.EndsWith("\") Then
-            tPath += "\"
+        Dim destinationFolder As String = objGeneralSettings.DestinationFolder
+        If Not destinationFolder.EndsWith("\") Then
+            destinationFolder += "\"
         End If
         Try
-            If Directory.Exists(tPath) Then
+            If Directory.Exists(destinationFolder) Then
                 Dim destinationFilePath As String = CType(lvwConversion.SelectedItems(0), TranslationListViewItem).GetTranslatedFile()
                 ' The translated file's folder is opened only when its path contains the
                 ' destination folder, compared case-insensitively. The folder is created first so
                 ' that opening it does not fail.
-                If Not String.IsNullOrEmpty(destinationFilePath) AndAlso destinationFilePath.ToLower().Contains(tPath.ToLower()) Then
+                If Not String.IsNullOrEmpty(destinationFilePath) AndAlso destinationFilePath.ToLower().Contains(destinationFolder.ToLower()) Then
                     If Not Directory.Exists(Path.GetDirectoryName(destinationFilePath)) Then
                         Directory.CreateDirectory(Path.GetDirectoryName(destinationFilePath))
                     End If
                     OpenSourceFolder(Path.GetDirectoryName(destinationFilePath))
 
                 Else
-                    OpenSourceFolder(Path.GetDirectoryName(tPath))
+                    OpenSourceFolder(Path.GetDirectoryName(destinationFolder))
                 End If
             Else
-                If Not Directory.Exists(tPath) Then
-                    Directory.CreateDirectory(tPath)
+                If Not Directory.Exists(destinationFolder) Then
+                    Directory.CreateDirectory(destinationFolder)
                 End If
-                OpenSourceFolder(Path.GetDirectoryName(tPath))
+                OpenSourceFolder(Path.GetDirectoryName(destinationFolder))
 
             End If
 
@@ -77,17 +77,17 @@ Partial Public Class MainForm
         If (GetFolderBrowserDialog().ShowDialog() = Windows.Forms.DialogResult.OK) Then
             Dim FilePath As String = CType(lvwConversion.SelectedItems(0), TranslationListViewItem).GetTranslatedFile()
             If Not String.IsNullOrEmpty(FilePath) Then
-                Dim obj As System.IO.FileInfo
-                obj = New System.IO.FileInfo(FilePath)
-                If obj.Exists Then
-                    Dim targetPath As String = System.IO.Path.Combine(GetFolderBrowserDialog().SelectedPath, obj.Name)
+                Dim translatedFile As System.IO.FileInfo
+                translatedFile = New System.IO.FileInfo(FilePath)
+                If translatedFile.Exists Then
+                    Dim targetPath As String = System.IO.Path.Combine(GetFolderBrowserDialog().SelectedPath, translatedFile.Name)
                     If Not System.IO.File.Exists(targetPath) Then
-                        obj.CopyTo(System.IO.Path.Combine(GetFolderBrowserDialog().SelectedPath, obj.Name))
+                        translatedFile.CopyTo(System.IO.Path.Combine(GetFolderBrowserDialog().SelectedPath, translatedFile.Name))
                     ElseIf DisplayMessage(Strings2.FileExistsPrompt(), Strings2.Message192(), MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2) = Windows.Forms.DialogResult.Yes Then
-                        obj.CopyTo(targetPath, True)
+                        translatedFile.CopyTo(targetPath, True)
                     End If
                 Else
-                    DisplayMessage(String.Format(Strings2.Message72(), obj.FullName), Strings2.Message39(), MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1)
+                    DisplayMessage(String.Format(Strings2.Message72(), translatedFile.FullName), Strings2.Message39(), MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1)
                     Exit Sub
                 End If
             End If
@@ -412,20 +412,20 @@ Partial Public Class MainForm
 
     End Sub
 
-    Private Sub InitializeFormData(ByVal profileSourcePath As String, ByVal ProfileTargetPath As String, Optional ByVal bgw As System.ComponentModel.BackgroundWorker = Nothing)
+    Private Sub InitializeFormData(ByVal sourceLanguageName As String, ByVal targetLanguageName As String, Optional ByVal worker As System.ComponentModel.BackgroundWorker = Nothing)
 
 
         Call SyncLanguagesFromService()
         ' Cancellation is checked after each slow step, so a cancel skips everything still to
         ' come.
-        If Not IsNothing(bgw) AndAlso bgw.CancellationPending = True Then
+        If Not IsNothing(worker) AndAlso worker.CancellationPending = True Then
             Exit Sub
         End If
         ' The client database is read only when the service returned no languages.
         If LanguageList.Count <= 0 Then
             Call GetLanguagesFromClientDB(cbxFromLanguage, ComboboxType.FromLanguage)
         End If
-        If Not IsNothing(bgw) AndAlso bgw.CancellationPending Then
+        If Not IsNothing(worker) AndAlso worker.CancellationPending Then
             Exit Sub
         End If
 
@@ -436,12 +436,12 @@ Partial Public Class MainForm
             Call FillLanguageCombobox(cbxFromLanguage, ComboboxType.FromLanguage)
 
             Call FillLanguageCombobox(cbxToLanguage, ComboboxType.ToLanguage)
-            Call SelectFromLanguage(profileSourcePath)
+            Call SelectFromLanguage(sourceLanguageName)
 
-            Call SelectToLanguage(ProfileTargetPath)
+            Call SelectToLanguage(targetLanguageName)
 
 
-            If Not IsNothing(bgw) AndAlso bgw.CancellationPending Then
+            If Not IsNothing(worker) AndAlso worker.CancellationPending Then
                 Exit Sub
             End If
 

@@ -166,31 +166,31 @@ Partial Public Class MainForm
     ''' <summary>
     ''' this method used for translate the file folder from commandline translation.
     ''' </summary>
-    ''' <param name="e">TranslationInputForFileFolder</param>
+    ''' <param name="translationInput">TranslationInputForFileFolder</param>
     ''' <remarks></remarks>
-    Private Sub RunTranslation(ByVal e As TranslationInputForFileFolder)
-        activeProfile = e.ActiveProfile
+    Private Sub RunTranslation(ByVal translationInput As TranslationInputForFileFolder)
+        activeProfile = translationInput.ActiveProfile
 
         ' The flag is set only after InitializeFormData succeeds, and nothing shown here clears
         ' it, so the form data is initialized at most once.
         If Not _isTranslating Then
             Try
-                InitializeFormData(e.FromLanguageInfo.Name, e.ToLanguageInfo.Name, Nothing)
+                InitializeFormData(translationInput.FromLanguageInfo.Name, translationInput.ToLanguageInfo.Name, Nothing)
                 Me._isTranslating = True
             Catch ex As System.Net.WebException
                 HandleTranslationError(ex)
                 Exit Sub
             Finally
-                ' The Finally block runs even when the WebException branch exits, so e always
-                ' leaves here holding the language info from _translationInput. The FileTranslator
-                ' built below is given e only after this overwrite.
-                e.FromLanguageInfo = _translationInput.FromLanguageInfo ''''''''''''Reseting the from and to language code after retrieving the langauges. 
-                e.ToLanguageInfo = _translationInput.ToLanguageInfo
+                ' The Finally block runs even when the WebException branch exits, so translationInput
+                ' always leaves here holding the language info from _translationInput. The
+                ' FileTranslator built below is given translationInput only after this overwrite.
+                translationInput.FromLanguageInfo = _translationInput.FromLanguageInfo ''''''''''''Reseting the from and to language code after retrieving the langauges. 
+                translationInput.ToLanguageInfo = _translationInput.ToLanguageInfo
             End Try
 
         End If
 
-        SetFileTranslator(New HtmlTranslation.FileTranslator(e))
+        SetFileTranslator(New HtmlTranslation.FileTranslator(translationInput))
 
         ''Initialization of web proxy 
         Dim objTranslationProxy As WebReference.Translator
@@ -208,7 +208,7 @@ Partial Public Class MainForm
             End If
             ' The returned id is discarded. The call serves to raise a WebException, through the
             ' configured proxy, before any file is touched.
-            objTranslationProxy.GetLanguageId(e.FromLanguageInfo.Name)
+            objTranslationProxy.GetLanguageId(translationInput.FromLanguageInfo.Name)
         Catch webEx As System.Net.WebException
             ' Only web errors whose message contains one of these three looked-up texts stop the
             ' run. Any other WebException is swallowed and translation continues, and exceptions
@@ -222,7 +222,7 @@ Partial Public Class MainForm
         Dim crntSelectedFileInfo As New FileInfo(activeProfile.SourcePath)
         ' The returned value is used as the output folder. Single files are written to it under
         ' their own name, and folders are translated into it.
-        Dim sourceLanguageCode As String = ResolveOutputPath(activeProfile.SourcePath)
+        Dim outputFolder As String = ResolveOutputPath(activeProfile.SourcePath)
 
         Dim objTranslationQueue As New List(Of FileToTranslate)
 
@@ -231,16 +231,16 @@ Partial Public Class MainForm
             ' Decides between a folder run and a single-file run from the path's attributes. The
             ' same test in the loop controls the folder headers.
             If (crntSelectedFileInfo.Attributes And FileAttributes.Directory) = FileAttributes.Directory Then
-                GetFilesToTranslate(activeProfile.SourcePath, sourceLanguageCode, objTranslationQueue)
+                GetFilesToTranslate(activeProfile.SourcePath, outputFolder, objTranslationQueue)
                 Dim tempProfile As FileSettings = activeProfile.ProfileFileSettings
                 If tempProfile.CopyFiles = True Then
-                    CopyNonTranslatableFiles(activeProfile.SourcePath, sourceLanguageCode, activeProfile.ProfileFileSettings.CopyFiles, Nothing, sourceLanguageCode)
+                    CopyNonTranslatableFiles(activeProfile.SourcePath, outputFolder, activeProfile.ProfileFileSettings.CopyFiles, Nothing, outputFolder)
                 End If
             Else
 
                 Dim TranslationQueueObject As New FileToTranslate
                 TranslationQueueObject.OriginalFileName = activeProfile.SourcePath
-                TranslationQueueObject.TranslatedFileName = IO.Path.Combine(sourceLanguageCode, crntSelectedFileInfo.Name)
+                TranslationQueueObject.TranslatedFileName = IO.Path.Combine(outputFolder, crntSelectedFileInfo.Name)
                 TranslationQueueObject.Status = TranslationStatus.Pending
                 ' A single-file run always queues exactly one item, with index 0.
                 TranslationQueueObject.index = 0
@@ -250,7 +250,7 @@ Partial Public Class MainForm
         End If
 
         Dim progressPosition As Integer = -1
-        Dim TempDestinationPath As String = String.Empty
+        Dim lastFolderPath As String = String.Empty
 
         If objTranslationQueue.Count = 0 Then
             DisplayMessageOnConsole(StringResources.StringLookup.GetString(2244) & Strings2.NoFilesToTranslate())
@@ -269,7 +269,7 @@ Partial Public Class MainForm
             shallInitialize = True
             If (crntSelectedFileInfo.Attributes And FileAttributes.Directory) = FileAttributes.Directory Then
                 folderPath = IO.Path.GetDirectoryName(crntFileToTranslate.OriginalFileName)
-                If TempDestinationPath <> folderPath Then
+                If lastFolderPath <> folderPath Then
                     ' When the folder changes, retries still pending for the previous folder are
                     ' flushed before the new folder's header is printed.
                     If GetFileTranslator().HasRetryPending() Then
@@ -287,7 +287,7 @@ Partial Public Class MainForm
 
                 ' Updated only for files that are not skipped, so skipped files do not advance the
                 ' folder tracking.
-                TempDestinationPath = folderPath
+                lastFolderPath = folderPath
 
                 ' Files with this extension go straight to TranslateFile without the per-file
                 ' read-access check.

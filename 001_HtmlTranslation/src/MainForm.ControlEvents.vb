@@ -603,13 +603,13 @@ Partial Public Class MainForm
 
 
     Private Sub OnColumnWidthChanged(ByVal e As System.Object, ByVal o As System.Windows.Forms.ColumnWidthChangedEventArgs) Handles lvwConversion.ColumnWidthChanged
-        Dim p_g_measureTextWidth As Graphics
+        Dim measureGraphics As Graphics
         'Temporarily store a graphics object for measure text size in pixels
-        p_g_measureTextWidth = Graphics.FromHwnd(lvwConversion.Handle())
+        measureGraphics = Graphics.FromHwnd(lvwConversion.Handle())
 
         ' The minimum width is the header text width plus 11 px. For example, text measuring 52.6
         ' px gives CInt 53, so the minimum is 64. Column 0 is fixed at 40.
-        Dim minimumColumnWidth As Integer = CInt(p_g_measureTextWidth.MeasureString(lvwConversion.Columns(o.ColumnIndex).Text, Font).Width()) + 11
+        Dim minimumColumnWidth As Integer = CInt(measureGraphics.MeasureString(lvwConversion.Columns(o.ColumnIndex).Text, Font).Width()) + 11
         If o.ColumnIndex = 0 Then
             minimumColumnWidth = 40
         End If
@@ -621,18 +621,18 @@ Partial Public Class MainForm
 
         'Clear objects from memory
 
-        If (Not IsNothing(p_g_measureTextWidth)) Then
-            p_g_measureTextWidth.Dispose()
-            p_g_measureTextWidth = Nothing
+        If (Not IsNothing(measureGraphics)) Then
+            measureGraphics.Dispose()
+            measureGraphics = Nothing
         End If
     End Sub
 
     Private Sub OnColumnWidthChanging(ByVal e As System.Object, ByVal o As System.Windows.Forms.ColumnWidthChangingEventArgs) Handles lvwConversion.ColumnWidthChanging
-        Dim p_g_measureTextWidth As Graphics
+        Dim measureGraphics As Graphics
         'Temporarily store a graphics object for measure text size in pixels
-        p_g_measureTextWidth = Graphics.FromHwnd(lvwConversion.Handle())
+        measureGraphics = Graphics.FromHwnd(lvwConversion.Handle())
 
-        Dim minimumColumnWidth As Integer = CInt(p_g_measureTextWidth.MeasureString(lvwConversion.Columns(o.ColumnIndex).Text, Font).Width()) + 11
+        Dim minimumColumnWidth As Integer = CInt(measureGraphics.MeasureString(lvwConversion.Columns(o.ColumnIndex).Text, Font).Width()) + 11
         If o.ColumnIndex = 0 Then
             minimumColumnWidth = 40
         End If
@@ -640,11 +640,11 @@ Partial Public Class MainForm
             o.NewWidth = minimumColumnWidth
             ' Cancel stops the drag from going below the minimum width.
             o.Cancel = True
-            p_g_measureTextWidth.Dispose()
+            measureGraphics.Dispose()
         Else
-            If (Not IsNothing(p_g_measureTextWidth)) Then
-                p_g_measureTextWidth.Dispose()
-                p_g_measureTextWidth = Nothing
+            If (Not IsNothing(measureGraphics)) Then
+                measureGraphics.Dispose()
+                measureGraphics = Nothing
             End If
         End If
     End Sub
@@ -720,53 +720,53 @@ Partial Public Class MainForm
     Private Sub OnConversionMouseClick(ByVal e As System.Object, ByVal o As System.Windows.Forms.MouseEventArgs) Handles lvwConversion.MouseClick
         If o.Button = Windows.Forms.MouseButtons.Left Then
 
-            Dim p_ht_Hit As Windows.Forms.ListViewHitTestInfo
-            Dim v_n_ColumnIndex As Integer
+            Dim hitInfo As Windows.Forms.ListViewHitTestInfo
+            Dim columnIndex As Integer
 
-            p_ht_Hit = lvwConversion.HitTest(o.Location)
+            hitInfo = lvwConversion.HitTest(o.Location)
 
-            If (Not p_ht_Hit.Item Is Nothing) AndAlso (Not p_ht_Hit.SubItem Is Nothing) Then
+            If (Not hitInfo.Item Is Nothing) AndAlso (Not hitInfo.SubItem Is Nothing) Then
 
-                v_n_ColumnIndex = p_ht_Hit.Item.SubItems.IndexOf(p_ht_Hit.SubItem)
+                columnIndex = hitInfo.Item.SubItems.IndexOf(hitInfo.SubItem)
 
                 ' Underlined subitems act as links. Column 1 opens the destination file and column
                 ' 3 the translated file. DarkViolet marks a link as visited.
-                If v_n_ColumnIndex < 5 AndAlso p_ht_Hit.SubItem.Font.Underline Then
+                If columnIndex < 5 AndAlso hitInfo.SubItem.Font.Underline Then
                     Dim partialFileName As String
                     Dim item As TranslationListItems.TranslationListViewItem
 
-                    Select Case v_n_ColumnIndex
+                    Select Case columnIndex
                         Case 1
-                            item = CType(p_ht_Hit.Item, TranslationListItems.TranslationListViewItem)
+                            item = CType(hitInfo.Item, TranslationListItems.TranslationListViewItem)
                             partialFileName = item.GetDestinationFile()
                         Case 3
-                            item = CType(p_ht_Hit.Item, TranslationListItems.TranslationListViewItem)
+                            item = CType(hitInfo.Item, TranslationListItems.TranslationListViewItem)
                             partialFileName = item.GetTranslatedFile()
                         Case Else
                             partialFileName = String.Empty
                     End Select
-                    p_ht_Hit.SubItem.ForeColor = Color.DarkViolet
+                    hitInfo.SubItem.ForeColor = Color.DarkViolet
                     OpenFile(partialFileName)
 
                 Else
                     ' The status column (5) is a link only for these statuses, and each one opens
                     ' the matching reminder, settings or help.
-                    If (v_n_ColumnIndex = 5) Then
+                    If (columnIndex = 5) Then
 
-                        Dim extendedItem As TranslationListItems.TranslationListViewItem = CType(p_ht_Hit.Item, TranslationListItems.TranslationListViewItem)
+                        Dim extendedItem As TranslationListItems.TranslationListViewItem = CType(hitInfo.Item, TranslationListItems.TranslationListViewItem)
 
                         If extendedItem.GetTranslationStatus() = TranslationStatus.LimitExceed Then
                             ShowTrialReminder(extendedItem.GetSourceLanguage(), extendedItem.GetTargetLanguage())
-                            p_ht_Hit.SubItem.ForeColor = Color.DarkViolet
+                            hitInfo.SubItem.ForeColor = Color.DarkViolet
                         ElseIf extendedItem.GetTranslationStatus() = TranslationStatus.PartialCompletion Then
                             CheckRegistrationAndReminder()
-                            p_ht_Hit.SubItem.ForeColor = Color.DarkViolet
+                            hitInfo.SubItem.ForeColor = Color.DarkViolet
                         ElseIf (extendedItem.GetTranslationStatus() = TranslationStatus.Skipped) AndAlso (extendedItem.GetFileStatus() = Globals.Status.FilterNotSupported) Then
                             DisplaySettingsForm()
-                            p_ht_Hit.SubItem.ForeColor = Color.DarkViolet
+                            hitInfo.SubItem.ForeColor = Color.DarkViolet
                         ElseIf (extendedItem.GetTranslationStatus() = TranslationStatus.Failed) AndAlso (extendedItem.GetFileStatus() = Globals.Status.UnSupportedEncoding) Then
                             Globals.HelpMenu.OpenHelp(Application.StartupPath, "", Me)
-                            p_ht_Hit.SubItem.ForeColor = Color.DarkViolet
+                            hitInfo.SubItem.ForeColor = Color.DarkViolet
                         End If
                     End If
                 End If
@@ -778,12 +778,12 @@ Partial Public Class MainForm
     Private Sub OnConversionMouseMove(ByVal e As System.Object, ByVal o As System.Windows.Forms.MouseEventArgs) Handles lvwConversion.MouseMove
 
 
-        Dim p_ht_Hit As Windows.Forms.ListViewHitTestInfo
+        Dim hitInfo As Windows.Forms.ListViewHitTestInfo
 
-        p_ht_Hit = lvwConversion.HitTest(o.Location)
+        hitInfo = lvwConversion.HitTest(o.Location)
 
         ' The hand cursor is shown only over underlined (link) subitems.
-        If (Not p_ht_Hit Is Nothing) AndAlso (Not p_ht_Hit.SubItem Is Nothing) AndAlso p_ht_Hit.SubItem.Font.Underline Then
+        If (Not hitInfo Is Nothing) AndAlso (Not hitInfo.SubItem Is Nothing) AndAlso hitInfo.SubItem.Font.Underline Then
 
             lvwConversion.Cursor = Cursors.Hand
         Else

@@ -226,23 +226,23 @@ Partial Public Class MainForm
         ' In single-item mode the selected row overrides CurrentIndex. A failed check ends the run
         ' by resetting the operation.
         If (Me._isSingleItemTranslation) Then
-            Dim obj_Item As TranslationListViewItem
+            Dim selectedItem As TranslationListViewItem
             If Not IsNothing(Me.lvwConversion.SelectedItems) Then
                 CurrentIndex = Me.lvwConversion.SelectedItems(0).Index
             End If
-            obj_Item = CType(Me.lvwConversion.Items.Item(CurrentIndex), TranslationListViewItem)
+            selectedItem = CType(Me.lvwConversion.Items.Item(CurrentIndex), TranslationListViewItem)
 
-            objItemFileToTranslate.OriginalFileName = obj_Item.GetDestinationFile()
-            objItemFileToTranslate.TranslatedFileName = obj_Item.GetTranslatedFile()
+            objItemFileToTranslate.OriginalFileName = selectedItem.GetDestinationFile()
+            objItemFileToTranslate.TranslatedFileName = selectedItem.GetTranslatedFile()
             objItemFileToTranslate.Status = TranslationStatus.Pending
             objItemFileToTranslate.index = CurrentIndex
 
-            If Not HasReadAccess(CurrentIndex, obj_Item.GetDestinationFile(), "") Then
+            If Not HasReadAccess(CurrentIndex, selectedItem.GetDestinationFile(), "") Then
                 _currentOperation = TranslationOperation.None
                 Return Nothing
             End If
 
-            If Not PrepareOutputFolder(CurrentIndex, obj_Item.GetDestinationFile(), IO.Path.GetDirectoryName(obj_Item.GetTranslatedFile()), "") Then
+            If Not PrepareOutputFolder(CurrentIndex, selectedItem.GetDestinationFile(), IO.Path.GetDirectoryName(selectedItem.GetTranslatedFile()), "") Then
                 _currentOperation = TranslationOperation.None
                 Return Nothing
             End If
@@ -405,7 +405,7 @@ Partial Public Class MainForm
             Return String.Empty
         End If
 
-        Dim i As Integer
+        Dim prefixLength As Integer
 
         Dim objfileinfo As New System.IO.FileInfo(SubFilesOrDir)
 
@@ -414,10 +414,10 @@ Partial Public Class MainForm
             If Not SubFilesOrDir.EndsWith("\") Then
                 SubFilesOrDir += "\"
             End If
-            i = SubFilesOrDir.Length
+            prefixLength = SubFilesOrDir.Length
         Else
             'file is a file
-            i = SubFilesOrDir.LastIndexOf("\") + 1
+            prefixLength = SubFilesOrDir.LastIndexOf("\") + 1
         End If
 
         If Not translatedFilePath.EndsWith("\") Then
@@ -433,11 +433,11 @@ Partial Public Class MainForm
 
         Dim TargetFileName As String
 
-        ' The prefix length i comes from SubFilesOrDir but is cut from TranslatedFile, so
-        ' TranslatedFile must start with that same folder prefix. Example: folder "C:\site"
-        ' becomes "C:\site\" with i = 8; "C:\site\a\b.htm" keeps "a\b.htm", which is placed under
-        ' the resolved output root.
-        TargetFileName = TranslatedFile.Remove(0, i).Insert(0, translatedFilePath)
+        ' prefixLength comes from SubFilesOrDir but is cut from TranslatedFile, so TranslatedFile
+        ' must start with that same folder prefix. Example: folder "C:\site" becomes "C:\site\"
+        ' with prefixLength = 8; "C:\site\a\b.htm" keeps "a\b.htm", which is placed under the
+        ' resolved output root.
+        TargetFileName = TranslatedFile.Remove(0, prefixLength).Insert(0, translatedFilePath)
 
         If TargetFileName.ToLower.EndsWith(".docx") Then
             Dim temptargetFile As String = ""

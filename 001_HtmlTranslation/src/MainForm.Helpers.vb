@@ -57,11 +57,11 @@ Partial Public Class MainForm
     ''' <summary>
     ''' The vendor's launch item and its separator, inserted above Exit in the File menu.
     ''' </summary>
-    Private Function GetTourToolStripMenuItem() As ToolStripItem
+    Private Function GetLaunchMenuItem() As ToolStripItem
         Return _launchMenuItem
     End Function
 
-    Private Function GetCoFeatureToolStripMenuItem() As ToolStripItem
+    Private Function GetLaunchSeparator() As ToolStripItem
         Return _launchMenuSeparator
     End Function
 

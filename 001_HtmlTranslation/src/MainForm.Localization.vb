@@ -17,12 +17,12 @@ Partial Public Class MainForm
     ''' <summary>
     ''' The error is recorded in _lastUrlError so that a later language switch can show it again.
     ''' </summary>
-    Private Sub ShowUrlError(ByVal e As UrlTranslationErrors)
-        _lastUrlError = e
+    Private Sub ShowUrlError(ByVal urlError As UrlTranslationErrors)
+        _lastUrlError = urlError
 
         ' There is no Case Else. A value not listed here is still recorded but leaves the previous
         ' status text in place.
-        Select Case e
+        Select Case urlError
             Case UrlTranslationErrors.CannotLoadUrl
                 tlstrplblBrowserStatus.Text = Strings2.Message22()
             Case UrlTranslationErrors.CheckFirewall
@@ -218,9 +218,9 @@ Partial Public Class MainForm
         Next
 
         ' The context menu is not in Me.Controls, so the control walk never reaches it.
-        For Each sts As ToolStripItem In cmnuForListView.Items
+        For Each menuItem As ToolStripItem In cmnuForListView.Items
 
-            LocalizeToolStripItem(sts, resources, newCultureInfo)
+            LocalizeToolStripItem(menuItem, resources, newCultureInfo)
         Next
 
         For Each tabControlObj As Control In tbctrlSiteTranslator.Controls

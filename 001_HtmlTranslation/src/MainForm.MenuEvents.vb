@@ -347,7 +347,7 @@ Partial Public Class MainForm
             If (Not IsNothing(objDelegate_OpenProfile)) And _currentOperation <> TranslationOperation.Translate Then
                 Me.Invoke(objDelegate_OpenProfile, New Object() {strCMDLineFileName})
             Else
-                ' This returns from the whole handler, so the Tour and co-feature menu items are
+                ' This returns from the whole handler, so the launch item and its separator are
                 ' not inserted and the browser is not sent to the start page.
                 Exit Sub
             End If
@@ -359,14 +359,14 @@ Partial Public Class MainForm
             End If
         End If
         'Temp var to get index of the new item insertion point.
-        Dim intResult As Integer
-        intResult = mnuFile.DropDownItems.IndexOf(mnuExit)
+        Dim exitIndex As Integer
+        exitIndex = mnuFile.DropDownItems.IndexOf(mnuExit)
         'Insert new items to the menu.
-        If intResult > 0 Then
+        If exitIndex > 0 Then
             SetLaunchMenuItem(HelpMenu.GetLaunchToolStripMenuItem())
             SetLaunchSeparator(New ToolStripSeparator())
-            mnuFile.DropDownItems.Insert(intResult, GetTourToolStripMenuItem())
-            mnuFile.DropDownItems.Insert(intResult + 1, GetCoFeatureToolStripMenuItem())
+            mnuFile.DropDownItems.Insert(exitIndex, GetLaunchMenuItem())
+            mnuFile.DropDownItems.Insert(exitIndex + 1, GetLaunchSeparator())
         End If
 
         'Navigate the browser to the start page.

@@ -873,18 +873,18 @@ Partial Public Class MainForm
             Return
         End If
 
-        Dim targetFileName As String
+        Dim extractedText As String
         Dim filename As String = CStr(e.Argument)
 
         ' Only the text extracted from the file is used for detection; an empty result leaves the
         ' source language unchanged.
-        targetFileName = HtmlTranslation.FileTranslator. _
+        extractedText = HtmlTranslation.FileTranslator. _
             ExtractHtmlText(filename, Globals.FileExtensions.None)
 
-        If (Not String.IsNullOrEmpty(targetFileName)) Then
+        If (Not String.IsNullOrEmpty(extractedText)) Then
 
             Dim detectedLanguage As String = HtmlTranslation.FileTranslator.DetectLanguage _
-                (targetFileName, False, False)
+                (extractedText, False, False)
 
             If (worker.CancellationPending) Then
                 e.Cancel = True
