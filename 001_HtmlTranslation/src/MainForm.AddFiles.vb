@@ -104,10 +104,10 @@ Partial Public Class MainForm
             ' relative target, 4 target language, 5 status. Reordering those adds changes this
             ' report.
             strSummary.AppendLine(String.Format("{0}: {1}", Strings2.Message262(), CType(lvwConversion.Items(row), TranslationListViewItem).GetDestinationFile()))
-            strSummary.AppendLine(String.Format("{0}: {1}", Strings2.Message137(), lvwConversion.Items(row).SubItems(2).Text))
+            strSummary.AppendLine(String.Format("{0}: {1}", Strings2.Message137(), lvwConversion.Items(row).SubItems(MainListViewColumns.ColSourceLanguage).Text))
             strSummary.AppendLine(String.Format("{0}: {1}", Strings2.Message263(), CType(lvwConversion.Items(row), TranslationListViewItem).GetTranslatedFile()))
-            strSummary.AppendLine(String.Format("{0}: {1}", Strings2.Message134(), lvwConversion.Items(row).SubItems(4).Text))
-            strSummary.AppendLine(String.Format("{0}: {1}", Strings2.Message138(), lvwConversion.Items(row).SubItems(5).Text))
+            strSummary.AppendLine(String.Format("{0}: {1}", Strings2.Message134(), lvwConversion.Items(row).SubItems(MainListViewColumns.ColTargetLanguage).Text))
+            strSummary.AppendLine(String.Format("{0}: {1}", Strings2.Message138(), lvwConversion.Items(row).SubItems(MainListViewColumns.ColStatus).Text))
             strSummary.AppendLine()
         Next
         SaveSummary.SaveInfo(strSummary)
@@ -270,15 +270,15 @@ Partial Public Class MainForm
                     ' Sub-items 6 and 7 repeat the file name and the relative target path,
                     ' prefixed with one tab when the text holds a backslash and two tabs
                     ' otherwise.
-                    If itmFile.SubItems(1).Text.Contains("\") Then
-                        itmFile.SubItems.Add(vbTab & itmFile.SubItems(1).Text)
+                    If itmFile.SubItems(MainListViewColumns.ColSourceFile).Text.Contains("\") Then
+                        itmFile.SubItems.Add(vbTab & itmFile.SubItems(MainListViewColumns.ColSourceFile).Text)
                     Else
-                        itmFile.SubItems.Add(vbTab + vbTab & itmFile.SubItems(1).Text)
+                        itmFile.SubItems.Add(vbTab + vbTab & itmFile.SubItems(MainListViewColumns.ColSourceFile).Text)
                     End If
-                    If itmFile.SubItems(3).Text.Contains("\") Then
-                        itmFile.SubItems.Add(vbTab & itmFile.SubItems(3).Text)
+                    If itmFile.SubItems(MainListViewColumns.ColDestinationFile).Text.Contains("\") Then
+                        itmFile.SubItems.Add(vbTab & itmFile.SubItems(MainListViewColumns.ColDestinationFile).Text)
                     Else
-                        itmFile.SubItems.Add(vbTab + vbTab + itmFile.SubItems(3).Text)
+                        itmFile.SubItems.Add(vbTab + vbTab + itmFile.SubItems(MainListViewColumns.ColDestinationFile).Text)
                     End If
 
                     itmFile.SetFileStatus(Globals.Status.Pending)

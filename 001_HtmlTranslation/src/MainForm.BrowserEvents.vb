@@ -285,7 +285,7 @@ Partial Public Class MainForm
         If _translationType <> TranslationType.Url AndAlso _currentItemIndex <> -1 Then
             ' Title-casing uses a fixed culture, e.g. "french" becomes "French", whatever the
             ' current UI culture is.
-            lvwConversion.Items(_currentItemIndex).SubItems(2).Text = New CultureInfo(StringLookup.GetString(3546), False).TextInfo.ToTitleCase(languageName)
+            lvwConversion.Items(_currentItemIndex).SubItems(MainListViewColumns.ColSourceLanguage).Text = New CultureInfo(StringLookup.GetString(3546), False).TextInfo.ToTitleCase(languageName)
             DirectCast(lvwConversion.Items(_currentItemIndex), TranslationListViewItem).SetSourceLanguage(Languages.Language.GetLanguageInfoFromName(languageName))
         End If
     End Sub

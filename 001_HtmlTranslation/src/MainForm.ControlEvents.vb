@@ -580,9 +580,9 @@ Partial Public Class MainForm
             ' Columns 1 and 3 sort on subitems 6 and 7 rather than on the text shown. Columns 2, 4
             ' and 5 sort on their own text.
             If o.Column = 1 Then
-                lvwConversion.ListViewItemSorter = New UtilityClasses.ListItemSorter(SortType.NormalString, sortDirection, 6)
+                lvwConversion.ListViewItemSorter = New UtilityClasses.ListItemSorter(SortType.NormalString, sortDirection, MainListViewColumns.ColForSortingSourceFileNames)
             ElseIf o.Column = 3 Then
-                lvwConversion.ListViewItemSorter = New UtilityClasses.ListItemSorter(SortType.NormalString, sortDirection, 7)
+                lvwConversion.ListViewItemSorter = New UtilityClasses.ListItemSorter(SortType.NormalString, sortDirection, MainListViewColumns.ColForSortingDestinationFileNames)
             ElseIf (o.Column = 2 Or o.Column = 4 Or o.Column = 5) Then
                 lvwConversion.ListViewItemSorter = New UtilityClasses.ListItemSorter(SortType.NormalString, sortDirection, o.Column)
             ElseIf o.Column = 0 Then
@@ -731,15 +731,15 @@ Partial Public Class MainForm
 
                 ' Underlined subitems act as links. Column 1 opens the destination file and column
                 ' 3 the translated file. DarkViolet marks a link as visited.
-                If columnIndex < 5 AndAlso hitInfo.SubItem.Font.Underline Then
+                If columnIndex < MainListViewColumns.ColStatus AndAlso hitInfo.SubItem.Font.Underline Then
                     Dim partialFileName As String
                     Dim item As TranslationListItems.TranslationListViewItem
 
                     Select Case columnIndex
-                        Case 1
+                        Case MainListViewColumns.ColSourceFile
                             item = CType(hitInfo.Item, TranslationListItems.TranslationListViewItem)
                             partialFileName = item.GetDestinationFile()
-                        Case 3
+                        Case MainListViewColumns.ColDestinationFile
                             item = CType(hitInfo.Item, TranslationListItems.TranslationListViewItem)
                             partialFileName = item.GetTranslatedFile()
                         Case Else
@@ -751,7 +751,7 @@ Partial Public Class MainForm
                 Else
                     ' The status column (5) is a link only for these statuses, and each one opens
                     ' the matching reminder, settings or help.
-                    If (columnIndex = 5) Then
+                    If (columnIndex = MainListViewColumns.ColStatus) Then
 
                         Dim extendedItem As TranslationListItems.TranslationListViewItem = CType(hitInfo.Item, TranslationListItems.TranslationListViewItem)
 

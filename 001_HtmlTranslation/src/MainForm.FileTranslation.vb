@@ -257,7 +257,7 @@ Partial Public Class MainForm
             Me.ResetItem(CurrentIndex)
 
             If Not (Globals.activeProfile.ProfileFileSettings.IncludeSubDirectories) And _
-                Me.lvwConversion.Items(CurrentIndex).SubItems(1).Text.Contains("\") Then
+                Me.lvwConversion.Items(CurrentIndex).SubItems(MainListViewColumns.ColSourceFile).Text.Contains("\") Then
             ElseIf Not Globals.IsFileSupportedAndCanFilter(System.IO.Path.GetExtension(CType(Me.lvwConversion.Items(CurrentIndex), _
                                TranslationListViewItem).GetDestinationFile()), Me._translationType, Globals.activeProfile) Then
                 UpdateItemStatus2(CurrentIndex, TranslationStatus.Skipped, Globals.Status.FilterNotSupported)
@@ -748,7 +748,7 @@ Partial Public Class MainForm
         If Not String.IsNullOrEmpty(sourcefilename) Then
             If System.IO.File.Exists(sourcefilename) Then
                 ' The color marks that this row's file has been opened.
-                objItem.SubItems(1).ForeColor = Color.DarkViolet
+                objItem.SubItems(MainListViewColumns.ColSourceFile).ForeColor = Color.DarkViolet
                 OpenFile(sourcefilename)
             Else
                 DisplayMessage(String.Format(Strings2.Message73(), sourcefilename), _
@@ -766,7 +766,7 @@ Partial Public Class MainForm
             If System.IO.File.Exists(destinationfilename) Then
                 ' Works the same as OpenSourceFile, but for the translated file, and marks column
                 ' 3.
-                objItem.SubItems(3).ForeColor = Color.DarkViolet
+                objItem.SubItems(MainListViewColumns.ColDestinationFile).ForeColor = Color.DarkViolet
                 OpenFile(destinationfilename)
             Else
                 DisplayMessage(String.Format(Strings2.Message73(), destinationfilename), _

@@ -34,7 +34,7 @@ Partial Public Class MainForm
             strTranslatedCSV = DirectCast((lvwConversion.Items(index)), TranslationListViewItem).GetTranslatedFile()
             ' The status is the displayed text of column 5, so the report carries the same wording
             ' the user sees.
-            strStatus = lvwConversion.Items(index).SubItems(5).Text
+            strStatus = lvwConversion.Items(index).SubItems(MainListViewColumns.ColStatus).Text
             strFinalStr.AppendFormat("""{0}"",""{1}"",""{2}""" + Environment.NewLine, strOriginCSV, strTranslatedCSV, strStatus)
         Next
 
@@ -566,17 +566,17 @@ Partial Public Class MainForm
             For intIndex As Integer = 0 To lvwConversion.Items.Count - 1
 
                 With DirectCast(lvwConversion.Items(intIndex), TranslationListViewItem)
-                    .SubItems(5).ForeColor = Drawing.Color.Black
+                    .SubItems(MainListViewColumns.ColStatus).ForeColor = Drawing.Color.Black
                     ' A new Font built from the current one keeps its family and size but drops
                     ' any bold or other style.
-                    .SubItems(5).Font = New Drawing.Font(.SubItems(5).Font, FontStyle.Regular)
-                    .SubItems(5).Text = GetTranslationStatusText(TranslationStatus.Pending)
+                    .SubItems(MainListViewColumns.ColStatus).Font = New Drawing.Font(.SubItems(MainListViewColumns.ColStatus).Font, FontStyle.Regular)
+                    .SubItems(MainListViewColumns.ColStatus).Text = GetTranslationStatusText(TranslationStatus.Pending)
                     ' The stored status and the displayed text are both reset, so they stay in
                     ' agreement.
                     .SetTranslationStatus(TranslationStatus.Pending)
                     .SetFileStatus(Status.Pending)
-                    .SubItems(3).ForeColor = Drawing.Color.Black
-                    .SubItems(3).Font = New Drawing.Font(.SubItems(3).Font, FontStyle.Regular)
+                    .SubItems(MainListViewColumns.ColDestinationFile).ForeColor = Drawing.Color.Black
+                    .SubItems(MainListViewColumns.ColDestinationFile).Font = New Drawing.Font(.SubItems(MainListViewColumns.ColDestinationFile).Font, FontStyle.Regular)
                 End With
 
             Next
@@ -618,18 +618,18 @@ Partial Public Class MainForm
 
             Dim objItem As TranslationListViewItem = DirectCast(lvwConversion.Items(intIndex), TranslationListViewItem)
 
-            objItem.SubItems(5).ForeColor = Drawing.Color.Black
-            objItem.SubItems(5).Font = New Drawing.Font(objItem.SubItems(5).Font, FontStyle.Regular)
-            objItem.SubItems(5).Text = GetTranslationStatusText(TranslationStatus.Pending)
+            objItem.SubItems(MainListViewColumns.ColStatus).ForeColor = Drawing.Color.Black
+            objItem.SubItems(MainListViewColumns.ColStatus).Font = New Drawing.Font(objItem.SubItems(MainListViewColumns.ColStatus).Font, FontStyle.Regular)
+            objItem.SubItems(MainListViewColumns.ColStatus).Text = GetTranslationStatusText(TranslationStatus.Pending)
             objItem.SetTranslationStatus(TranslationStatus.Pending)
             objItem.SetFileStatus(Status.Pending)
-            objItem.SubItems(3).ForeColor = Drawing.Color.Black
-            objItem.SubItems(3).Font = New Drawing.Font(objItem.SubItems(3).Font, FontStyle.Regular)
+            objItem.SubItems(MainListViewColumns.ColDestinationFile).ForeColor = Drawing.Color.Black
+            objItem.SubItems(MainListViewColumns.ColDestinationFile).Font = New Drawing.Font(objItem.SubItems(MainListViewColumns.ColDestinationFile).Font, FontStyle.Regular)
 
             ' The target language is rewritten only when one is selected. Otherwise the item keeps
             ' its earlier target.
             If Not IsNothing(cbxToLanguage.SelectedItem) Then
-                objItem.SubItems(4).Text = cbxToLanguage.SelectedItem.ToString
+                objItem.SubItems(MainListViewColumns.ColTargetLanguage).Text = cbxToLanguage.SelectedItem.ToString
                 objItem.SetTargetLanguage(CType(cbxToLanguage.SelectedItem, Languages.LanguageInfo))
             End If
 
@@ -804,7 +804,7 @@ Partial Public Class MainForm
 
                 objItem = DirectCast(lvwConversion.Items(intItemIndex), TranslationListViewItem)
                 ' Items whose status text contains the Translating text keep their check state.
-                If Not objItem.SubItems(5).Text.Contains(GetTranslationStatusText(TranslationStatus.Translating)) Then
+                If Not objItem.SubItems(MainListViewColumns.ColStatus).Text.Contains(GetTranslationStatusText(TranslationStatus.Translating)) Then
                     objItem.Checked = blnCheckOrUncheck
                 End If
 

@@ -316,12 +316,12 @@ Partial Public Class MainForm
             If control.Name Is lvwConversion.Name Then
                 ' Columns 1 to 5 are relabeled by fixed index; column 0 is left as is. Column 5
                 ' holds the status and column 2 the source language.
-                Me.lvwConversion.Columns(1).Text = Strings2.Message136()
-                Me.lvwConversion.Columns(3).Text = Strings2.Message135()
-                Me.lvwConversion.Columns(5).Text = Strings2.Message138()
+                Me.lvwConversion.Columns(MainListViewColumns.ColSourceFile).Text = Strings2.Message136()
+                Me.lvwConversion.Columns(MainListViewColumns.ColDestinationFile).Text = Strings2.Message135()
+                Me.lvwConversion.Columns(MainListViewColumns.ColStatus).Text = Strings2.Message138()
 
-                Me.lvwConversion.Columns(2).Text = Strings2.Message137()
-                Me.lvwConversion.Columns(4).Text = Strings2.Message134()
+                Me.lvwConversion.Columns(MainListViewColumns.ColSourceLanguage).Text = Strings2.Message137()
+                Me.lvwConversion.Columns(MainListViewColumns.ColTargetLanguage).Text = Strings2.Message134()
                 For i As Integer = 0 To Me.lvwConversion.Items.Count - 1
                     Dim listItemObj As TranslationListViewItem = CType(Me.lvwConversion.Items(i), TranslationListViewItem)
 
@@ -332,20 +332,20 @@ Partial Public Class MainForm
                         listItemObj.GetFileStatus() = Globals.Status.SkippedInvalidPages OrElse _
                         listItemObj.GetFileStatus() = Globals.Status.SkippedUnsupportedLanguagePages OrElse _
                         listItemObj.GetFileStatus() = Globals.Status.SkippedInvalidAndUnsupportedPages Then
-                        listItemObj.SubItems(5).Text = String.Format(STLicensor.common.CoreResources.ST_STATUS_MAIN_GRID_TRANSLATION_MESSAGE, Globals.GetTranslationStatusText(listItemObj.GetTranslationStatus()), Globals.GetStatusMessage(listItemObj.GetFileStatus()))
+                        listItemObj.SubItems(MainListViewColumns.ColStatus).Text = String.Format(STLicensor.common.CoreResources.ST_STATUS_MAIN_GRID_TRANSLATION_MESSAGE, Globals.GetTranslationStatusText(listItemObj.GetTranslationStatus()), Globals.GetStatusMessage(listItemObj.GetFileStatus()))
                     ElseIf listItemObj.GetTranslationStatus() = TranslationStatus.Skipped Then
-                        listItemObj.SubItems(5).Text = Globals.GetStatusMessage(listItemObj.GetFileStatus())
+                        listItemObj.SubItems(MainListViewColumns.ColStatus).Text = Globals.GetStatusMessage(listItemObj.GetFileStatus())
 
                     Else
-                        listItemObj.SubItems(5).Text = Globals.GetTranslationStatusText(listItemObj.GetTranslationStatus())
+                        listItemObj.SubItems(MainListViewColumns.ColStatus).Text = Globals.GetTranslationStatusText(listItemObj.GetTranslationStatus())
 
                     End If
                     ' A source language whose Name equals a ColumnNames value marks a folder
                     ' problem, and it is replaced by localized text.
                     If listItemObj.GetSourceLanguage().Name = ColumnNames.FolderNotFound Then
-                        listItemObj.SubItems(2).Text = Strings2.Message160()
+                        listItemObj.SubItems(MainListViewColumns.ColSourceLanguage).Text = Strings2.Message160()
                     ElseIf listItemObj.GetSourceLanguage().Name = ColumnNames.SourceFolderEmpty Then
-                        listItemObj.SubItems(2).Text = Strings2.Message125()
+                        listItemObj.SubItems(MainListViewColumns.ColSourceLanguage).Text = Strings2.Message125()
                     End If
                 Next
             End If

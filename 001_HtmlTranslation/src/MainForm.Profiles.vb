@@ -247,16 +247,16 @@ Partial Public Class MainForm
 
                 ' Indexes 1 and 3 refer to the file name and target path subitems added above.
                 ' Adding a column before them shifts these indexes.
-                If objLstItem.SubItems(1).Text.Contains("\") Then
-                    objLstItem.SubItems.Add(String.Concat(MessageDialogText.SourceFileColumn, objLstItem.SubItems(1).Text))
+                If objLstItem.SubItems(MainListViewColumns.ColSourceFile).Text.Contains("\") Then
+                    objLstItem.SubItems.Add(String.Concat(MessageDialogText.SourceFileColumn, objLstItem.SubItems(MainListViewColumns.ColSourceFile).Text))
                 Else
-                    objLstItem.SubItems.Add(String.Concat(MessageDialogText.TranslatedFileColumn, objLstItem.SubItems(1).Text))
+                    objLstItem.SubItems.Add(String.Concat(MessageDialogText.TranslatedFileColumn, objLstItem.SubItems(MainListViewColumns.ColSourceFile).Text))
                 End If
 
-                If objLstItem.SubItems(3).Text.Contains("\") Then
-                    objLstItem.SubItems.Add(String.Concat(MessageDialogText.SourceFileColumn, objLstItem.SubItems(3).Text))
+                If objLstItem.SubItems(MainListViewColumns.ColDestinationFile).Text.Contains("\") Then
+                    objLstItem.SubItems.Add(String.Concat(MessageDialogText.SourceFileColumn, objLstItem.SubItems(MainListViewColumns.ColDestinationFile).Text))
                 Else
-                    objLstItem.SubItems.Add(String.Concat(MessageDialogText.TranslatedFileColumn, objLstItem.SubItems(3).Text))
+                    objLstItem.SubItems.Add(String.Concat(MessageDialogText.TranslatedFileColumn, objLstItem.SubItems(MainListViewColumns.ColDestinationFile).Text))
                 End If
 
                 items(index) = objLstItem

@@ -48,7 +48,7 @@ Partial Public Class MainForm
                 UpdateTranslateButtonMode(TranslateButtonMode.Translate)
             End If
             lvwConversion.BeginUpdate()
-            If IsNothing(currentItem.SubItems(5)) Then
+            If IsNothing(currentItem.SubItems(MainListViewColumns.ColStatus)) Then
                 ' Failures, retries and skipped-page states show the status and the message
                 ' together in the error format.
                 If transStatus = TranslationStatus.Failed OrElse transStatus = TranslationStatus.RetryPending OrElse fileStatus = Status.SkippedInvalidPages OrElse fileStatus = Status.SkippedUnsupportedLanguagePages OrElse fileStatus = Status.SkippedInvalidAndUnsupportedPages Then
@@ -60,11 +60,11 @@ Partial Public Class MainForm
                 End If
             Else
                 If transStatus = TranslationStatus.Failed OrElse transStatus = TranslationStatus.RetryPending OrElse fileStatus = Status.SkippedInvalidPages OrElse fileStatus = Status.SkippedUnsupportedLanguagePages OrElse fileStatus = Status.SkippedInvalidAndUnsupportedPages Then
-                    currentItem.SubItems(5).Text = String.Format(SR.GetString("Strings_ListView_ErrorText"), Globals.GetTranslationStatusText(transStatus), Globals.GetStatusMessage(fileStatus))
+                    currentItem.SubItems(MainListViewColumns.ColStatus).Text = String.Format(SR.GetString("Strings_ListView_ErrorText"), Globals.GetTranslationStatusText(transStatus), Globals.GetStatusMessage(fileStatus))
                 ElseIf transStatus = TranslationStatus.Skipped Then 'soft error
-                    currentItem.SubItems(5).Text = Globals.GetStatusMessage(fileStatus)
+                    currentItem.SubItems(MainListViewColumns.ColStatus).Text = Globals.GetStatusMessage(fileStatus)
                 Else
-                    currentItem.SubItems(5).Text = Globals.GetTranslationStatusText(transStatus)
+                    currentItem.SubItems(MainListViewColumns.ColStatus).Text = Globals.GetTranslationStatusText(transStatus)
                 End If
             End If
             currentItem.SetTranslationStatus(transStatus)
@@ -72,7 +72,7 @@ Partial Public Class MainForm
             currentItem.EnsureVisible()
             ' Blue underlined text marks partial completion and soft errors: unsupported encoding,
             ' unsupported filter and limit exceeded.
-            With currentItem.SubItems(5)
+            With currentItem.SubItems(MainListViewColumns.ColStatus)
                 Select Case transStatus
                     Case TranslationStatus.Completed, TranslationStatus.PartialCompletion
                         If transStatus = TranslationStatus.PartialCompletion Then 'give blue color to partial completion
@@ -81,8 +81,8 @@ Partial Public Class MainForm
                         Else
                             .ForeColor = Color.Green
                         End If
-                        currentItem.SubItems(3).ForeColor = Color.Blue
-                        currentItem.SubItems(3).Font = New Font(currentItem.SubItems(3).Font, FontStyle.Underline)
+                        currentItem.SubItems(MainListViewColumns.ColDestinationFile).ForeColor = Color.Blue
+                        currentItem.SubItems(MainListViewColumns.ColDestinationFile).Font = New Font(currentItem.SubItems(MainListViewColumns.ColDestinationFile).Font, FontStyle.Underline)
                         ' Completed rows are unchecked, so they drop out of the checked-file
                         ' count.
                         currentItem.Checked = False
