@@ -81,8 +81,8 @@ Partial Public Class MainForm
         ' The order of adding sets each status image's index in the list.
         _fileIconList.Images.Add(AppText.ImageResources.FileStatusImage1())
         _fileIconList.Images.Add(AppText.ImageResources.FileStatusImage2())
-        _fileIconList.Images.Add(CType(AppText.ImageResources.FileStatusImage3(), Image))
-        _fileIconList.Images.Add(CType(AppText.ImageResources.FileStatusImage4(), Image))
+        _fileIconList.Images.Add(AppText.ImageResources.FileStatusImage3())
+        _fileIconList.Images.Add(AppText.ImageResources.FileStatusImage4())
         Me.lvwConversion.SmallImageList = _fileIconList
         CheckLicense()
         Globals.InitializeDSAppReg()

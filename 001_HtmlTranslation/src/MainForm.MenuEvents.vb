@@ -104,7 +104,7 @@ Partial Public Class MainForm
             objToken.Code = CStr(objTemp.Rows(lngcount)(STR_LANGUAGECODE))
             objToken.IsPurchased = CBool(objTemp.Rows(lngcount)(STR_ISPURCHASED))
             objToken.IsExpired = CBool(objTemp.Rows(lngcount)(STR_IS_EXPIRED))
-            LanguageList.Add(DirectCast(objToken, LanguageInfo))
+            LanguageList.Add(objToken)
         Next
         objTemp = Nothing
         'Call Method to Fill Language Combo.
@@ -152,7 +152,7 @@ Partial Public Class MainForm
                     ' In CHM translation mode the combo selection is left alone, but the
                     ' from-language display is still updated.
                     If Not ChmTranslation Then
-                        cbxFromLanguage.SelectedItem = DirectCast(objToken, Object)
+                        cbxFromLanguage.SelectedItem = objToken
                     End If
                     GetFileTranslator().SetLanguage(objToken)
                     Exit Sub

@@ -749,7 +749,7 @@ Partial Public Class MainForm
 
             'Enables the controls of the form
             SetControlsEnabled(True)
-            btnRefresh.Image = CType(AppText.ImageResources.brefresh, System.Drawing.Image)
+            btnRefresh.Image = AppText.ImageResources.brefresh
 
             'Enable Navigation buttons of the browser 
             btnback.Enabled = DirectCast(webBrowser, WebBrowser).CanGoBack
