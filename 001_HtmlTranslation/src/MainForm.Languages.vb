@@ -278,24 +278,24 @@ Partial Public Class MainForm
         End If
     End Function
 
-    Private Sub RefreshComboItem(ByVal languageCombo As ToolStripComboBox, ByVal updatedLanguage As Languages.LanguageInfo)
-        Dim comboLanguage As Languages.LanguageInfo = Nothing
-        For itemCount As Integer = 0 To languageCombo.Items.Count - 1
-            comboLanguage = languageCombo.Items.Item(itemCount)
+    Private Sub RefreshComboItem(ByVal tscb As ToolStripComboBox, ByVal l As Languages.LanguageInfo)
+        Dim langListInComboBox_var As Languages.LanguageInfo = Nothing
+        For itemCount As Integer = 0 To tscb.Items.Count - 1
+            langListInComboBox_var = tscb.Items.Item(itemCount)
 
-            If comboLanguage.Id = updatedLanguage.Id Then
-                Dim wasSelected As Boolean = False
+            If langListInComboBox_var.Id = l.Id Then
+                Dim wasSelectedItem_var As Boolean = False
 
-                If languageCombo.SelectedIndex = itemCount Then
-                    wasSelected = True
+                If tscb.SelectedIndex = itemCount Then
+                    wasSelectedItem_var = True
                 End If
-                languageCombo.Items.Remove(comboLanguage)
-                comboLanguage.Name = updatedLanguage.Name
-                comboLanguage.IsPurchased = updatedLanguage.IsPurchased
-                comboLanguage.IsExpired = updatedLanguage.IsExpired
-                languageCombo.Items.Insert(itemCount, comboLanguage)
-                If wasSelected Then
-                    languageCombo.SelectedIndex = itemCount
+                tscb.Items.Remove(langListInComboBox_var)
+                langListInComboBox_var.Name = l.Name
+                langListInComboBox_var.IsPurchased = l.IsPurchased
+                langListInComboBox_var.IsExpired = l.IsExpired
+                tscb.Items.Insert(itemCount, langListInComboBox_var)
+                If wasSelectedItem_var Then
+                    tscb.SelectedIndex = itemCount
                 End If
                 Exit For
 
