@@ -28,10 +28,10 @@ Partial Public Class MainForm
     ''' Invokes the event handler function for the select all mnu item
     ''' in the listview context menu
     ''' </summary>
-    ''' <param name="e">Event sender</param>
-    ''' <param name="o">Event data</param>
+    ''' <param name="sender">Event sender</param>
+    ''' <param name="e">Event data</param>
     ''' <remarks></remarks>
-    Private Sub OnSelectAllClicked(ByVal e As System.Object, ByVal o As System.EventArgs) Handles cmnuSelectAll.Click
+    Private Sub OnSelectAllClicked(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmnuSelectAll.Click
 
         SelectAllItems()
 
@@ -41,10 +41,10 @@ Partial Public Class MainForm
     ''' Invokes the event handler function for the Unselect all mnu item 
     ''' in the listview context menu
     ''' </summary>
-    ''' <param name="e">Event sender</param>
-    ''' <param name="o">Event data</param>
+    ''' <param name="sender">Event sender</param>
+    ''' <param name="e">Event data</param>
     ''' <remarks></remarks>
-    Private Sub OnUnselectAllClicked(ByVal e As System.Object, ByVal o As System.EventArgs) Handles cmnuUnselectAll.Click
+    Private Sub OnUnselectAllClicked(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmnuUnselectAll.Click
 
         ClearSelection()
 
@@ -54,10 +54,10 @@ Partial Public Class MainForm
     ''' Invokes the event handler function for the check mnu item 
     ''' in the listview context menu
     ''' </summary>
-    ''' <param name="e">Event sender</param>
-    ''' <param name="o">Event data</param>
+    ''' <param name="sender">Event sender</param>
+    ''' <param name="e">Event data</param>
     ''' <remarks></remarks>
-    Private Sub OnCheckClicked(ByVal e As System.Object, ByVal o As System.EventArgs) Handles cmnuCheck.Click
+    Private Sub OnCheckClicked(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmnuCheck.Click
 
         CheckSelectedItems()
 
@@ -67,10 +67,10 @@ Partial Public Class MainForm
     ''' Invokes the event handler function for the uncheck mnu item 
     ''' in the listview context menu
     ''' </summary>
-    ''' <param name="e">Event sender</param>
-    ''' <param name="o">Event data</param>
+    ''' <param name="sender">Event sender</param>
+    ''' <param name="e">Event data</param>
     ''' <remarks></remarks>
-    Private Sub OnUncheckClicked(ByVal e As System.Object, ByVal o As System.EventArgs) Handles cmnuUncheck.Click
+    Private Sub OnUncheckClicked(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmnuUncheck.Click
 
         UncheckSelectedItems()
 
@@ -80,10 +80,10 @@ Partial Public Class MainForm
     ''' Invokes the event handler function for the remove mnu item
     ''' in the listview context menu
     ''' </summary>
-    ''' <param name="e">Event sender</param>
-    ''' <param name="o">Event data</param>
+    ''' <param name="sender">Event sender</param>
+    ''' <param name="e">Event data</param>
     ''' <remarks></remarks>
-    Private Sub OnRemoveClicked(ByVal e As System.Object, ByVal o As System.EventArgs) Handles cmnuRemove.Click
+    Private Sub OnRemoveClicked(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmnuRemove.Click
 
         RemoveSelectedItems()
 
@@ -93,10 +93,10 @@ Partial Public Class MainForm
     ''' Invokes the event handler function for the remove all mnu item
     ''' in the listview context menu
     ''' </summary>
-    ''' <param name="e">Event sender</param>
-    ''' <param name="o">Event data</param>
+    ''' <param name="sender">Event sender</param>
+    ''' <param name="e">Event data</param>
     ''' <remarks></remarks>
-    Private Sub OnRemoveAllClicked(ByVal e As System.Object, ByVal o As System.EventArgs) Handles cmnuRemoveAll.Click
+    Private Sub OnRemoveAllClicked(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmnuRemoveAll.Click
 
         ClearAllItems()
 
@@ -106,10 +106,10 @@ Partial Public Class MainForm
     ''' Invokes the event handler function for the retranslate mnu item
     ''' in the listview context menu
     ''' </summary>
-    ''' <param name="e">Event sender</param>
-    ''' <param name="o">Event data</param>
+    ''' <param name="sender">Event sender</param>
+    ''' <param name="e">Event data</param>
     ''' <remarks></remarks>
-    Private Sub OnRetranslateClicked(ByVal e As System.Object, ByVal o As System.EventArgs) Handles cmnuRetranslate.Click
+    Private Sub OnRetranslateClicked(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmnuRetranslate.Click
 
         ' Uses the first selected item. The menu must only be used with a selection, since
         ' SelectedItems(0) throws when nothing is selected.
@@ -122,10 +122,10 @@ Partial Public Class MainForm
     ''' <summary>
     ''' Invokes the event handler function for the file translation tbar button
     ''' </summary>
-    ''' <param name="e">Event sender</param>
-    ''' <param name="o">Event data</param>
+    ''' <param name="sender">Event sender</param>
+    ''' <param name="e">Event data</param>
     ''' <remarks></remarks>
-    Private Sub OnAddFilesClicked(ByVal e As System.Object, ByVal o As System.EventArgs) Handles tbarFileToTranslate.Click
+    Private Sub OnAddFilesClicked(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tbarFileToTranslate.Click
 
         PromptForSourceFiles()
 
@@ -134,10 +134,10 @@ Partial Public Class MainForm
     ''' <summary>
     ''' Invokes the event handler function for the directory translation tbar button
     ''' </summary>
-    ''' <param name="e">Event sender</param>
-    ''' <param name="o">Event data</param>
+    ''' <param name="sender">Event sender</param>
+    ''' <param name="e">Event data</param>
     ''' <remarks></remarks>
-    Private Sub tbarFolderToTranslate_Click(ByVal e As System.Object, ByVal o As System.EventArgs) Handles tbarFolderToTranslate.Click
+    Private Sub tbarFolderToTranslate_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tbarFolderToTranslate.Click
 
         BrowseSourceFolder()
 
@@ -146,15 +146,15 @@ Partial Public Class MainForm
     ''' <summary>
     ''' Checks for the combo selection whether the userselection is upward or downward from keyboard
     ''' </summary>
-    ''' <param name="e">Event sender</param>
-    ''' <param name="o">Event data</param>
+    ''' <param name="sender">Event sender</param>
+    ''' <param name="e">Event data</param>
     ''' <remarks></remarks>
-    Private Sub OnFromLanguageKeyDown(ByVal e As System.Object, ByVal o As System.Windows.Forms.KeyEventArgs) Handles cbxFromLanguage.KeyDown
+    Private Sub OnFromLanguageKeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles cbxFromLanguage.KeyDown
         If Not cbxFromLanguage.SelectedItem Is Nothing Then
 
             Dim sourceLanguageInfo As Languages.LanguageInfo = CType(cbxFromLanguage.SelectedItem, Languages.LanguageInfo)
             Dim destinationLanguageInfo As Languages.LanguageInfo
-            If o.KeyCode = Keys.Down Then
+            If e.KeyCode = Keys.Down Then
 
                 ' At the last or first item there is no neighbour to look at, so the key is left
                 ' to the combo's default handling.
@@ -163,7 +163,7 @@ Partial Public Class MainForm
                 End If
 
                 destinationLanguageInfo = CType(cbxFromLanguage.Items(cbxFromLanguage.SelectedIndex + 1), Languages.LanguageInfo)
-            ElseIf o.KeyCode = Keys.Up Then
+            ElseIf e.KeyCode = Keys.Up Then
                 If cbxFromLanguage.SelectedIndex = 0 Then
                     Return
                 End If
@@ -178,13 +178,13 @@ Partial Public Class MainForm
             ' Items with an Id of 0 or less are placeholder rows that must not be selected. Moving
             ' two steps from the current index skips the single placeholder next to it.
             If (destinationLanguageInfo.Id <= 0) Then
-                If (o.KeyCode = Keys.Down) Then
+                If (e.KeyCode = Keys.Down) Then
 
                     cbxFromLanguage.SelectedIndex = cbxFromLanguage.SelectedIndex + 2
-                ElseIf (o.KeyCode = Keys.Up) Then
+                ElseIf (e.KeyCode = Keys.Up) Then
                     cbxFromLanguage.SelectedIndex = cbxFromLanguage.SelectedIndex - 2
                 End If
-                o.Handled = True
+                e.Handled = True
 
             End If
         End If
@@ -194,10 +194,10 @@ Partial Public Class MainForm
     ''' <summary>
     ''' Invokes the event handler function for the from languagae selection change
     ''' </summary>
-    ''' <param name="e">Event sender</param>
-    ''' <param name="o">Event data</param>
+    ''' <param name="sender">Event sender</param>
+    ''' <param name="e">Event data</param>
     ''' <remarks></remarks>
-    Private Sub OnFromLanguageChanged(ByVal e As System.Object, ByVal o As System.EventArgs) Handles cbxFromLanguage.SelectedIndexChanged
+    Private Sub OnFromLanguageChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cbxFromLanguage.SelectedIndexChanged
         If cbxFromLanguage.SelectedItem Is Nothing Then
             Return
         End If
@@ -228,22 +228,22 @@ Partial Public Class MainForm
     ''' <summary>
     ''' Checks for the combo selection whether the userselection is upward or downward from keyboard
     ''' </summary>
-    ''' <param name="e">Event sender</param>
-    ''' <param name="o">Event data</param>
+    ''' <param name="sender">Event sender</param>
+    ''' <param name="e">Event data</param>
     ''' <remarks></remarks>
-    Private Sub OnToLanguageKeyDown(ByVal e As System.Object, ByVal o As System.Windows.Forms.KeyEventArgs) Handles cbxToLanguage.KeyDown
+    Private Sub OnToLanguageKeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles cbxToLanguage.KeyDown
         If Not cbxToLanguage.SelectedItem Is Nothing Then
 
             Dim targetLanguageInfo As Languages.LanguageInfo = CType(cbxToLanguage.SelectedItem, Languages.LanguageInfo)
             Dim destinationLanguageInfo As Languages.LanguageInfo
-            If o.KeyCode = Keys.Down Then
+            If e.KeyCode = Keys.Down Then
 
                 If (cbxToLanguage.SelectedIndex >= cbxToLanguage.Items.Count - 1) Then
                     Return
                 End If
 
                 destinationLanguageInfo = CType(cbxToLanguage.Items(cbxToLanguage.SelectedIndex + 1), Languages.LanguageInfo)
-            ElseIf o.KeyCode = Keys.Up Then
+            ElseIf e.KeyCode = Keys.Up Then
                 If cbxToLanguage.SelectedIndex = 0 Then
                     Return
                 End If
@@ -256,13 +256,13 @@ Partial Public Class MainForm
             Dim previousSelectedIndex As Integer = cbxToLanguage.SelectedIndex
 
             If (destinationLanguageInfo.Id <= 0) Then
-                If (o.KeyCode = Keys.Down) Then
+                If (e.KeyCode = Keys.Down) Then
 
                     cbxToLanguage.SelectedIndex = cbxToLanguage.SelectedIndex + 2
-                ElseIf (o.KeyCode = Keys.Up) Then
+                ElseIf (e.KeyCode = Keys.Up) Then
                     cbxToLanguage.SelectedIndex = cbxToLanguage.SelectedIndex - 2
                 End If
-                o.Handled = True
+                e.Handled = True
 
             End If
         End If
@@ -271,10 +271,10 @@ Partial Public Class MainForm
     ''' <summary>
     ''' Invokes the event handler function for the to language selection change
     ''' </summary>
-    ''' <param name="e">Event sender</param>
-    ''' <param name="o">Event data</param>
+    ''' <param name="sender">Event sender</param>
+    ''' <param name="e">Event data</param>
     ''' <remarks></remarks>
-    Private Sub cbxToLanguage_SelectedIndexChanged(ByVal e As System.Object, ByVal o As System.EventArgs) Handles cbxToLanguage.SelectedIndexChanged
+    Private Sub cbxToLanguage_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cbxToLanguage.SelectedIndexChanged
         If cbxToLanguage.SelectedItem Is Nothing Then
             Return
         End If
@@ -322,10 +322,10 @@ Partial Public Class MainForm
     ''' <summary>
     ''' Invokes the event handler function for Tranlation Memory toolbar item
     ''' </summary>
-    ''' <param name="e">Event sender</param>
-    ''' <param name="o">Event data</param>
+    ''' <param name="sender">Event sender</param>
+    ''' <param name="e">Event data</param>
     ''' <remarks></remarks>
-    Private Sub OnTranslationMemoryClicked(ByVal e As System.Object, ByVal o As System.EventArgs) Handles tbarTranslationMemory.Click
+    Private Sub OnTranslationMemoryClicked(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tbarTranslationMemory.Click
 
         DisplayTranslationMemoryForm()
 
@@ -334,10 +334,10 @@ Partial Public Class MainForm
     ''' <summary>
     ''' Invokes the event handler function for Words to Exclude toolbar item
     ''' </summary>
-    ''' <param name="e">Event sender</param>
-    ''' <param name="o">Event data</param>
+    ''' <param name="sender">Event sender</param>
+    ''' <param name="e">Event data</param>
     ''' <remarks></remarks>
-    Private Sub tbarWordsToExclude_Click(ByVal e As System.Object, ByVal o As System.EventArgs) Handles tbarWordsToExclude.Click
+    Private Sub tbarWordsToExclude_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tbarWordsToExclude.Click
 
         OpenExclusionDialog(TokenType.Word)
 
@@ -346,10 +346,10 @@ Partial Public Class MainForm
     ''' <summary>
     ''' Invokes the event handler function for Tags to Exclude toolbar item
     ''' </summary>
-    ''' <param name="e">Event sender</param>
-    ''' <param name="o">Event data</param>
+    ''' <param name="sender">Event sender</param>
+    ''' <param name="e">Event data</param>
     ''' <remarks></remarks>
-    Private Sub OnTagFilterClicked(ByVal e As System.Object, ByVal o As System.EventArgs) Handles tbarTagsToExclude.Click
+    Private Sub OnTagFilterClicked(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tbarTagsToExclude.Click
 
         OpenExclusionDialog(TokenType.Tag)
 
@@ -358,10 +358,10 @@ Partial Public Class MainForm
     ''' <summary>
     ''' Invokes the event handler function for the settings toolbar item
     ''' </summary>
-    ''' <param name="e">Event sender</param>
-    ''' <param name="o">Event data</param>
+    ''' <param name="sender">Event sender</param>
+    ''' <param name="e">Event data</param>
     ''' <remarks></remarks>
-    Private Sub OnSettingsClicked(ByVal e As System.Object, ByVal o As System.EventArgs) Handles tbarSettings.Click
+    Private Sub OnSettingsClicked(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tbarSettings.Click
 
         DisplaySettingsForm()
 
@@ -370,10 +370,10 @@ Partial Public Class MainForm
     ''' <summary>
     ''' Invokes the event handler function for the files translation button
     ''' </summary>
-    ''' <param name="e">Event sender</param>
-    ''' <param name="o">Event data</param>
+    ''' <param name="sender">Event sender</param>
+    ''' <param name="e">Event data</param>
     ''' <remarks></remarks>
-    Private Sub tbarTranslate_Click(ByVal e As System.Object, ByVal o As System.EventArgs) Handles tbarTranslate.Click
+    Private Sub tbarTranslate_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tbarTranslate.Click
 
         ' Tab 0 holds the file and folder list and tab 1 the web page. Any other tab index does
         ' nothing. The languages come from _translationInput, not directly from the combos.
@@ -394,10 +394,10 @@ Partial Public Class MainForm
     ''' <summary>
     ''' Invokes the event handler function for the files translation Cancel button
     ''' </summary>
-    ''' <param name="e">Event sender</param>
-    ''' <param name="o">Event data</param>
+    ''' <param name="sender">Event sender</param>
+    ''' <param name="e">Event data</param>
     ''' <remarks></remarks>
-    Private Sub OnStopClicked(ByVal e As System.Object, ByVal o As System.EventArgs) Handles tbarStop.Click
+    Private Sub OnStopClicked(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tbarStop.Click
         ' Behaves like the translate button, except files are handled with False. The URL branch
         ' is identical to the translate button's.
         If tbctrlSiteTranslator.SelectedIndex = 0 Then
@@ -415,7 +415,7 @@ Partial Public Class MainForm
 
     End Sub
 
-    Private Sub OnSaveSummaryClicked(ByVal e As System.Object, ByVal o As System.EventArgs)
+    Private Sub OnSaveSummaryClicked(ByVal sender As System.Object, ByVal e As System.EventArgs)
 
         BuildSummaryReport()
 
@@ -424,10 +424,10 @@ Partial Public Class MainForm
     ''' <summary>
     ''' Invokes the event handler function for the help tbar button
     ''' </summary>
-    ''' <param name="e">Event sender</param>
-    ''' <param name="o">Event data</param>
+    ''' <param name="sender">Event sender</param>
+    ''' <param name="e">Event data</param>
     ''' <remarks></remarks>
-    Private Sub OnHelpTopicsClicked(ByVal e As System.Object, ByVal o As System.EventArgs) Handles tbarHelp.Click
+    Private Sub OnHelpTopicsClicked(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tbarHelp.Click
 
         ShowHelpTopics()
 
@@ -448,10 +448,10 @@ Partial Public Class MainForm
     ''' <summary>
     ''' Invokes the event handler function for the update available tbar button
     ''' </summary>
-    ''' <param name="e">Event sender</param>
-    ''' <param name="o">Event data</param>
+    ''' <param name="sender">Event sender</param>
+    ''' <param name="e">Event data</param>
     ''' <remarks></remarks>
-    Private Sub OnCheckUpdateClicked(ByVal e As System.Object, ByVal o As System.EventArgs) Handles tbarUpdateAvailable.Click
+    Private Sub OnCheckUpdateClicked(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tbarUpdateAvailable.Click
 
         Globals.HelpMenu.CheckForUpdate()
 
@@ -475,11 +475,11 @@ Partial Public Class MainForm
     ''' <summary>
     ''' Event that gets called when Summary And Translate button is clicked.
     ''' </summary>
-    ''' <param name="e">Event sender</param>
-    ''' <param name="o">Event data</param>
+    ''' <param name="sender">Event sender</param>
+    ''' <param name="e">Event data</param>
     ''' <remarks></remarks>
 
-    Private Sub OnSaveSummaryAndTranslateClicked(ByVal e As System.Object, ByVal o As System.EventArgs) Handles btnSaveSummaryAndTranslate.Click
+    Private Sub OnSaveSummaryAndTranslateClicked(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSaveSummaryAndTranslate.Click
 
         ' The button's caption picks the action. The SaveSummary test ignores case, while the
         ' Message286 test is case-sensitive. Any other caption translates with False, so the
@@ -494,13 +494,13 @@ Partial Public Class MainForm
 
     End Sub
 
-    Private Sub OnClearListClicked(ByVal e As System.Object, ByVal o As System.EventArgs) Handles btnClearList.Click
+    Private Sub OnClearListClicked(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnClearList.Click
 
         ClearAllItems()
 
     End Sub
 
-    Private Sub OnColumnClick(ByVal e As System.Object, ByVal o As System.Windows.Forms.ColumnClickEventArgs) Handles lvwConversion.ColumnClick
+    Private Sub OnColumnClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ColumnClickEventArgs) Handles lvwConversion.ColumnClick
 
 
         ' Sorting and toggling are blocked while a translation runs, because item order and check
@@ -510,7 +510,7 @@ Partial Public Class MainForm
         End If
 
         'if user clicks on checkbox
-        If o.Column = 0 Then
+        If e.Column = 0 Then
 
             If lvwConversion.Items.Count > 0 Then
                 If (_allChecked) Then
@@ -522,7 +522,7 @@ Partial Public Class MainForm
             End If
         Else
 
-            Dim HeaderClicked As ColumnHeader = lvwConversion.Columns(o.Column)
+            Dim HeaderClicked As ColumnHeader = lvwConversion.Columns(e.Column)
             Dim sortDirection As SortOrder
 
             ' _sortAscending holds whether the current sort column is ascending. A first click on any
@@ -565,7 +565,7 @@ Partial Public Class MainForm
                 Dim lvcol As ImageHandler.LVCOLUMN
                 lvcol = ImageHandler.AssignSortIcon(ImageHandler.ArrowType.UpArrow, 0)
 
-                NativeInterop.DiskSpaceChecker.SendMessage(lvwConversion.Handle.ToInt32(), LVM_SETCOLUMN, o.Column, lvcol)
+                NativeInterop.DiskSpaceChecker.SendMessage(lvwConversion.Handle.ToInt32(), LVM_SETCOLUMN, e.Column, lvcol)
 
             Else
 
@@ -573,50 +573,50 @@ Partial Public Class MainForm
                 Dim lvcol As ImageHandler.LVCOLUMN
                 lvcol = ImageHandler.AssignSortIcon(ImageHandler.ArrowType.DownArrow, 0)
 
-                NativeInterop.DiskSpaceChecker.SendMessage(lvwConversion.Handle.ToInt32(), LVM_SETCOLUMN, o.Column, lvcol)
+                NativeInterop.DiskSpaceChecker.SendMessage(lvwConversion.Handle.ToInt32(), LVM_SETCOLUMN, e.Column, lvcol)
 
             End If
 
             ' Columns 1 and 3 sort on subitems 6 and 7 rather than on the text shown. Columns 2, 4
             ' and 5 sort on their own text.
-            If o.Column = 1 Then
+            If e.Column = 1 Then
                 lvwConversion.ListViewItemSorter = New UtilityClasses.ListItemSorter(SortType.NormalString, sortDirection, MainListViewColumns.ColForSortingSourceFileNames)
-            ElseIf o.Column = 3 Then
+            ElseIf e.Column = 3 Then
                 lvwConversion.ListViewItemSorter = New UtilityClasses.ListItemSorter(SortType.NormalString, sortDirection, MainListViewColumns.ColForSortingDestinationFileNames)
-            ElseIf (o.Column = 2 Or o.Column = 4 Or o.Column = 5) Then
-                lvwConversion.ListViewItemSorter = New UtilityClasses.ListItemSorter(SortType.NormalString, sortDirection, o.Column)
-            ElseIf o.Column = 0 Then
-                lvwConversion.ListViewItemSorter = New UtilityClasses.ListItemSorter(SortType.ByStatus, sortDirection, o.Column)
+            ElseIf (e.Column = 2 Or e.Column = 4 Or e.Column = 5) Then
+                lvwConversion.ListViewItemSorter = New UtilityClasses.ListItemSorter(SortType.NormalString, sortDirection, e.Column)
+            ElseIf e.Column = 0 Then
+                lvwConversion.ListViewItemSorter = New UtilityClasses.ListItemSorter(SortType.ByStatus, sortDirection, e.Column)
             End If
             lvwConversion.Sort()
 
             ' The previous sort column's alignment is reset to Left when a different column takes
             ' over.
-            If o.Column <> _sortColumnIndex AndAlso _sortColumnIndex <> 0 Then
+            If e.Column <> _sortColumnIndex AndAlso _sortColumnIndex <> 0 Then
                 lvwConversion.Columns(_sortColumnIndex).TextAlign = Windows.Forms.HorizontalAlignment.Left
             End If
-            _sortColumnIndex = o.Column
+            _sortColumnIndex = e.Column
         End If
 
     End Sub
 
 
 
-    Private Sub OnColumnWidthChanged(ByVal e As System.Object, ByVal o As System.Windows.Forms.ColumnWidthChangedEventArgs) Handles lvwConversion.ColumnWidthChanged
+    Private Sub OnColumnWidthChanged(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ColumnWidthChangedEventArgs) Handles lvwConversion.ColumnWidthChanged
         Dim measureGraphics As Graphics
         'Temporarily store a graphics object for measure text size in pixels
         measureGraphics = Graphics.FromHwnd(lvwConversion.Handle())
 
         ' The minimum width is the header text width plus 11 px. For example, text measuring 52.6
         ' px gives CInt 53, so the minimum is 64. Column 0 is fixed at 40.
-        Dim minimumColumnWidth As Integer = CInt(measureGraphics.MeasureString(lvwConversion.Columns(o.ColumnIndex).Text, Font).Width()) + 11
-        If o.ColumnIndex = 0 Then
+        Dim minimumColumnWidth As Integer = CInt(measureGraphics.MeasureString(lvwConversion.Columns(e.ColumnIndex).Text, Font).Width()) + 11
+        If e.ColumnIndex = 0 Then
             minimumColumnWidth = 40
         End If
-        If lvwConversion.Columns(o.ColumnIndex).Width < minimumColumnWidth Then
+        If lvwConversion.Columns(e.ColumnIndex).Width < minimumColumnWidth Then
             ' Setting Width here raises ColumnWidthChanged again. The second pass finds the width
             ' at the minimum and changes nothing.
-            lvwConversion.Columns(o.ColumnIndex).Width = minimumColumnWidth
+            lvwConversion.Columns(e.ColumnIndex).Width = minimumColumnWidth
         End If
 
         'Clear objects from memory
@@ -627,19 +627,19 @@ Partial Public Class MainForm
         End If
     End Sub
 
-    Private Sub OnColumnWidthChanging(ByVal e As System.Object, ByVal o As System.Windows.Forms.ColumnWidthChangingEventArgs) Handles lvwConversion.ColumnWidthChanging
+    Private Sub OnColumnWidthChanging(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ColumnWidthChangingEventArgs) Handles lvwConversion.ColumnWidthChanging
         Dim measureGraphics As Graphics
         'Temporarily store a graphics object for measure text size in pixels
         measureGraphics = Graphics.FromHwnd(lvwConversion.Handle())
 
-        Dim minimumColumnWidth As Integer = CInt(measureGraphics.MeasureString(lvwConversion.Columns(o.ColumnIndex).Text, Font).Width()) + 11
-        If o.ColumnIndex = 0 Then
+        Dim minimumColumnWidth As Integer = CInt(measureGraphics.MeasureString(lvwConversion.Columns(e.ColumnIndex).Text, Font).Width()) + 11
+        If e.ColumnIndex = 0 Then
             minimumColumnWidth = 40
         End If
-        If o.NewWidth < minimumColumnWidth Then
-            o.NewWidth = minimumColumnWidth
+        If e.NewWidth < minimumColumnWidth Then
+            e.NewWidth = minimumColumnWidth
             ' Cancel stops the drag from going below the minimum width.
-            o.Cancel = True
+            e.Cancel = True
             measureGraphics.Dispose()
         Else
             If (Not IsNothing(measureGraphics)) Then
@@ -649,8 +649,8 @@ Partial Public Class MainForm
         End If
     End Sub
 
-    Private Sub OnConversionContextKey(ByVal e As System.Object, ByVal o As System.Windows.Forms.KeyEventArgs) Handles lvwConversion.KeyDown
-        If (o.KeyCode = Keys.Apps) AndAlso (lvwConversion.SelectedItems.Count > 0) Then
+    Private Sub OnConversionContextKey(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles lvwConversion.KeyDown
+        If (e.KeyCode = Keys.Apps) AndAlso (lvwConversion.SelectedItems.Count > 0) Then
 
             ' The Apps key has no mouse position, so the menu opens at a fixed offset (100, 10)
             ' from the first selected item.
@@ -662,15 +662,15 @@ Partial Public Class MainForm
         End If
     End Sub
 
-    Private Sub OnItemChecked(ByVal e As System.Object, ByVal o As System.Windows.Forms.ItemCheckedEventArgs)
+    Private Sub OnItemChecked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ItemCheckedEventArgs)
 
         Dim conversionListItem As TranslationListItems.TranslationListViewItem
-        conversionListItem = CType(o.Item, TranslationListItems.TranslationListViewItem)
+        conversionListItem = CType(e.Item, TranslationListItems.TranslationListViewItem)
 
         Dim itemTranslationStatus As TranslationStatus = conversionListItem.GetTranslationStatus()
 
         'if already translation started
-        If ((_currentOperation = TranslationOperation.Translate) And (o.Item.Index = _currentTranslationItem) And
+        If ((_currentOperation = TranslationOperation.Translate) And (e.Item.Index = _currentTranslationItem) And
             (itemTranslationStatus <> TranslationStatus.PartialCompletion) And (itemTranslationStatus <> TranslationStatus.Completed)) Then
 
             ' The handler is detached while the current item is re-checked, because setting
@@ -685,7 +685,7 @@ Partial Public Class MainForm
             AddHandler lvwConversion.ItemChecked, AddressOf OnItemChecked
 
         Else
-            If o.Item.Checked Then
+            If e.Item.Checked Then
 
                 UpdateSelectAllState(True)
 
@@ -698,7 +698,7 @@ Partial Public Class MainForm
                 UpdateSelectAllState(False)
                 If ((_currentOperation = TranslationOperation.Translate) AndAlso (pbarOverAllProgress.Maximum > 0)) Then
 
-                    Dim item As TranslationListItems.TranslationListViewItem = CType(o.Item, TranslationListItems.TranslationListViewItem)
+                    Dim item As TranslationListItems.TranslationListViewItem = CType(e.Item, TranslationListItems.TranslationListViewItem)
                     ' Only items not yet Completed or PartialCompletion are taken off the maximum,
                     ' so finished work keeps its share of the bar.
                     If (item.GetTranslationStatus() <> TranslationStatus.PartialCompletion) AndAlso (item.GetTranslationStatus() <> TranslationStatus.Completed) Then
@@ -717,56 +717,56 @@ Partial Public Class MainForm
         UpdateSelectedFilesCount()
     End Sub
 
-    Private Sub OnConversionMouseClick(ByVal e As System.Object, ByVal o As System.Windows.Forms.MouseEventArgs) Handles lvwConversion.MouseClick
+    Private Sub OnConversionMouseDown(ByVal e As System.Object, ByVal o As System.Windows.Forms.MouseEventArgs) Handles lvwConversion.MouseClick
         If o.Button = Windows.Forms.MouseButtons.Left Then
 
-            Dim hitInfo As Windows.Forms.ListViewHitTestInfo
-            Dim columnIndex As Integer
+            Dim p_ht_Hit As Windows.Forms.ListViewHitTestInfo
+            Dim v_n_ColumnIndex As Integer
 
-            hitInfo = lvwConversion.HitTest(o.Location)
+            p_ht_Hit = lvwConversion.HitTest(o.Location)
 
-            If (Not hitInfo.Item Is Nothing) AndAlso (Not hitInfo.SubItem Is Nothing) Then
+            If (Not p_ht_Hit.Item Is Nothing) AndAlso (Not p_ht_Hit.SubItem Is Nothing) Then
 
-                columnIndex = hitInfo.Item.SubItems.IndexOf(hitInfo.SubItem)
+                v_n_ColumnIndex = p_ht_Hit.Item.SubItems.IndexOf(p_ht_Hit.SubItem)
 
                 ' Underlined subitems act as links. Column 1 opens the destination file and column
                 ' 3 the translated file. DarkViolet marks a link as visited.
-                If columnIndex < MainListViewColumns.ColStatus AndAlso hitInfo.SubItem.Font.Underline Then
+                If v_n_ColumnIndex < 5 AndAlso p_ht_Hit.SubItem.Font.Underline Then
                     Dim partialFileName As String
                     Dim item As TranslationListItems.TranslationListViewItem
 
-                    Select Case columnIndex
-                        Case MainListViewColumns.ColSourceFile
-                            item = CType(hitInfo.Item, TranslationListItems.TranslationListViewItem)
+                    Select Case v_n_ColumnIndex
+                        Case 1
+                            item = CType(p_ht_Hit.Item, TranslationListItems.TranslationListViewItem)
                             partialFileName = item.GetDestinationFile()
-                        Case MainListViewColumns.ColDestinationFile
-                            item = CType(hitInfo.Item, TranslationListItems.TranslationListViewItem)
+                        Case 3
+                            item = CType(p_ht_Hit.Item, TranslationListItems.TranslationListViewItem)
                             partialFileName = item.GetTranslatedFile()
                         Case Else
                             partialFileName = String.Empty
                     End Select
-                    hitInfo.SubItem.ForeColor = Color.DarkViolet
+                    p_ht_Hit.SubItem.ForeColor = Color.DarkViolet
                     OpenFile(partialFileName)
 
                 Else
                     ' The status column (5) is a link only for these statuses, and each one opens
                     ' the matching reminder, settings or help.
-                    If (columnIndex = MainListViewColumns.ColStatus) Then
+                    If (v_n_ColumnIndex = 5) Then
 
-                        Dim extendedItem As TranslationListItems.TranslationListViewItem = CType(hitInfo.Item, TranslationListItems.TranslationListViewItem)
+                        Dim extendedItem As TranslationListItems.TranslationListViewItem = CType(p_ht_Hit.Item, TranslationListItems.TranslationListViewItem)
 
                         If extendedItem.GetTranslationStatus() = TranslationStatus.LimitExceed Then
                             ShowTrialReminder(extendedItem.GetSourceLanguage(), extendedItem.GetTargetLanguage())
-                            hitInfo.SubItem.ForeColor = Color.DarkViolet
+                            p_ht_Hit.SubItem.ForeColor = Color.DarkViolet
                         ElseIf extendedItem.GetTranslationStatus() = TranslationStatus.PartialCompletion Then
                             CheckRegistrationAndReminder()
-                            hitInfo.SubItem.ForeColor = Color.DarkViolet
+                            p_ht_Hit.SubItem.ForeColor = Color.DarkViolet
                         ElseIf (extendedItem.GetTranslationStatus() = TranslationStatus.Skipped) AndAlso (extendedItem.GetFileStatus() = Globals.Status.FilterNotSupported) Then
                             DisplaySettingsForm()
-                            hitInfo.SubItem.ForeColor = Color.DarkViolet
+                            p_ht_Hit.SubItem.ForeColor = Color.DarkViolet
                         ElseIf (extendedItem.GetTranslationStatus() = TranslationStatus.Failed) AndAlso (extendedItem.GetFileStatus() = Globals.Status.UnSupportedEncoding) Then
                             Globals.HelpMenu.OpenHelp(Application.StartupPath, "", Me)
-                            hitInfo.SubItem.ForeColor = Color.DarkViolet
+                            p_ht_Hit.SubItem.ForeColor = Color.DarkViolet
                         End If
                     End If
                 End If
@@ -775,12 +775,12 @@ Partial Public Class MainForm
 
     End Sub
 
-    Private Sub OnConversionMouseMove(ByVal e As System.Object, ByVal o As System.Windows.Forms.MouseEventArgs) Handles lvwConversion.MouseMove
+    Private Sub OnConversionMouseMove(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles lvwConversion.MouseMove
 
 
         Dim hitInfo As Windows.Forms.ListViewHitTestInfo
 
-        hitInfo = lvwConversion.HitTest(o.Location)
+        hitInfo = lvwConversion.HitTest(e.Location)
 
         ' The hand cursor is shown only over underlined (link) subitems.
         If (Not hitInfo Is Nothing) AndAlso (Not hitInfo.SubItem Is Nothing) AndAlso hitInfo.SubItem.Font.Underline Then
@@ -792,7 +792,7 @@ Partial Public Class MainForm
         End If
     End Sub
 
-    Private Sub OnSelectionChanged(ByVal e As System.Object, ByVal o As System.EventArgs) Handles lvwConversion.SelectedIndexChanged
+    Private Sub OnSelectionChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lvwConversion.SelectedIndexChanged
 
         ' Selection changes are ignored during a translation so the statistics and status bar are
         ' not redrawn mid-run.
@@ -823,20 +823,20 @@ Partial Public Class MainForm
 
 #Region "URL translation event functions"
 
-    Private Sub OnOpenDestinationClicked(ByVal e As System.Object, ByVal o As System.EventArgs) Handles statusStripLblDestinationFolder.Click
+    Private Sub OnOpenDestinationClicked(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles statusStripLblDestinationFolder.Click
 
         OpenSourceFolder(Globals.objGeneralSettings.DestinationFolder)
 
     End Sub
 
-    Private Sub OnGoClicked(ByVal e As System.Object, ByVal o As System.EventArgs) Handles btnGo.Click
+    Private Sub OnGoClicked(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnGo.Click
 
 
         NavigateFromAddressBar()
 
     End Sub
 
-    Private Sub OnBackNavigationClicked(ByVal e As System.Object, ByVal o As System.EventArgs) Handles btnback.Click
+    Private Sub OnBackNavigationClicked(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnback.Click
 
         ' Back, forward, refresh and Ctrl+Enter all clear Globals.translateUrl before navigating.
         Globals.translateUrl = False
@@ -847,7 +847,7 @@ Partial Public Class MainForm
 
     End Sub
 
-    Private Sub OnForwardNavigationClicked(ByVal e As System.Object, ByVal o As System.EventArgs) Handles btnforward.Click
+    Private Sub OnForwardNavigationClicked(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnforward.Click
         Globals.translateUrl = False
 
         _isFirstRun = True
@@ -856,7 +856,7 @@ Partial Public Class MainForm
 
     End Sub
 
-    Private Sub OnHistoryClicked(ByVal e As System.Object, ByVal o As System.EventArgs) Handles btnHistory.Click
+    Private Sub OnHistoryClicked(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnHistory.Click
 
 
         ' A new history form is created on every click.
@@ -876,7 +876,7 @@ Partial Public Class MainForm
     End Sub
 
 
-    Private Sub OnRefreshPageClicked(ByVal e As System.Object, ByVal o As System.EventArgs) Handles btnRefresh.Click
+    Private Sub OnRefreshPageClicked(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnRefresh.Click
 
         Globals.translateUrl = False
 
@@ -892,7 +892,7 @@ Partial Public Class MainForm
     ''' Starts Url translation
     ''' </summary>
     ''' <remarks></remarks>
-    Private Sub OnTranslateUrlClicked(ByVal e As System.Object, ByVal o As System.EventArgs) Handles btnUrlTranslate.Click
+    Private Sub OnTranslateUrlClicked(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnUrlTranslate.Click
 
         Dim inputForUrl As New Globals.TranslationInputForUrl
 
@@ -903,11 +903,11 @@ Partial Public Class MainForm
         TranslateUrlButtonClick(inputForUrl)
     End Sub
 
-    Private Sub OnUrlKeyDown(ByVal e As System.Object, ByVal o As System.Windows.Forms.KeyEventArgs) Handles cbxUrl.KeyDown
+    Private Sub OnUrlKeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles cbxUrl.KeyDown
         Try
             ' Ctrl+Enter has to be tested before plain Enter, since the Enter branch would match
             ' it as well.
-            If o.KeyCode = Keys.Enter AndAlso o.Modifiers = Keys.Control Then
+            If e.KeyCode = Keys.Enter AndAlso e.Modifiers = Keys.Control Then
                 Dim input As String = cbxUrl.Text.Trim().ToString()
                 If Not input.StartsWith("http://") Then
                     input = "http://www." & input.Replace("http://", String.Empty).Replace("www.", String.Empty).Replace("www", String.Empty)
@@ -926,7 +926,7 @@ Partial Public Class MainForm
 
                 webBrowser.Navigate(cbxUrl.Text)
 
-            ElseIf o.KeyCode = Keys.Enter Then
+            ElseIf e.KeyCode = Keys.Enter Then
                 NavigateFromAddressBar()
             End If
 
@@ -935,18 +935,18 @@ Partial Public Class MainForm
         End Try
     End Sub
 
-    Private Sub OnUrlTextChanged(ByVal e As System.Object, ByVal o As System.EventArgs) Handles cbxUrl.TextChanged
+    Private Sub OnUrlTextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cbxUrl.TextChanged
         UpdateGoRefreshButtons()
         UpdateUrlButtonsEnabled()
 
     End Sub
 
-    Private Sub webBrowser_CanGoBackChanged(ByVal e As System.Object, ByVal o As System.EventArgs) Handles webBrowser.CanGoBackChanged
+    Private Sub webBrowser_CanGoBackChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles webBrowser.CanGoBackChanged
         ' Keeps the back button enabled only while the browser has history to go back to.
         btnback.Enabled = webBrowser.CanGoBack()
     End Sub
 
-    Private Sub UpdateForwardButtonState(ByVal e As System.Object, ByVal o As System.EventArgs) Handles webBrowser.CanGoForwardChanged
+    Private Sub UpdateForwardButtonState(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles webBrowser.CanGoForwardChanged
         ' Keeps the forward button enabled only while the browser can go forward.
         btnforward.Enabled = webBrowser.CanGoForward()
     End Sub
