@@ -148,24 +148,24 @@ Public Module Globals
 
     ' Registry key and value that hand over the UI language, the registry texts of the UI
     ' languages, and the culture of each UI language.
-    Public S1167 As String = "Software\HtmlTranslation"
-    Public S1168 As String = "Language"
-    Public S628 As String = "ENGLISH"
-    Public S1212 As String = "DUTCH"
-    Public S1205 As String = "FRENCH"
-    Public S1206 As String = "GERMAN"
-    Public S1211 As String = "ITALIAN"
-    Public S1216 As String = "POLISH"
-    Public S1217 As String = "PORTUGUESE"
-    Public S1214 As String = "SPANISH"
-    Public S181 As String = "es-ES"
-    Public S180 As String = "de-DE"
-    Public S161 As String = "en-US"
-    Public S175 As String = "fr-FR"
-    Public S182 As String = "it-IT"
-    Public S185 As String = "pl-PL"
-    Public S186 As String = "pt-PT"
-    Public S187 As String = "nl-NL"
+    Public RegistryKeyPath As String = "Software\HtmlTranslation"
+    Public LanguageValueName As String = "Language"
+    Public EnglishRegistryText As String = "ENGLISH"
+    Public DutchRegistryText As String = "DUTCH"
+    Public FrenchRegistryText As String = "FRENCH"
+    Public GermanRegistryText As String = "GERMAN"
+    Public ItalianRegistryText As String = "ITALIAN"
+    Public PolishRegistryText As String = "POLISH"
+    Public PortugueseRegistryText As String = "PORTUGUESE"
+    Public SpanishRegistryText As String = "SPANISH"
+    Public SpanishCultureName As String = "es-ES"
+    Public GermanCultureName As String = "de-DE"
+    Public EnglishCultureName As String = "en-US"
+    Public FrenchCultureName As String = "fr-FR"
+    Public ItalianCultureName As String = "it-IT"
+    Public PolishCultureName As String = "pl-PL"
+    Public PortugueseCultureName As String = "pt-PT"
+    Public DutchCultureName As String = "nl-NL"
 
     Private ReadOnly logLock As New Object
 
@@ -404,15 +404,15 @@ Public Module Globals
 
     Public Function GetLanguageCultureInfo(ByVal language As LocalizationLanguages) As String
         Select Case language
-            Case LocalizationLanguages.SPANISH : Return S181
-            Case LocalizationLanguages.GERMAN : Return S180
-            Case LocalizationLanguages.FRENCH : Return S175
-            Case LocalizationLanguages.ITALIAN : Return S182
-            Case LocalizationLanguages.POLISH : Return S185
-            Case LocalizationLanguages.PORTUGUESE : Return S186
-            Case LocalizationLanguages.DUTCH : Return S187
+            Case LocalizationLanguages.SPANISH : Return SpanishCultureName
+            Case LocalizationLanguages.GERMAN : Return GermanCultureName
+            Case LocalizationLanguages.FRENCH : Return FrenchCultureName
+            Case LocalizationLanguages.ITALIAN : Return ItalianCultureName
+            Case LocalizationLanguages.POLISH : Return PolishCultureName
+            Case LocalizationLanguages.PORTUGUESE : Return PortugueseCultureName
+            Case LocalizationLanguages.DUTCH : Return DutchCultureName
         End Select
-        Return S161
+        Return EnglishCultureName
     End Function
 
     ''' <summary>

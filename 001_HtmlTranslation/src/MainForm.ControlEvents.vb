@@ -436,10 +436,10 @@ Partial Public Class MainForm
     ''' <summary>
     ''' Invokes the event handler function for the buy now tbar button
     ''' </summary>
-    ''' <param name="e">Event sender</param>
-    ''' <param name="o">Event data</param>
+    ''' <param name="sender">Event sender</param>
+    ''' <param name="e">Event data</param>
     ''' <remarks></remarks>
-    Private Sub OnHelpClicked(ByVal e As System.Object, ByVal o As System.EventArgs) Handles tbarBuyNow.Click
+    Private Sub OnBuyNowClicked(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tbarBuyNow.Click
 
         CheckRegistrationAndReminder()
 
@@ -457,7 +457,7 @@ Partial Public Class MainForm
 
     End Sub
 
-    Private Sub OnTranslateButtonClicked(ByVal e As System.Object, ByVal o As System.EventArgs) Handles tbarActivate.Click
+    Private Sub OnActivateClicked(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tbarActivate.Click
 
         ' While a translation is running, the user is asked to stop it first. The code continues
         ' only if _cancelRequested is set after the prompt.

@@ -336,7 +336,7 @@ Partial Public Class MainForm
     ''' Keeps the recent profiles, top first, under the program's registry key.
     ''' </summary>
     Private Sub WriteMRUListToRegistry()
-        Using key As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.CreateSubKey(Globals.S1167)
+        Using key As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.CreateSubKey(Globals.RegistryKeyPath)
             For index As Integer = 0 To mnuRecentProfiles.DropDownItems.Count - 1
                 key.SetValue("MRU" & index, mnuRecentProfiles.DropDownItems(index).Text)
             Next

@@ -72,8 +72,8 @@ Partial Public Class MainForm
     Public Sub ReadFromRegistry()
         Dim strLanguageValue As String = String.Empty
         Dim objRegKey As RegistryKey
-        Dim strReg As String = Globals.S1167
-        Dim regLang As String = Globals.S1168
+        Dim strReg As String = Globals.RegistryKeyPath
+        Dim regLang As String = Globals.LanguageValueName
         ' The key is opened writable because the value is deleted after it is read.
         objRegKey = Registry.CurrentUser.OpenSubKey(strReg, True)
 
@@ -101,21 +101,21 @@ Partial Public Class MainForm
     ''' Matching ignores case. Any unrecognised value falls back to ENGLISH.
     ''' </summary>
     Private Function ParseLanguage(ByVal regValue As String) As LocalizationLanguages
-        If String.Compare(regValue, Globals.S628, True) = 0 Then
+        If String.Compare(regValue, Globals.EnglishRegistryText, True) = 0 Then
             Return LocalizationLanguages.ENGLISH
-        ElseIf String.Compare(regValue, Globals.S1212, True) = 0 Then
+        ElseIf String.Compare(regValue, Globals.DutchRegistryText, True) = 0 Then
             Return LocalizationLanguages.DUTCH
-        ElseIf String.Compare(regValue, Globals.S1205, True) = 0 Then
+        ElseIf String.Compare(regValue, Globals.FrenchRegistryText, True) = 0 Then
             Return LocalizationLanguages.FRENCH
-        ElseIf String.Compare(regValue, Globals.S1206, True) = 0 Then
+        ElseIf String.Compare(regValue, Globals.GermanRegistryText, True) = 0 Then
             Return LocalizationLanguages.GERMAN
-        ElseIf String.Compare(regValue, Globals.S1211, True) = 0 Then
+        ElseIf String.Compare(regValue, Globals.ItalianRegistryText, True) = 0 Then
             Return LocalizationLanguages.ITALIAN
-        ElseIf String.Compare(regValue, Globals.S1216, True) = 0 Then
+        ElseIf String.Compare(regValue, Globals.PolishRegistryText, True) = 0 Then
             Return LocalizationLanguages.POLISH
-        ElseIf String.Compare(regValue, Globals.S1217, True) = 0 Then
+        ElseIf String.Compare(regValue, Globals.PortugueseRegistryText, True) = 0 Then
             Return LocalizationLanguages.PORTUGUESE
-        ElseIf String.Compare(regValue, Globals.S1214, True) = 0 Then
+        ElseIf String.Compare(regValue, Globals.SpanishRegistryText, True) = 0 Then
             Return LocalizationLanguages.SPANISH
         Else
             Return LocalizationLanguages.ENGLISH
@@ -132,30 +132,30 @@ Partial Public Class MainForm
         Select Case lang
 
             Case LocalizationLanguages.SPANISH
-                Thread.CurrentThread.CurrentCulture = New CultureInfo(Globals.S181)
-                Thread.CurrentThread.CurrentUICulture = New CultureInfo(Globals.S181)
+                Thread.CurrentThread.CurrentCulture = New CultureInfo(Globals.SpanishCultureName)
+                Thread.CurrentThread.CurrentUICulture = New CultureInfo(Globals.SpanishCultureName)
             Case LocalizationLanguages.GERMAN
-                Thread.CurrentThread.CurrentCulture = New CultureInfo(Globals.S180)
-                Thread.CurrentThread.CurrentUICulture = New CultureInfo(Globals.S180)
+                Thread.CurrentThread.CurrentCulture = New CultureInfo(Globals.GermanCultureName)
+                Thread.CurrentThread.CurrentUICulture = New CultureInfo(Globals.GermanCultureName)
             Case LocalizationLanguages.ENGLISH
-                Thread.CurrentThread.CurrentCulture = New CultureInfo(Globals.S161)
-                Thread.CurrentThread.CurrentUICulture = New CultureInfo(Globals.S161)
+                Thread.CurrentThread.CurrentCulture = New CultureInfo(Globals.EnglishCultureName)
+                Thread.CurrentThread.CurrentUICulture = New CultureInfo(Globals.EnglishCultureName)
             Case LocalizationLanguages.FRENCH
-                Thread.CurrentThread.CurrentCulture = New CultureInfo(Globals.S175)
-                Thread.CurrentThread.CurrentUICulture = New CultureInfo(Globals.S175)
+                Thread.CurrentThread.CurrentCulture = New CultureInfo(Globals.FrenchCultureName)
+                Thread.CurrentThread.CurrentUICulture = New CultureInfo(Globals.FrenchCultureName)
 
             Case LocalizationLanguages.ITALIAN
-                Thread.CurrentThread.CurrentCulture = New CultureInfo(Globals.S182)
-                Thread.CurrentThread.CurrentUICulture = New CultureInfo(Globals.S182)
+                Thread.CurrentThread.CurrentCulture = New CultureInfo(Globals.ItalianCultureName)
+                Thread.CurrentThread.CurrentUICulture = New CultureInfo(Globals.ItalianCultureName)
             Case LocalizationLanguages.POLISH
-                Thread.CurrentThread.CurrentCulture = New CultureInfo(Globals.S185)
-                Thread.CurrentThread.CurrentUICulture = New CultureInfo(Globals.S185)
+                Thread.CurrentThread.CurrentCulture = New CultureInfo(Globals.PolishCultureName)
+                Thread.CurrentThread.CurrentUICulture = New CultureInfo(Globals.PolishCultureName)
             Case LocalizationLanguages.PORTUGUESE
-                Thread.CurrentThread.CurrentCulture = New CultureInfo(Globals.S186)
-                Thread.CurrentThread.CurrentUICulture = New CultureInfo(Globals.S186)
+                Thread.CurrentThread.CurrentCulture = New CultureInfo(Globals.PortugueseCultureName)
+                Thread.CurrentThread.CurrentUICulture = New CultureInfo(Globals.PortugueseCultureName)
             Case LocalizationLanguages.DUTCH
-                Thread.CurrentThread.CurrentCulture = New CultureInfo(Globals.S187)
-                Thread.CurrentThread.CurrentUICulture = New CultureInfo(Globals.S187)
+                Thread.CurrentThread.CurrentCulture = New CultureInfo(Globals.DutchCultureName)
+                Thread.CurrentThread.CurrentUICulture = New CultureInfo(Globals.DutchCultureName)
             Case Else
                 Thread.CurrentThread.CurrentCulture = New CultureInfo("")
                 Thread.CurrentThread.CurrentUICulture = New CultureInfo("")
@@ -270,12 +270,12 @@ Partial Public Class MainForm
     ''' Branch order matters because TypeOf also matches subclasses. StatusStrip and MenuStrip
     ''' derive from ToolStrip, so they must be tested before the ToolStrip branch or they would lose
     ''' their special handling. Text resources are looked up under the control's Name followed by
-    ''' L1207.
+    ''' TextResourceSuffix.
     ''' </summary>
     Private Sub LocalizeControl(ByVal control As Control, ByVal resource As ComponentResourceManager, ByVal cultureInfo As CultureInfo)
         If TypeOf control Is System.Windows.Forms.StatusStrip Then
             Me.statusStripLblSourceFileNameHeader.Text = Strings2.Message77()
-            Me.statusStripLblDestinationFolderHeader.Text = resource.GetString(Me.statusStripLblDestinationFolderHeader.Name & L1207, cultureInfo)
+            Me.statusStripLblDestinationFolderHeader.Text = resource.GetString(Me.statusStripLblDestinationFolderHeader.Name & TextResourceSuffix, cultureInfo)
             ' An empty list resets the view; otherwise the counts are rewritten in the new
             ' language.
             If lvwConversion.Items.Count = 0 Then
@@ -365,20 +365,20 @@ Partial Public Class MainForm
 
 
             Else
-                control.Text = resource.GetString(control.Name & L1207, cultureInfo)
+                control.Text = resource.GetString(control.Name & TextResourceSuffix, cultureInfo)
             End If
         ElseIf TypeOf control Is CheckBox Then
-            control.Text = resource.GetString(control.Name & L1207, cultureInfo)
+            control.Text = resource.GetString(control.Name & TextResourceSuffix, cultureInfo)
 
         ElseIf TypeOf control Is Label Then
-            control.Text = resource.GetString(control.Name & L1207, cultureInfo)
+            control.Text = resource.GetString(control.Name & TextResourceSuffix, cultureInfo)
 
         ElseIf TypeOf control Is ToolStrip Then
             Dim tlstrip As ToolStrip = CType(control, ToolStrip)
             For i As Integer = 0 To tlstrip.Items.Count - 1
-                ' The item named L3850 is never touched. ApplyResources sets only the item itself,
+                ' The update-available button is never touched. ApplyResources sets only the item itself,
                 ' so drop-down buttons are walked separately to reach their children.
-                If Not tlstrip.Items(i).Name = L3850 Then
+                If Not tlstrip.Items(i).Name = UpdateAvailableItemName Then
                     resource.ApplyResources(tlstrip.Items(i), tlstrip.Items(i).Name, cultureInfo)
                     If TypeOf tlstrip.Items(i) Is ToolStripDropDownButton Then
                         LocalizeToolStripItem(tlstrip.Items(i), resource, cultureInfo)
@@ -389,7 +389,7 @@ Partial Public Class MainForm
 
         ElseIf TypeOf control Is GroupBox Then
 
-            control.Text = resource.GetString(control.Name & L1207, cultureInfo)
+            control.Text = resource.GetString(control.Name & TextResourceSuffix, cultureInfo)
             For Each childControl As Control In control.Controls
                 LocalizeControl(childControl, resource, cultureInfo)
             Next
@@ -398,7 +398,7 @@ Partial Public Class MainForm
             ' Only tbctrlSiteTranslator's pages are relabeled, whichever TabControl is passed in.
             For Each tabPage As Control In tbctrlSiteTranslator.Controls
 
-                tabPage.Text = resource.GetString(tabPage.Name & L1207, cultureInfo)
+                tabPage.Text = resource.GetString(tabPage.Name & TextResourceSuffix, cultureInfo)
                 For Each childControl As Control In tabPage.Controls
                     LocalizeControl(childControl, resource, cultureInfo)
                 Next

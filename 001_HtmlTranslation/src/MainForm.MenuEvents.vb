@@ -829,7 +829,7 @@ Partial Public Class MainForm
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
     ''' <remarks></remarks>
-    Private Sub HandleAboutClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles _
+    Private Sub HandlePurchaseClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles _
     mnuPurchaseSiteTranslator.Click
         CheckRegistrationAndReminder()
     End Sub
@@ -839,7 +839,7 @@ Partial Public Class MainForm
     ''' </summary>
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
-    Private Sub HandleCancelClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuEnterSerialNumber.Click
+    Private Sub HandleEnterSerialNumberClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuEnterSerialNumber.Click
 
         ' The serial number dialog is blocked during a translation unless a cancel has been
         ' requested. The status message is shown either way.
@@ -916,7 +916,7 @@ Partial Public Class MainForm
     ''' </summary>
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
-    Private Sub HandleExitClick(ByVal sender As Object, ByVal e As EventArgs) Handles mnuDeactivateST.Click
+    Private Sub HandleDeactivateClick(ByVal sender As Object, ByVal e As EventArgs) Handles mnuDeactivateST.Click
         DeactivateLicenseAndExit()
     End Sub
 

@@ -511,7 +511,7 @@ Partial Public Class MainForm
 
                         ' Compiled help (.chm) files are recognised only by extension, compared without regard to
                         ' case, and take a separate translation path.
-                        If (String.Compare(Path.GetExtension(currentFile.OriginalFileName), FilePdfExtension, True) = 0) Then
+                        If (String.Compare(Path.GetExtension(currentFile.OriginalFileName), FileChmExtension, True) = 0) Then
 
                             DocumentTranslator.TranslateFile(currentFile, _translationType, worker, e)
 

@@ -49,16 +49,16 @@ Public Module Constants
     Public Const htmlTags As String = "{0}{1}{2}"
     Public Const wordSegment As String = "b"
     Public Const italicSegment As String = "i"
-    Public Const FilePdfExtension As String = ".chm"
+    Public Const FileChmExtension As String = ".chm"
     ''' <summary>Number of the next saved page of a URL translation.</summary>
     Public translateUrlFileCount As Integer
 #End Region
 
 #Region "Main form"
     ''' <summary>Appended to a control's name to give the resource name of its text.</summary>
-    Public Const L1207 As String = ".Text"
+    Public Const TextResourceSuffix As String = ".Text"
     ''' <summary>Tool strip item left alone when the language changes.</summary>
-    Public Const L3850 As String = "tbarUpdateAvailable"
+    Public Const UpdateAvailableItemName As String = "tbarUpdateAvailable"
     Public Const STR_BINGSTARTPAGEURL As String = "http://localhost/"
     Public Const STR_CLIENTDB_NAME As String = "ClientDB.fdb"
     Public Const STR_WORKINGDB_NAME As String = "WorkingDB.sql"
