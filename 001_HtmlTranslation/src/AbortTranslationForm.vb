@@ -76,13 +76,13 @@ Public Class AbortTranslationForm
         If IsNothing(m_SafePen) Then
             Exit Sub
         End If
-        Dim pnlCmdArea As Rectangle
+        Dim rectCommandArea As Rectangle
         Select Case m_BorderStyle
             Case VisualTheme.Flat
-                pnlCmdArea = pnlCommandArea.ClientRectangle
+                rectCommandArea = pnlCommandArea.ClientRectangle
                 ' Draws a one-pixel separator along the top edge of the command panel, only under
                 ' the flat theme.
-                e.Graphics.DrawLine(m_SafePen, pnlCmdArea.X, pnlCmdArea.Y, pnlCmdArea.Width, 0)
+                e.Graphics.DrawLine(m_SafePen, rectCommandArea.X, rectCommandArea.Y, rectCommandArea.Width, 0)
         End Select
     End Sub
     Private Sub Form_Closing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing

@@ -318,11 +318,11 @@ Public Class FindAndReplaceForm
         ' Find All selects every matching row first; only the selected rows are then replaced.
         HighlightAllTextInstances()
         Dim i As Integer
-        Dim myIndex As Integer
+        Dim iItemIndex As Integer
 
         For i = 0 To _objListView.SelectedItems.Count - 1
-            myIndex = _objListView.SelectedIndices.Item(i)
-            lvi = CType(_objListView.Items(myIndex), DeleteListViewItem)
+            iItemIndex = _objListView.SelectedIndices.Item(i)
+            lvi = CType(_objListView.Items(iItemIndex), DeleteListViewItem)
             Dim lID As Long = lvi.Id
             Dim sOldSourceText As String = lvi.SubItems(0).Text
             Dim sOldTargetText As String = lvi.SubItems(1).Text
@@ -331,22 +331,22 @@ Public Class FindAndReplaceForm
             Dim sNewTextForTarget As String = ReplaceTextInString(sOldTargetText, sSearchedFor, sReplaceWith)
 
             'Case sensitive
-            If Not ItemTextExists(sNewTextForSource, myIndex, False) Then
+            If Not ItemTextExists(sNewTextForSource, iItemIndex, False) Then
                 If Not DeletedItemTextExists(sNewTextForSource, iResultIndex) Then
-                    _objListView.Items(myIndex).SubItems(1).Text = sNewTextForTarget
-                    _objListView.Items(myIndex).SubItems(0).Text = sNewTextForSource
+                    _objListView.Items(iItemIndex).SubItems(1).Text = sNewTextForTarget
+                    _objListView.Items(iItemIndex).SubItems(0).Text = sNewTextForSource
                     TranslationMemoryRepository.UpdateEntryFlags(lID, sNewTextForSource, sNewTextForTarget, True)
                 Else
                     oReplacementInfo.SourceText = sOldSourceText
                     oReplacementInfo.TargetText = sOldTargetText
-                    oReplacementInfo.SetOffset(myIndex)
+                    oReplacementInfo.SetOffset(iItemIndex)
                     oReplacementInfo.SetComment(String.Format(Strings2.Message278(), sNewTextForSource))
                     alSource.Add(oReplacementInfo)
                 End If
             Else
                 oReplacementInfo.SourceText = sOldSourceText
                 oReplacementInfo.TargetText = sOldTargetText
-                oReplacementInfo.SetOffset(myIndex)
+                oReplacementInfo.SetOffset(iItemIndex)
                 oReplacementInfo.SetComment(String.Format(Strings2.Message277(), sNewTextForSource))
                 alSource.Add(oReplacementInfo)
             End If
@@ -456,7 +456,7 @@ Public Class FindAndReplaceForm
         Return False
 
     End Function
-    Private Function ShowMessageBoxWithWarningFormat(ByVal sMessage As String, ByVal sCaption As String, ByVal bs As MessageBoxButtons, ByVal bi As MessageBoxIcon, Optional ByVal dd As MessageBoxDefaultButton = MessageBoxDefaultButton.Button1) As DialogResult
+    Private Function ShowMessageBoxWithWarningFormat(ByVal sMessage As String, ByVal sCaption As String, ByVal buttons As MessageBoxButtons, ByVal icon As MessageBoxIcon, Optional ByVal defaultButton As MessageBoxDefaultButton = MessageBoxDefaultButton.Button1) As DialogResult
 
         ' A minimized owner is maximized first so that the message box appears in front of a
         ' visible window.
@@ -464,16 +464,16 @@ Public Class FindAndReplaceForm
             WindowState = FormWindowState.Maximized
         End If
         Dim dr As DialogResult
-        If Not IsNothing(dd) Then
-            dr = MessageBoxExWrapper.Show(Me, sMessage, sCaption, bs, bi, dd)
+        If Not IsNothing(defaultButton) Then
+            dr = MessageBoxExWrapper.Show(Me, sMessage, sCaption, buttons, icon, defaultButton)
         Else
-            dr = MessageBoxExWrapper.Show(Me, sMessage, sCaption, bs, bi)
+            dr = MessageBoxExWrapper.Show(Me, sMessage, sCaption, buttons, icon)
         End If
 
         Return dr
     End Function
 
-    Private Sub _objDisplayReplaceResultForm_SelectIndex(ByVal iIndex As Integer) Handles _objDisplayReplaceResultForm.SelectAtIndex
+    Private Sub _objDisplayReplaceResultForm_SelectAtIndex(ByVal iIndex As Integer) Handles _objDisplayReplaceResultForm.SelectAtIndex
         ' The index comes from the results window, so it is range-checked against the current list
         ' before use.
         If iIndex >= 0 AndAlso _objListView.Items.Count > iIndex Then

@@ -43,10 +43,10 @@ Partial Public Class FindTokensForm
 
 #Region "Form events"
 
-    Private Sub FindWordsForm_Ok(ByVal sender As Object, ByVal e As EventArgs) Handles btnOK.Click
+    Private Sub btnOK_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnOK.Click
 
         ' Clears any earlier error first, so a marker from a previous attempt does not linger.
-        Validation()
+        ClearInputError()
 
         ' The text is trimmed, so whitespace-only input is refused in word and tag modes.
         If String.IsNullOrEmpty(Me.tbxInput.Text.Trim()) Then
@@ -65,7 +65,7 @@ Partial Public Class FindTokensForm
 
     End Sub
 
-    Private Sub FindWordsForm_Cancel(ByVal sender As Object, ByVal e As EventArgs) Handles btnCancel.Click
+    Private Sub btnCancel_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnCancel.Click
 
         Me.DialogResult = DialogResult.Cancel
     End Sub
@@ -89,7 +89,7 @@ Partial Public Class FindTokensForm
 
     Private Sub tbxInput_TextChanged(ByVal sender As Object, ByVal e As EventArgs) Handles tbxInput.TextChanged
 
-        Validation()
+        ClearInputError()
 
         If _inputType = TokenType.None Then
 
@@ -113,7 +113,7 @@ Partial Public Class FindTokensForm
         Me.DialogResult = DialogResult.OK
     End Sub
 
-    Private Sub Validation()
+    Private Sub ClearInputError()
 
         Me.errProForFindForm.SetError(Me.tbxInput, String.Empty)
     End Sub

@@ -11,7 +11,7 @@ Imports UtilityClasses
 Public Class HistoryForm
     Inherits System.Windows.Forms.Form
     Dim intMinWidth As Integer = 200
-    Dim intMinHeight As Integer = 500
+    Dim intMaxSize As Integer = 500
 
     Dim ptLastMousePosition As Point
     Public obDelLostFocus As LostFocusHandler
@@ -57,13 +57,13 @@ Public Class HistoryForm
                 intHeight = 100
             End If
 
-            ' Width and height are both capped at intMinHeight (500), after the floors of 200 wide
+            ' Width and height are both capped at intMaxSize (500), after the floors of 200 wide
             ' and 100 tall.
-            If intWidth > intMinHeight Then
-                intWidth = intMinHeight
+            If intWidth > intMaxSize Then
+                intWidth = intMaxSize
             End If
-            If intHeight > intMinHeight Then
-                intHeight = intMinHeight
+            If intHeight > intMaxSize Then
+                intHeight = intMaxSize
             End If
             Me.Size = New System.Drawing.Size(intWidth, intHeight)
             pnlCommandHolder.Size = Me.Size

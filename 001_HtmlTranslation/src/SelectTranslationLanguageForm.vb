@@ -20,7 +20,7 @@ Partial Public Class SelectTranslationLanguageForm
     ''' <summary>
     ''' Handles the OK Button Click event, and closes the form.
     ''' </summary>
-    Private Sub btnOK_Click(e As Object, o As EventArgs) Handles btnOK.Click
+    Private Sub btnOK_Click(sender As Object, e As EventArgs) Handles btnOK.Click
         ' Returning without setting DialogResult keeps the modal dialog open so the user can pick
         ' a language.
         If cbxLanguages.SelectedItem Is Nothing Then
@@ -34,7 +34,7 @@ Partial Public Class SelectTranslationLanguageForm
     ''' <summary>
     ''' Handles the Cancel Button Click event, and closes the form.
     ''' </summary>
-    Private Sub btnCancel_Click(e As Object, o As EventArgs) Handles btnCancel.Click
+    Private Sub btnCancel_Click(sender As Object, e As EventArgs) Handles btnCancel.Click
         DialogResult = System.Windows.Forms.DialogResult.Cancel
     End Sub    'btnCancel_Click
 
@@ -47,11 +47,11 @@ Partial Public Class SelectTranslationLanguageForm
     ''' </summary>
     Public ReadOnly Property SelectedLanguage() As Languages.LanguageInfo
         Get
-            Dim flangInfo As Languages.LanguageInfo
+            Dim emptyLanguageInfo As Languages.LanguageInfo
 
             If cbxLanguages.SelectedItem Is Nothing Then
                 ' The unassigned local gives the type's default value when nothing is chosen.
-                Return flangInfo
+                Return emptyLanguageInfo
             End If
             ' Every combo item must be a LanguageInfo, or this cast throws.
             Return CType(cbxLanguages.SelectedItem, Languages.LanguageInfo)

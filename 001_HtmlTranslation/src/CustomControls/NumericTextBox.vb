@@ -24,7 +24,7 @@ Public Class NumericTextBox
     ''' The last text that held digits only or nothing, saved on each change and at a right-click,
     ''' restored when the text takes anything else. It starts empty.
     ''' </summary>
-    Private sClipBoardText As String = ""
+    Private sLastValidText As String = ""
     Public Sub New()
         InitializeComponent()
         Me.MaxLength = 3
@@ -32,7 +32,7 @@ Public Class NumericTextBox
         Me.Size = tbrSize
     End Sub
 
-    Private Sub udQAuto_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
+    Private Sub NumericTextBox_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
         '----------------------------------------------------------------
         'Purpose:   Validate key strokes.  
         '
@@ -72,7 +72,7 @@ Public Class NumericTextBox
                     e.SuppressKeyPress = True
                 ElseIf (e.KeyCode = Keys.V AndAlso e.Modifiers = Keys.Control) Then
                     ' IsNumeric also accepts signs and decimal points, so such pastes get through
-                    ' here and are checked again, for digits only, in TextChanged1.
+                    ' here and are checked again, for digits only, in NumericTextBox_TextChanged.
                     If Not IsNumeric(RetrieveClipboardText()) Then
                         ttipForPort.Show(My.Resources.strClipBoardWarning, Me, 3, -70, 5000)
                         e.SuppressKeyPress = True
@@ -82,7 +82,7 @@ Public Class NumericTextBox
         End If
  
     End Sub
-    Private Sub txt_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.LostFocus
+    Private Sub NumericTextBox_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.LostFocus
         '----------------------------------------------------------------
         'Purpose:   Hide the tool tip.
         '
@@ -99,35 +99,35 @@ Public Class NumericTextBox
 
     ''' <summary>
     ''' A right-click opens the context menu. Its paste bypasses KeyDown, so the current text is
-    ''' saved for TextChanged1 to restore.
+    ''' saved for NumericTextBox_TextChanged to restore.
     ''' </summary>
-    Private Sub clip_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseDown
+    Private Sub NumericTextBox_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseDown
 
         If e.Button = Windows.Forms.MouseButtons.Right Then
-            sClipBoardText = Me.Text
+            sLastValidText = Me.Text
         End If
     End Sub
-    Private Sub TextChanged1(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.TextChanged
+    Private Sub NumericTextBox_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.TextChanged
         ' Empty text is allowed, so clearing the box is never reverted.
         If String.Compare(Me.Text, "", False, System.Globalization.CultureInfo.InvariantCulture) <> 0 Then
             If Me.Text Like "*[!0-9]*" Then
                 ttipForPort.RemoveAll()
                 ttipForPort.Show(My.Resources.strWrongKey, Me, 3, -70, 5000)
                 ' Setting Text raises TextChanged again with the restored value.
-                Me.Text = sClipBoardText
+                Me.Text = sLastValidText
                 ' Puts the caret at the end after the replacement.
                 Me.SelectionStart = Me.Text.Length
             End If
         End If
-        sClipBoardText = Me.Text
+        sLastValidText = Me.Text
     End Sub
     ''' <summary>
     ''' Returns an empty string when the clipboard holds no text.
     ''' </summary>
     Public Function RetrieveClipboardText() As String
-        Dim d As IDataObject
-        d = Clipboard.GetDataObject()
-        With d
+        Dim dataObject As IDataObject
+        dataObject = Clipboard.GetDataObject()
+        With dataObject
             If .GetDataPresent(DataFormats.Text) Then
                 Return CStr(.GetData(DataFormats.Text))
             Else
