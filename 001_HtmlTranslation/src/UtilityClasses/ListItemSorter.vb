@@ -21,16 +21,16 @@ Public Class ListItemSorter
     ' This method is inherited from the IComparer interface
     ' Compares the objects passed using a switch statement
     Public Function Compare(ByVal x As Object, ByVal y As Object) As Integer Implements IComparer.Compare
-        Dim x1 As ListViewItem = CType(x, ListViewItem)
-        Dim x2 As ListViewItem = CType(y, ListViewItem)
+        Dim lviX As ListViewItem = CType(x, ListViewItem)
+        Dim lviY As ListViewItem = CType(y, ListViewItem)
         Select Case m_Type
             Case (Sort_Type.Strings) 'Compare all other columns as string sort
                 ' If either row lacks the column, the Select falls through and the function
                 ' returns 0, so the two rows compare equal.
-                If m_ColumnNumber < x1.SubItems.Count AndAlso m_ColumnNumber < x2.SubItems.Count Then
+                If m_ColumnNumber < lviX.SubItems.Count AndAlso m_ColumnNumber < lviY.SubItems.Count Then
 
-                    Dim s1 As String = x1.SubItems(m_ColumnNumber).Text
-                    Dim s2 As String = x2.SubItems(m_ColumnNumber).Text
+                    Dim s1 As String = lviX.SubItems(m_ColumnNumber).Text
+                    Dim s2 As String = lviY.SubItems(m_ColumnNumber).Text
 
                     ' With Ascending, s2 is compared to s1, so text runs from highest to lowest.
                     If ((m_SortOrder = SortOrder.Ascending)) Then
@@ -42,17 +42,17 @@ Public Class ListItemSorter
             Case (Sort_Type.Dates)
                 ' A row whose cell is not a date sorts after the other row in either order. This
                 ' case does not check the column count, so the column must exist in both rows.
-                If Not IsDate(x1.SubItems(m_ColumnNumber).Text) Then
+                If Not IsDate(lviX.SubItems(m_ColumnNumber).Text) Then
                     Return 1
                 End If
 
-                If Not IsDate(x2.SubItems(m_ColumnNumber).Text) Then
+                If Not IsDate(lviY.SubItems(m_ColumnNumber).Text) Then
                     Return -1
                 End If
 
                 ' Implicit String to Date conversion. IsDate has already accepted both texts.
-                Dim date1 As Date = x1.SubItems(m_ColumnNumber).Text
-                Dim date2 As Date = x2.SubItems(m_ColumnNumber).Text
+                Dim date1 As Date = lviX.SubItems(m_ColumnNumber).Text
+                Dim date2 As Date = lviY.SubItems(m_ColumnNumber).Text
                 If ((m_SortOrder = SortOrder.Ascending)) Then
                     Return Date.Compare(date1, date2)
                 Else
@@ -61,23 +61,23 @@ Public Class ListItemSorter
                 'Compare as Number by reversing order - lowest number first
             Case (Sort_Type.Number)
                 'Remove the formatting first and
-                Dim ln1 As Double
-                Dim ln2 As Double
+                Dim dbl1 As Double
+                Dim dbl2 As Double
                 ' A text that is still not a number once strMS is removed, or an empty cell, counts
                 ' as 0.
-                Double.TryParse(x1.SubItems(m_ColumnNumber).Text.Replace(My.Resources.strMS, ""), Globalization.NumberStyles.Number, Nothing, ln1)
-                Double.TryParse(x2.SubItems(m_ColumnNumber).Text.Replace(My.Resources.strMS, ""), Globalization.NumberStyles.Number, Nothing, ln2)
+                Double.TryParse(lviX.SubItems(m_ColumnNumber).Text.Replace(My.Resources.strMS, ""), Globalization.NumberStyles.Number, Nothing, dbl1)
+                Double.TryParse(lviY.SubItems(m_ColumnNumber).Text.Replace(My.Resources.strMS, ""), Globalization.NumberStyles.Number, Nothing, dbl2)
                 ' Equal numbers give 0. Otherwise, with Ascending, 5 against 3 gives -1, so larger
                 ' numbers come first.
-                If ln1 = ln2 Then Return 0
+                If dbl1 = dbl2 Then Return 0
                 If ((m_SortOrder = SortOrder.Ascending)) Then
-                    If ln1 > ln2 Then
+                    If dbl1 > dbl2 Then
                         Return -1
                     Else
                         Return 1
                     End If
                 Else
-                    If ln1 > ln2 Then
+                    If dbl1 > dbl2 Then
                         Return 1
                     Else
                         Return -1
@@ -86,8 +86,8 @@ Public Class ListItemSorter
             Case (Sort_Type.YesNo)
                 ' CInt(True) is -1 in VB and False is 0. A checked row therefore has the smaller
                 ' value, and with Ascending unchecked rows come first.
-                Dim b1 As Integer = CInt(x1.Checked)
-                Dim b2 As Integer = CInt(x2.Checked)
+                Dim b1 As Integer = CInt(lviX.Checked)
+                Dim b2 As Integer = CInt(lviY.Checked)
 
 
                 If b1 = b2 Then Return 0

@@ -26,11 +26,11 @@ Public Class TimeDiff
     ''' <summary>
     ''' Only Secs and MilliSec are handled. Any other value returns 0.
     ''' </summary>
-    Public Function GetDiff(ByVal dt As eDateType) As Long
+    Public Function GetDiff(ByVal dateType As eDateType) As Long
 
         m_dt2 = Now()
 
-        Select Case dt
+        Select Case dateType
             Case eDateType.Secs
                 Return DateDiff(DateInterval.Second, m_dt1, m_dt2)
             Case eDateType.MilliSec
