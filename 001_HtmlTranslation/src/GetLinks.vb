@@ -36,15 +36,15 @@ Public Class GetLinks
         ' SelectNodes returns Nothing rather than an empty collection when nothing matches.
         If nodes Is Nothing Then Exit Sub
 
-        Dim A_Node As HtmlNode
+        Dim linkNode As HtmlNode
         ' Up to five attributes are read from each node. Values are trimmed and kept in order of
         ' first appearance.
-        For Each A_Node In nodes
-            Me.AddLinkFromAttribute(A_Node, StringResources.StringLookup.ReadFromResourceString(1414))
-            Me.AddLinkFromAttribute(A_Node, StringResources.StringLookup.ReadFromResourceString(1438))
-            Me.AddLinkFromAttribute(A_Node, StringResources.StringLookup.ReadFromResourceString(1450))
-            Me.AddLinkFromAttribute(A_Node, StringResources.StringLookup.ReadFromResourceString(1460))
-            Me.AddLinkFromAttribute(A_Node, StringResources.StringLookup.ReadFromResourceString(1476))
+        For Each linkNode In nodes
+            Me.AddLinkFromAttribute(linkNode, StringResources.StringLookup.ReadFromResourceString(1414))
+            Me.AddLinkFromAttribute(linkNode, StringResources.StringLookup.ReadFromResourceString(1438))
+            Me.AddLinkFromAttribute(linkNode, StringResources.StringLookup.ReadFromResourceString(1450))
+            Me.AddLinkFromAttribute(linkNode, StringResources.StringLookup.ReadFromResourceString(1460))
+            Me.AddLinkFromAttribute(linkNode, StringResources.StringLookup.ReadFromResourceString(1476))
         Next
     End Sub
     Private Sub GetLinkReferences()
@@ -52,22 +52,22 @@ Public Class GetLinks
         Dim nodes As HtmlNodeCollection = m_document.DocumentNode.SelectNodes(StringResources.StringLookup.ReadFromResourceString(1492))
         If nodes Is Nothing Then Exit Sub
 
-        Dim _node As HtmlNode
-        For Each _node In nodes
+        Dim referenceNode As HtmlNode
+        For Each referenceNode In nodes
             ' The query in resource 1492 must select only nodes that carry this attribute; a node
             ' without it throws NullReferenceException.
-            If m_references.Contains(_node.Attributes(StringResources.StringLookup.ReadFromResourceString(1438)).Value.Trim) = False Then m_references.Add(_node.Attributes(StringResources.StringLookup.ReadFromResourceString(1438)).Value.Trim)
+            If m_references.Contains(referenceNode.Attributes(StringResources.StringLookup.ReadFromResourceString(1438)).Value.Trim) = False Then m_references.Add(referenceNode.Attributes(StringResources.StringLookup.ReadFromResourceString(1438)).Value.Trim)
         Next
     End Sub
-    Private Sub AddLinkFromAttribute(ByVal targetNode As HtmlNode, ByVal Name As String)
-        Dim _hrefAttribute As HtmlAttribute = targetNode.Attributes(Name)
-        If _hrefAttribute Is Nothing Then Exit Sub
+    Private Sub AddLinkFromAttribute(ByVal targetNode As HtmlNode, ByVal attributeName As String)
+        Dim linkAttribute As HtmlAttribute = targetNode.Attributes(attributeName)
+        If linkAttribute Is Nothing Then Exit Sub
         ' This one attribute counts only on elements named by resource 1516. The other attributes
         ' count on any selected element.
-        If Name = StringResources.StringLookup.ReadFromResourceString(1438) AndAlso targetNode.Name <> StringResources.StringLookup.ReadFromResourceString(1516) Then Exit Sub
+        If attributeName = StringResources.StringLookup.ReadFromResourceString(1438) AndAlso targetNode.Name <> StringResources.StringLookup.ReadFromResourceString(1516) Then Exit Sub
 
         ' ArrayList.Contains compares strings exactly, so values that differ only in case are both
         ' kept.
-        If Me.m_links.Contains(_hrefAttribute.Value.Trim) = False Then m_links.Add(_hrefAttribute.Value.Trim)
+        If Me.m_links.Contains(linkAttribute.Value.Trim) = False Then m_links.Add(linkAttribute.Value.Trim)
     End Sub
 End Class

@@ -341,8 +341,8 @@ Partial Public Structure Settings
         Dim xmlFile As String = datastorePath & StringResources.StringLookup.ReadFromResourceString(1232)
         Dim xmlSerializer As New XmlSerializer(GetType(Settings))
         ' Creates the file or truncates an existing one.
-        Using xmlTextWriter As New StreamWriter(xmlFile)
-            xmlSerializer.Serialize(xmlTextWriter, Me)
+        Using streamWriter As New StreamWriter(xmlFile)
+            xmlSerializer.Serialize(streamWriter, Me)
         End Using
     End Sub
     ''' <summary>
@@ -351,8 +351,8 @@ Partial Public Structure Settings
     ''' </summary>
     Private Function ConnectionTypeToString(ByVal value As Integer) As String
         Select Case value
-            Case 0 : Return StringResources.StringLookup.ReadFromResourceString(1260)
-            Case 1 : Return StringResources.StringLookup.ReadFromResourceString(1276)
+            Case ConnectionType.Direct : Return StringResources.StringLookup.ReadFromResourceString(1260)
+            Case ConnectionType.Proxy : Return StringResources.StringLookup.ReadFromResourceString(1276)
         End Select
         Return ""
     End Function
@@ -393,29 +393,28 @@ Partial Public Structure Settings
         Return True
     End Function
     Public Overrides Function Equals(ByVal obj As Object) As Boolean
-        Dim arg As Object = obj
         ' A null argument is compared as a default Settings with all fields Nothing or zero. An
         ' object of another type throws InvalidCastException.
-        Dim temp As Settings = If(obj Is Nothing, Nothing, DirectCast(arg, Settings))
+        Dim other As Settings = If(obj Is Nothing, Nothing, DirectCast(obj, Settings))
         'compare values.
-        If String.Compare(Me.DestinationFolder, temp.DestinationFolder, True) <> 0 Then Return False
-        If Me.CurrentConnectionType <> temp.CurrentConnectionType Then Return False
+        If String.Compare(Me.DestinationFolder, other.DestinationFolder, True) <> 0 Then Return False
+        If Me.CurrentConnectionType <> other.CurrentConnectionType Then Return False
 
         ' IsProxyEnabled and CurrentListViewSettings are not compared, so settings that differ
         ' only in those are equal.
-        If Me.CurrentProxySettings.IPAddress <> temp.CurrentProxySettings.IPAddress Then Return False
-        If Me.CurrentProxySettings.Port <> temp.CurrentProxySettings.Port Then Return False
-        If Me.CurrentProxySettings.LogOnToProxy <> temp.CurrentProxySettings.LogOnToProxy Then Return False
+        If Me.CurrentProxySettings.IPAddress <> other.CurrentProxySettings.IPAddress Then Return False
+        If Me.CurrentProxySettings.Port <> other.CurrentProxySettings.Port Then Return False
+        If Me.CurrentProxySettings.LogOnToProxy <> other.CurrentProxySettings.LogOnToProxy Then Return False
 
-        If Me.CurrentProxySettings.UserName <> temp.CurrentProxySettings.UserName Then Return False
-        If Me.CurrentProxySettings.Password <> temp.CurrentProxySettings.Password Then Return False
+        If Me.CurrentProxySettings.UserName <> other.CurrentProxySettings.UserName Then Return False
+        If Me.CurrentProxySettings.Password <> other.CurrentProxySettings.Password Then Return False
 
-        If AreFileSettingsEqual(Me.CurrentFileSettings, temp.CurrentFileSettings) _
+        If AreFileSettingsEqual(Me.CurrentFileSettings, other.CurrentFileSettings) _
         = False Then Return False
 
 
-        If Me.ShowQuickStartOnStartUp <> temp.ShowQuickStartOnStartUp Then Return False
-        If Me.CurrentLocalizationLanguage <> temp.CurrentLocalizationLanguage Then Return False
+        If Me.ShowQuickStartOnStartUp <> other.ShowQuickStartOnStartUp Then Return False
+        If Me.CurrentLocalizationLanguage <> other.CurrentLocalizationLanguage Then Return False
 
         Return True
     End Function

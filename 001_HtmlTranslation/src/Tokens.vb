@@ -71,10 +71,10 @@ Public Structure Profile
         End Try
     End Function
     Public Sub WriteToXML()
-        Dim serialization As New System.Xml.Serialization.XmlSerializer(GetType(Profile))
+        Dim serializer As New System.Xml.Serialization.XmlSerializer(GetType(Profile))
         ' Name is used as the file path, the same path ReadFromXml takes.
         Using streamWriter As New StreamWriter(Me.Name)
-            serialization.Serialize(streamWriter, Me)
+            serializer.Serialize(streamWriter, Me)
         End Using
     End Sub
     ''' <summary>
@@ -124,16 +124,16 @@ Public Class SaveSummary
         End With
         Const WM_SETTEXT As Integer = &HC
         Const EM_SETMODIFY As Integer = &HB9
-        Dim myWindowID As IntPtr = Nothing
-        myWindowID = FindWindowEx(myProcess.MainWindowHandle, IntPtr.Zero, C_EDIT, Nothing)
-        If myWindowID <> IntPtr.Zero Then
+        Dim editWindowHandle As IntPtr = Nothing
+        editWindowHandle = FindWindowEx(myProcess.MainWindowHandle, IntPtr.Zero, C_EDIT, Nothing)
+        If editWindowHandle <> IntPtr.Zero Then
             ' WM_SETTEXT ignores wparam. The StringBuilder is marshalled as the text to place in
             ' the edit control.
-            SendMessage(myWindowID, WM_SETTEXT, log.ToString().Length, log)
+            SendMessage(editWindowHandle, WM_SETTEXT, log.ToString().Length, log)
         End If
         ' EM_SETMODIFY with 1 marks the edit control as modified, so Notepad asks to save the text
         ' when it is closed.
-        Dim tStatus As IntPtr = SendMessage(myWindowID, EM_SETMODIFY, 1, 0)
+        Dim tStatus As IntPtr = SendMessage(editWindowHandle, EM_SETMODIFY, 1, 0)
         Console.WriteLine(tStatus)
     End Sub
 End Class

@@ -219,17 +219,17 @@ Friend Class TranslationMemoryRepository
                     Dim DataRows As DataRow() = DataTableTranslationMemoriesData.Select()
                     Dim objTranslationMemory As New TranslationMemoryInfo
 
-                    For Each DataRow As DataRow In DataRows
-                        objTranslationMemory.Id = CLng(DataRow.Item(StringEncryption.Decrypt("JEz7C1y4X7+dY425+dPIpJkf4wXyv7S8gpC4SKUuZ/M=")))
+                    For Each oRow As DataRow In DataRows
+                        objTranslationMemory.Id = CLng(oRow.Item(StringEncryption.Decrypt("JEz7C1y4X7+dY425+dPIpJkf4wXyv7S8gpC4SKUuZ/M=")))
                         objTranslationMemory.SourceLanguageId = SourceLanguageId
                         objTranslationMemory.TargetLanguageId = TargetLanguageId
                         objTranslationMemory.SourceText = SourceText
-                        objTranslationMemory.TargetText = CStr(DataRow.Item(StringEncryption.Decrypt("5GNrTuRysOYZX8hwv3mxYQ==")))
-                        objTranslationMemory.LastUpdatedDate = CDate(DataRow.Item(StringEncryption.Decrypt("lHqSf5QtgZXm8t26mgXpGA==")))
-                        objTranslationMemory.NextUpdateDate = CDate(DataRow.Item(StringEncryption.Decrypt("QHZzlbcNK73cD0RfUjpfDA==")))
-                        objTranslationMemory.Frequency = CInt(DataRow.Item(StringEncryption.Decrypt("9OyWOTBOPaojp/YWbuT0Xw==")))
-                        objTranslationMemory.AddedOrModifiedByUser = CBool(DataRow.Item(StringEncryption.Decrypt("BPN3vxRgsEIHch57RtHpab0xsHtCH/ALk0iiuMMJ3l4=")))
-                        objTranslationMemory.LockTranslation = CBool(DataRow.Item(StringEncryption.Decrypt("+oRQ9pstIdCCns1A4auGVqO3ZrKF/nq302XAGYJSoJM=")))
+                        objTranslationMemory.TargetText = CStr(oRow.Item(StringEncryption.Decrypt("5GNrTuRysOYZX8hwv3mxYQ==")))
+                        objTranslationMemory.LastUpdatedDate = CDate(oRow.Item(StringEncryption.Decrypt("lHqSf5QtgZXm8t26mgXpGA==")))
+                        objTranslationMemory.NextUpdateDate = CDate(oRow.Item(StringEncryption.Decrypt("QHZzlbcNK73cD0RfUjpfDA==")))
+                        objTranslationMemory.Frequency = CInt(oRow.Item(StringEncryption.Decrypt("9OyWOTBOPaojp/YWbuT0Xw==")))
+                        objTranslationMemory.AddedOrModifiedByUser = CBool(oRow.Item(StringEncryption.Decrypt("BPN3vxRgsEIHch57RtHpab0xsHtCH/ALk0iiuMMJ3l4=")))
+                        objTranslationMemory.LockTranslation = CBool(oRow.Item(StringEncryption.Decrypt("+oRQ9pstIdCCns1A4auGVqO3ZrKF/nq302XAGYJSoJM=")))
                     Next
 
                     Return objTranslationMemory
@@ -422,8 +422,7 @@ Friend Class TranslationMemoryRepository
                     .Parameters.Add(DBParameterLockTranslation)
 
                     ParentDBConnection.Open()
-                    Dim RowsAffected As Integer
-                    RowsAffected = .ExecuteNonQuery()
+                    .ExecuteNonQuery()
                     ParentDBConnection.Close()
                 End With
             End Using

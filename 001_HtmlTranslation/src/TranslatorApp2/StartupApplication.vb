@@ -6,7 +6,7 @@ Friend Class StartupApplication
     Inherits Global.Microsoft.VisualBasic.ApplicationServices.WindowsFormsApplicationBase
 
     <Global.System.STAThreadAttribute()> _
-    Friend Shared Sub Main(ByVal e() As String)
+    Friend Shared Sub Main(ByVal args() As String)
         Try
 
             Application.SetCompatibleTextRenderingDefault(UseCompatibleTextRendering)
@@ -14,7 +14,7 @@ Friend Class StartupApplication
         Finally
         End Try
 
-        Call New StartupApplication().Run(e)
+        Call New StartupApplication().Run(args)
     End Sub
 
     Private Sub Application_Startup(ByVal sender As Object, ByVal e As Microsoft.VisualBasic.ApplicationServices.StartupEventArgs) Handles MyBase.Startup
