@@ -15,7 +15,7 @@ Partial Friend Class FileTranslator
     '''</summary>
     '''<param name="filename">Name of the file before sanitizing.</param>
     '''<returns>The name of the newly sanitized file.</returns>
-    Private Function PreprocessFile2(ByVal filename As String) As String
+    Private Function PreprocessAspFile(ByVal filename As String) As String
 
         ' The second argument makes the reader honour a byte order mark. The temp copy is written
         ' with StreamWriter's default UTF-8, whatever the input encoding was.

@@ -323,13 +323,13 @@ Namespace HtmlTranslation
                 If _fileExtension = Globals.FileExtensions.Php OrElse _fileExtension = Globals.FileExtensions.Php3 OrElse _fileExtension = Globals.FileExtensions.Phtml OrElse _fileExtension = Globals.FileExtensions.Ascx _
                 OrElse _fileExtension = Globals.FileExtensions.Asp OrElse _fileExtension = Globals.FileExtensions.Aspx Then
                     Dim fileName As String
-                    ' ASP-family files go through PreprocessFile2 and PHP-family files through
-                    ' PreprocessFile. The returned path is loaded and then deleted.
+                    ' ASP-family files go through PreprocessAspFile and PHP-family files through
+                    ' PreprocessPhpFile. The returned path is loaded and then deleted.
                     If _fileExtension = Globals.FileExtensions.Ascx OrElse _fileExtension = Globals.FileExtensions.Asp OrElse _fileExtension = Globals.FileExtensions.Aspx Then
 
-                        fileName = Me.PreprocessFile2(strFileName)
+                        fileName = Me.PreprocessAspFile(strFileName)
                     Else
-                        fileName = Me.PreprocessFile(strFileName)
+                        fileName = Me.PreprocessPhpFile(strFileName)
                     End If
 
                     hd.Load(fileName, True)
@@ -518,7 +518,7 @@ Namespace HtmlTranslation
         ''' </summary>
         ''' <param name="strFileName">path of the source file.</param>
         ''' <returns>path of the temporary file.</returns>
-        Private Function PreprocessFile(ByVal strFileName As String) As String
+        Private Function PreprocessPhpFile(ByVal strFileName As String) As String
             ' The reader detects the source encoding from byte order marks.
             Dim strContents As String
             Using sr As StreamReader = New StreamReader(strFileName, True)
