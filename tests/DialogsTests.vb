@@ -185,6 +185,7 @@ Public Class DialogsTests
     ''' </summary>
     <Fact>
     Public Sub HistoryListAsksToTranslateOnlyTheEntryPicked()
+        EnsureClientDatabase()
         Dim asked As New List(Of String)
         Using form As New HistoryForm()
             AddHandler form.TranslateUrl, Sub(source, target, url) asked.Add(url)
